@@ -1,0 +1,35 @@
+namespace OptionalChecksum
+{
+    /// <summary>
+    /// Turns message values, with the checksum added when showCheckSum is set, into a single line
+    /// of readable text.
+    /// </summary>
+    class HriConverter : CheckedSymbologyBase
+    {
+        // 建構子。
+        public HriConverter() {
+            this.symbologyType = 33;
+            this.encodingType = aa.EncodingDefaults.defaultEncoding;
+        }
+
+
+        /// <param name="codewordSeq"> 碼字陣列。 </param>
+        public sealed override int[] appendCheckSum(int[] codewordSeq) {
+            return this.calculateCheckSum(codewordSeq);
+        }
+
+
+        public override ag.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum) {
+            // The hasChecksum argument is ignored; only showCheckSum decides whether the checksum
+            // is added.
+            if (this.showCheckSum){
+                msgSeqVal = this.appendCheckSum(msgSeqVal);
+            }
+            ag.TextPlacement[] r1 = new ag.TextPlacement[1];
+            r1[0] = new ag.TextPlacement();
+            r1[0].textStr = f.CodewordConverter.convertToString(msgSeqVal);
+            r1[0].distanceY = this.textDistanceY;
+            return r1;
+        }
+    }
+}

@@ -1,0 +1,191 @@
+Imports System.IO
+Imports System.Runtime.InteropServices.Marshal
+Imports Microsoft.Office.Interop
+Imports System.Data.OleDb
+''' <summary>
+''' Search dialog over the first worksheet of excel_file_path; every way out re-enables imagelayout.
+''' </summary>
+Public Class show_data
+    Dim table_name As String
+    Private Sub show_data_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        imagelayout.Enabled = True
+        Me.Dispose()
+        Me.Close()
+    End Sub
+
+    Private Sub show_data_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            imagelayout.Enabled = True
+            Me.Dispose()
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub show_data_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' KeyPreview lets the form see Escape before the focused control does.
+        Me.KeyPreview = True
+        DataGridView1.Font = New Font("verdana", 9, FontStyle.Regular)
+        ' LOAD_DB_DATA must run first because it sets table_name, which GET_FIELDS queries.
+        LOAD_DB_DATA()
+        If excel_file_path <> "" Then
+            GET_FIELDS(table_name)
+        End If
+    End Sub
+    Private Sub GET_FIELDS(ByVal tbl_nm As String)
+        Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim str As String = "select * from " & tbl_nm
+        Dim myCommand = New OleDbDataAdapter(str, myConn)
+        Dim dtsome = New DataSet
+        myCommand.Fill(dtsome)
+        Dim dt As DataTable = dtsome.Tables(0)
+        ' A VB array bound is the upper index, so this holds Count + 1 slots and the last stays
+        ' empty.
+        Dim myArray(dt.Columns.Count) As String
+        Dim i As Integer = 0
+        For Each dc As DataColumn In dt.Columns
+            myArray(i) = dc.ColumnName
+            cmb_fields.Items.Add(myArray(i))
+            i += 1
+        Next
+    End Sub
+    Private Sub LOAD_DB_DATA()
+        If excel_file_path <> "" Then
+            Dim myText As String
+            Dim book1 As Excel.Workbook
+            Dim refApp As New Excel.Application
+            Dim myExcel = New FileInfo(excel_file_path)
+            book1 = refApp.Workbooks.Open(excel_file_path)
+            myText = book1.Worksheets(1).Name
+            ' The OleDb Excel provider names a worksheet table as the sheet name plus "$", and the
+            ' brackets allow spaces in it.
+            myText = myText & "$"
+            table_name = "[" & myText & "]"
+            ' Excel is closed, quit and released here; it is only used to read the first sheet's
+            ' name before OleDb reads the file.
+            book1.Close()
+            refApp.Quit()
+            releaseObject(refApp)
+            releaseObject(book1)
+            Dim Dbstring = myExcel.FullName
+            Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Dbstring & ";Extended Properties=Excel 12.0;")
+
+            Dim myCommand = New OleDbDataAdapter("Select * From [" & myText & "]", myConn)
+            Dim dtsome = New DataSet
+            myCommand.Fill(dtsome, "[" & myText & "]")
+            ' On zero rows the grid keeps its previous data source and only the count label
+            ' changes.
+            lbl_tot_records.Text = dtsome.Tables(0).Rows.Count & " Record(s) Found."
+            If dtsome.Tables(0).Rows.Count > 0 Then
+                DataGridView1.DataSource = dtsome.Tables(0)
+            End If
+        End If
+    End Sub
+    Private Sub Search_DB_DATA(ByVal field_nm As String)
+        If excel_file_path <> "" Then
+            Dim myText As String
+            Dim book1 As Excel.Workbook
+            Dim refApp As New Excel.Application
+            Dim myExcel = New FileInfo(excel_file_path)
+            book1 = refApp.Workbooks.Open(excel_file_path)
+            myText = book1.Worksheets(1).Name
+            myText = myText & "$"
+            table_name = "[" & myText & "]"
+            book1.Close()
+            refApp.Quit()
+            releaseObject(refApp)
+            releaseObject(book1)
+            Dim Dbstring = myExcel.FullName
+            ' The column name cannot be a parameter, so it is bracketed and joined into the SQL
+            ' text.
+            field_nm = "[" & field_nm & "] like "
+            Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Dbstring & ";Extended Properties=Excel 12.0;")
+            Dim str = "Select * From [" & myText & "]" & "Where " & field_nm & " ?"
+            Dim myCommand = New OleDbDataAdapter(str, myConn)
+            ' OleDb binds "?" by position, so the parameter name is not matched. The "%" on both
+            ' sides matches the text anywhere in the field.
+            myCommand.SelectCommand.Parameters.AddWithValue("@search", "%" & txt_search.Text & "%")
+            Dim dtsome = New DataSet
+            myCommand.Fill(dtsome, "[" & myText & "]")
+            lbl_tot_records.Text = dtsome.Tables(0).Rows.Count & " Record(s) Found."
+            If dtsome.Tables(0).Rows.Count > 0 Then
+                DataGridView1.DataSource = dtsome.Tables(0)
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' The assignments to obj clear only this ByVal copy, not the caller's variable.
+    ''' </summary>
+    Private Sub releaseObject(ByVal obj As Object)
+        Try
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(obj)
+            obj = Nothing
+        Catch ex As Exception
+            obj = Nothing
+        Finally
+            GC.Collect()
+        End Try
+    End Sub
+    Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
+
+    End Sub
+
+    Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.Click
+        imagelayout.Enabled = True
+        Me.Close()
+        Me.Dispose()
+    End Sub
+
+    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
+
+    End Sub
+
+    Private Sub txt_search_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_search.TextChanged
+        ' Runs on every keystroke, and each run starts Excel once to read the sheet name.
+        Search_DB_DATA(cmb_fields.Text)
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        ' Any failing statement is skipped, so a missing column or a bad image path leaves that
+        ' control as it was.
+        On Error Resume Next
+        imagelayout.rec_no = DataGridView1.CurrentRow.Index
+
+        Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim str As String = "select * from [Sheet1$]"
+        Dim myCommand = New OleDbDataAdapter(str, myConn)
+        Dim dtsome = New DataSet
+        myCommand.Fill(dtsome)
+        Dim dt As DataTable = dtsome.Tables(0)
+        ' Each control's Name must match a column name. A panel gets the value in its first child,
+        ' and a picture box loads the file whose path is in that column.
+        For Each mycon As Control In imagelayout.Panel1.Controls
+            If mycon.GetType.ToString.Contains("Panel") Then
+                Dim pan As Panel = TryCast(mycon, Panel)
+                pan.Controls(0).Text = dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
+            Else
+                If mycon.GetType.ToString.Contains("PictureBox") Then
+                    Dim pict As PictureBox = TryCast(mycon, PictureBox)
+                    If pict IsNot Nothing Then
+                        pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                    End If
+                End If
+            End If
+        Next
+        For Each mycon As Control In imagelayout.Panel3.Controls
+            If mycon.GetType.ToString.Contains("Panel") Then
+                Dim pan As Panel = TryCast(mycon, Panel)
+                pan.Controls(0).Text = dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
+            Else
+                If mycon.GetType.ToString.Contains("PictureBox") Then
+                    Dim pict As PictureBox = TryCast(mycon, PictureBox)
+                    If pict IsNot Nothing Then
+                        pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                    End If
+                End If
+            End If
+        Next
+        imagelayout.Enabled = True
+        Me.Dispose()
+        Me.Close()
+    End Sub
+End Class
