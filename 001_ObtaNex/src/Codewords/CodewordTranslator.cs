@@ -1,3 +1,6 @@
+using ag;
+using D;
+using f;
 namespace Codewords
 {
 	/// <summary>

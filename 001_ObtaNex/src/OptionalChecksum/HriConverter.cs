@@ -8,27 +8,27 @@ namespace OptionalChecksum
     {
         // 建構子。
         public HriConverter() {
-            this.symbologyType = 33;
-            this.encodingType = aa.EncodingDefaults.defaultEncoding;
+            this.hd = 33;
+            this.ht = aa.EncodingDefaults.hc;
         }
 
 
         /// <param name="codewordSeq"> 碼字陣列。 </param>
         public sealed override int[] appendCheckSum(int[] codewordSeq) {
-            return this.calculateCheckSum(codewordSeq);
+            return this.jw(codewordSeq);
         }
 
 
         public override ag.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum) {
             // The hasChecksum argument is ignored; only showCheckSum decides whether the checksum
             // is added.
-            if (this.showCheckSum){
+            if (this.hq){
                 msgSeqVal = this.appendCheckSum(msgSeqVal);
             }
             ag.TextPlacement[] r1 = new ag.TextPlacement[1];
             r1[0] = new ag.TextPlacement();
             r1[0].textStr = f.CodewordConverter.convertToString(msgSeqVal);
-            r1[0].distanceY = this.textDistanceY;
+            r1[0].distanceY = this.hr;
             return r1;
         }
     }

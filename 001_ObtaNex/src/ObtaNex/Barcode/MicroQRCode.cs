@@ -77,7 +77,7 @@ namespace ObtaNex.Barcode
             mqrCode.setProcessTilde(processTilde);
             mqrCode.setDataMode((int)dataMode);
             mqrCode.setVersion((int)version);
-            mqrCode.setUOM(BarcodeUtils.getName(uom));
+            mqrCode.setUOM(BarcodeUtils.ace(uom));
             // Modules are square, so the same size goes to both bar width and bar height.
             mqrCode.setBarWidth(moduleSize);
             mqrCode.setBarHeight(moduleSize);
@@ -86,7 +86,7 @@ namespace ObtaNex.Barcode
             mqrCode.setTopMargin(topMargin);
             mqrCode.setBottomMargin(bottomMargin);
             mqrCode.setResolution(resolution);
-            mqrCode.setRotate(BarcodeUtils.getName(rotate));
+            mqrCode.setRotate(BarcodeUtils.ace(rotate));
             mqrCode.setBarcodeWidth(barcodeWidth);
             mqrCode.setBarcodeHeight(barcodeHeight);
         }

@@ -3,6 +3,7 @@ using System.Drawing;
 using System.IO;
 using System.Drawing.Imaging;
 
+using A;
 using BarcodeDefinitions;
 
 namespace ObtaNex.Barcode

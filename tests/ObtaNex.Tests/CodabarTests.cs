@@ -1,0 +1,37 @@
+using System.Drawing;
+using ObtaNex.Barcode;
+using Xunit;
+using ZXing;
+
+namespace ObtaNex.Tests
+{
+    public class CodabarTests
+    {
+        [Fact]
+        public void CodabarReadsBackWithItsStartAndStopCharacters()
+        {
+            Linear linear = new Linear { Symbology = Symbology.CODABAR, Code = "12345-$", CodabarStartChar = CodabarStartStopChar.B, CodabarStopChar = CodabarStartStopChar.D };
+            using (Bitmap bitmap = linear.drawBarcodeOnBitmap())
+            {
+                Result result = Read.Decode(bitmap, BarcodeFormat.CODABAR);
+                Assert.Equal("B12345-$D", result.Text);
+            }
+        }
+
+        [Fact]
+        public void CodabarRefusesALetter()
+        {
+            Assert.Null(new Linear { Symbology = Symbology.CODABAR, Code = "12A45" }.drawBarcodeAsBytes());
+        }
+
+        [Fact]
+        public void DisplayTextOffLeavesOnlyTheBars()
+        {
+            Linear linear = new Linear { Symbology = Symbology.CODABAR, Code = "123" };
+            int withText = linear.drawBarcodeOnBitmap().Height;
+            linear.DisplayText = false;
+            Assert.Equal(60, linear.drawBarcodeOnBitmap().Height);
+            Assert.True(withText > 60);
+        }
+    }
+}
