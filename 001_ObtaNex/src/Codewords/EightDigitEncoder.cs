@@ -100,7 +100,7 @@ namespace Codewords
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
-			BarElement[] array = this.translate(codewordSeq);
+			BarElement[] array = this.withSupplement(codewordSeq);
 			if (array == null)
 			{
 				return null;
@@ -118,7 +118,7 @@ namespace Codewords
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
 			// The check digit is always added to the text here, whatever hasChecksum says.
-			int[] msgSeqVal2 = this.appendCheckSum(msgSeqVal);
+			int[] msgSeqVal2 = this.appendCheckSum(this.mainPart(msgSeqVal));
 			string text = f.CodewordConverter.convertToString(msgSeqVal2);
 			TextPlacement[] array = new TextPlacement[2];
 			array[0] = new TextPlacement();
@@ -134,7 +134,7 @@ namespace Codewords
 			array[1].stopBarId = array[1].startBarId + 4 * GuardedBase.im;
 			array[1].distanceX = 0;
 			array[1].distanceY = this.hr;
-			return array;
+			return this.withSupplementText(array);
 		}
 	}
 }

@@ -59,9 +59,9 @@ namespace Segments
 					{
 						char c = (char)srcStream[offset + j];
 						array[num2++] = AlphanumericSegmentEncoder.indexOfCharacter(c);
-						// A literal '%' is written twice, which keeps it distinct from the single
-						// '%' used for the special codewords.
-						if (c == '%')
+						// With GS1 on a literal '%' is written twice, which keeps it distinct from
+						// the single '%' used for the special codewords.
+						if (gs1Enable && c == '%')
 						{
 							array[num2++] = AlphanumericSegmentEncoder.indexOfCharacter('%');
 						}

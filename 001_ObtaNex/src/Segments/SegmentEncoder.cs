@@ -73,6 +73,12 @@ namespace Segments
             return this.msgCWObj.buildCodewords();
         }
 
+        // Number of bits written, the terminator included.
+        public int getBitCount()
+        {
+            return this.msgCWObj.size();
+        }
+
         // The message processing.
         // 
         public void processMessage(D.CodewordFilter userInput)

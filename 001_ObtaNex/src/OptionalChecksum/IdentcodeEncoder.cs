@@ -1,0 +1,63 @@
+using System.Collections.Generic;
+using System.Text;
+using ag;
+using D;
+namespace OptionalChecksum
+{
+	/// <summary>
+	/// Deutsche Post Identcode: 11 digits and a check digit (weights 4 and 9 from the left),
+	/// always added, drawn as Interleaved 2 of 5; '#' in the grouping takes the next digit.
+	/// </summary>
+	internal class IdentcodeEncoder : CheckedSymbologyBase
+	{
+		/// <summary>Wide elements (1) of digits 0 to 9, five each.</summary>
+		private const string itf = "00110100010100111000001011010001100000111001001010";
+		protected int length = 11;
+		protected string grouping = "##.### ###.### #";
+		public IdentcodeEncoder()
+		{
+			this.hd = 20;
+			this.ht = aa.EncodingDefaults.hc;
+		}
+		public override int[] validate(int[] srcValSeq)
+		{
+			int[] v = CodewordFilter.filterFunctionCharacter(srcValSeq);
+			return v.Length == this.length ? v : null;
+		}
+		public override int[] convertCodeword(CodewordFilter userInput)
+		{
+			return jx(userInput.getValidMsgValSeq(true));
+		}
+		public override int[] appendCheckSum(int[] codewordSeq)
+		{
+			return codewordSeq;
+		}
+		private static int[] jx(int[] v)
+		{
+			int sum = 0;
+			for (int i = 0; i < v.Length; i++) sum += (v[i] - '0') * (i % 2 == 0 ? 4 : 9);
+			return f.CodewordConverter.appendChecksum(v, '0' + (10 - sum % 10) % 10);
+		}
+		public override BarElement[] translate(int[] codewordSeq)
+		{
+			List<BarElement> bars = new List<BarElement>();
+			add(bars, 1, 1, 1, 1);
+			for (int i = 0; i + 1 < codewordSeq.Length; i += 2)
+			{
+				for (int k = 0; k < 10; k++) add(bars, itf[(codewordSeq[i + k % 2] - '0') * 5 + k / 2] == '1' ? this.wide : 1);
+			}
+			add(bars, this.wide, 1, 1);
+			return bars.ToArray();
+		}
+		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
+		{
+			int[] digits = jx(msgSeqVal);
+			StringBuilder sb = new StringBuilder();
+			int n = 0;
+			foreach (char g in this.grouping) sb.Append(g == '#' ? (char)digits[n++] : g);
+			TextPlacement[] text = base.convertToHRI(msgSeqVal, hasChecksum);
+			text[0].textStr = this.hq ? sb.ToString() : sb.ToString(0, sb.Length - 2);
+			return text;
+		}
+	}
+}

@@ -1,0 +1,16 @@
+namespace OptionalChecksum
+{
+	/// <summary>MSI with one mod 10 check digit.</summary>
+	internal class Msi10Encoder : CheckedSymbologyBase
+	{
+		public Msi10Encoder()
+		{
+			this.hd = 32;
+			this.ht = aa.EncodingDefaults.hc;
+		}
+		public override int[] appendCheckSum(int[] codewordSeq)
+		{
+			return this.jv(codewordSeq);
+		}
+	}
+}

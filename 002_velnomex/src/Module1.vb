@@ -1,0 +1,17 @@
+''' <summary>
+''' Values the forms share.
+''' </summary>
+Module Module1
+    Public excel_file_path As String = ""
+    Public output_loc As String = ""
+    ''' <summary>Id of the master_card_Main row CreateProject edits; 0 for a new card.</summary>
+    Public ICARD_ID As Integer
+    ''' <summary>The card-settings store: the folder store beside the program, one .csv file per table.</summary>
+    Public con_acc As New OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "store") & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"";")
+    ''' <summary>True while active_new_ctrl, the element picked on the card face, takes the footer's edits.</summary>
+    Public active_ctrl As Boolean
+    Public active_new_ctrl As Control
+    ''' <summary>Folder of the last generated cards, and their count less one.</summary>
+    Public global_path As String
+    Public tot_imgs As Long
+End Module
