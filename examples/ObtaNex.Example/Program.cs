@@ -46,7 +46,7 @@ namespace ObtaNex.Example
                 int eq = args[i].IndexOf('=');
                 Set(barcode, args[i].Substring(0, eq), args[i].Substring(eq + 1));
             }
-            MethodInfo draw = barcode.GetType().GetMethod("drawBarcodeAsBytes");
+            MethodInfo draw = barcode.GetType().GetMethod("drawBarcodeAsBytes") ?? barcode.GetType().GetMethod("drawBarcode2Bytes");
             byte[] image = (byte[])draw.Invoke(barcode, null);
             if (image == null)
             {
