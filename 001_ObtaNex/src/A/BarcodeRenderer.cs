@@ -175,6 +175,7 @@ namespace A
 		internal BarElement[][] encode(out TextPlacement[] text)
 		{
 			EncodingDefaults encoder = createEncoder();
+			encoder = App.Barcodes.Linear2.CompositeEncoder.select(this, encoder);
 			if (encoder == null) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_PARAMETERS);
 			encoder.hq = showCheckSumChar;
 			encoder.hr = toPixel(textMargin);
