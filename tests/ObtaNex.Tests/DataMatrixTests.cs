@@ -87,6 +87,8 @@ namespace ObtaNex.Tests
             // zint -b 71 --square --structapp=2,3,002047 -d abc123 --dump
             DataMatrix d = new DataMatrix { Code = "abc123", StructuredAppend = true, SymbolIndex = 1, SymbolCount = 3, FileID = 300, ModuleSize = 1 };
             Assert.Equal("AA AA|8A EF|B7 F4|E9 0B|D4 BA|E6 EF|DF CC|93 E9|80 E0|87 33|E6 BA|C2 2D|DC E6|91 BD|A8 2A|FF FF|", Dump(d.drawBarcodeOnBitmap(), 1));
+            // zint -b 71 --eci=26 -d ABC --dump: the ECI designator goes first.
+            Assert.Equal("AA A|88 7|B5 E|B1 9|89 C|C3 F|A0 C|F5 F|CF 8|BD 5|87 2|FF F|", Dump(new DataMatrix { Code = "~e000026ABC", ModuleSize = 1 }.drawBarcodeOnBitmap(), 1));
         }
     }
 }

@@ -23,6 +23,7 @@ namespace DataMatrixEncoding
 		private static readonly int[] sizes = { 10, 12, 14, 16, 18, 20, 22, 24, 26, 32, 36, 40, 44, 48, 52, 64, 72, 80, 88, 96, 104, 120, 132, 144, 8, 18, 8, 32, 12, 26, 12, 36, 16, 36, 16, 48 };
 		private int dataMode, formatMode, fnc1Mode, symbolCount, symbolIndex, fileID;
 		private bool structuredAppend;
+		private ControlFunctionManager controls;
 
 		public DataMatrixEncoder()
 		{
@@ -43,6 +44,12 @@ namespace DataMatrixEncoding
 		public override int[] validate(int[] srcValSeq)
 		{
 			return srcValSeq;
+		}
+
+		public override int[] convertCodeword(CodewordFilter userInput)
+		{
+			controls = userInput.getCtrlFuncMgr();
+			return base.convertCodeword(userInput);
 		}
 
 		private static object call(object target, string method, params object[] args)
@@ -100,9 +107,12 @@ namespace DataMatrixEncoding
 			// ones, then FileID as two codewords of 1 to 254.
 			if (structuredAppend) head.Append('\u00e9').Append((char)(symbolIndex << 4 | 17 - symbolCount)).Append((char)(fileID / 254 + 1)).Append((char)(fileID % 254 + 1));
 			if (fnc1Mode == 1) head.Append('\u00e8');
-			foreach (int v in codewordSeq)
+			for (int i = 0; i < codewordSeq.Length; i++)
 			{
-				if (v == CodewordFilter.READER_PROGRAMMING) head.Append('\u00ea');
+				int v = codewordSeq[i];
+				// An ECI designator (~eNNNNNN) before the data goes first with EciEncoder's codewords.
+				if (v == CodewordFilter.ECI_MARK && msg.Length == 0) foreach (int c in EciEncoding.EciEncoder.getECICodewordSeq(controls.getECICtrlItem(i).getValue())) head.Append((char)c);
+				else if (v == CodewordFilter.READER_PROGRAMMING) head.Append('\u00ea');
 				else if (v == CodewordFilter.MACRO_05 || v == CodewordFilter.MACRO_06) head.Append(v == CodewordFilter.MACRO_05 ? '\u00ec' : '\u00ed');
 				else if (v == CodewordFilter.FNC1) msg.Append('\u001d');
 				else if (!CodewordFilter.isFunctionCharacter(v)) msg.Append((char)v);
