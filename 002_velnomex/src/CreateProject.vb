@@ -12,6 +12,7 @@ Public Class CreateProject
     End Sub
     Private Sub CreateProject_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
+            Form1.Enabled = True
             Me.Dispose()
             Me.Close()
 
@@ -30,11 +31,11 @@ Public Class CreateProject
         NUD_height.Value = 54
         cmb_card_type.Items.Add("Single Sided")
         cmb_card_type.Items.Add("Double Sided")
-        txt_datafile_path.Text = "C:\Users\Jalravo\Desktop\Stud_DATA.xlsx"
+        txt_datafile_path.Text = "C:/Users/Jalravo/Desktop/Stud_DATA.xlsx"
         ' Validation reads excel_file_path, not the text box, so every path change must update
         ' both.
         excel_file_path = txt_datafile_path.Text
-        txt_output_path.Text = "C:\Users\Jalravo\Desktop"
+        txt_output_path.Text = "C:/Users/Jalravo/Desktop"
         output_loc = txt_output_path.Text
         txt_prj_nm.Text = "tst1"
 
@@ -89,7 +90,7 @@ Public Class CreateProject
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim file As New OpenFileDialog
-        file.InitialDirectory = "C:\"                  'Set initial directory of dialog box
+        file.InitialDirectory = "C:/"                  'Set initial directory of dialog box
         file.Filter = "All Files (*.*)|*.*|Excel files (*.xlsx)|*.xlsx|CSV Files (*.csv)|*.csv|XLS Files (*.xls)|*xls"   'Filter only for this kinds of files
         ' On Cancel the previous path is kept.
         If file.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then

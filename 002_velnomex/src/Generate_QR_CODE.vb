@@ -42,8 +42,8 @@ Public Class Generate_QR_CODE
         bw.Resolution = 104
         bw.Rotate = Rotate.Rotate270
         bw.Format = ImageFormat.Png
-        bw.drawBarcode2ImageFile(Application.StartupPath & "\QR.png")
-        PB_Barcode.Image = Image.FromFile(Application.StartupPath & "\QR.png")
+        bw.drawBarcode2ImageFile(Application.StartupPath & "/QR.png")
+        PB_Barcode.Image = Image.FromFile(Application.StartupPath & "/QR.png")
 
     End Sub
 
@@ -143,7 +143,7 @@ Public Class Generate_QR_CODE
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         Dim dlg As New OpenFileDialog
-        dlg.InitialDirectory = "C:\"
+        dlg.InitialDirectory = "C:/"
         dlg.Filter = "Excel files (*.xlsx)|*.xlsx|CSV Files (*.csv)|*.csv|XLS Files (*.xls)|*xls"
         If dlg.ShowDialog(Me) = DialogResult.OK Then
             txt_datafile_path.Text = dlg.FileName
@@ -166,10 +166,10 @@ Public Class Generate_QR_CODE
         bw.Resolution = 104
         bw.Rotate = Rotate.Rotate270
         bw.Format = ImageFormat.Png
-        bw.drawBarcode2ImageFile(Application.StartupPath & "\QR.png")
+        bw.drawBarcode2ImageFile(Application.StartupPath & "/QR.png")
         ' Image.FromFile keeps QR.png locked until disposed, so the image is copied into a new
         ' Bitmap and released, letting the next call overwrite the file.
-        Dim img As Image = Image.FromFile(Application.StartupPath & "\QR.png")
+        Dim img As Image = Image.FromFile(Application.StartupPath & "/QR.png")
         PB_Barcode.Image = New Bitmap(img)
         img.Dispose()
     End Sub

@@ -114,11 +114,11 @@ Public Class Print_Options
         Process.Show()
         If CreateProject.cmb_card_type.Text = "Single Sided" Then
             imagelayout.Generate_Single_side()
-            NEWcombine_imgs_front(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards", output_loc + "\" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_front(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards", output_loc + "/" + CreateProject.txt_prj_nm.Text)
         Else
             imagelayout.Generate_Both_sides()
-            NEWcombine_imgs_front(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Front", output_loc + "\" + CreateProject.txt_prj_nm.Text)
-            NEWcombine_imgs_Back(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Back", output_loc + "\" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_front(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Front", output_loc + "/" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_Back(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Back", output_loc + "/" + CreateProject.txt_prj_nm.Text)
         End If
         Process.Dispose()
         Process.Close()
@@ -153,7 +153,7 @@ Public Class Print_Options
         end_img_cnt = 1
         For Each f As System.IO.FileInfo In Fileinfo
             If row = limit Then                           '***When the page is full start a new one.
-                main_img.Save(main_img_path + "\" + "F" & end_img_cnt & ".jpg")
+                main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
                 main_img = New System.Drawing.Bitmap(2480, 3508)
                 gg = System.Drawing.Graphics.FromImage(main_img)
                 w = 0
@@ -169,7 +169,7 @@ Public Class Print_Options
                 ElseIf cnt_h Mod 2 = 1 And cnt_h > 0 Then   '*****gives the horizantal width(no of image per column).
                     w = w + x
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "\" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
                 cnt_h = cnt_h + 1
             End If
             ' Every file adds half a row, including files that are not .jpg. Two files fill one
@@ -178,7 +178,7 @@ Public Class Print_Options
         Next
         ' The last page is saved only when the total does not divide evenly by limit.
         If (tot_img Mod limit <> 0) Then
-            main_img.Save(main_img_path + "\" + "F" & end_img_cnt & ".jpg")
+            main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
         End If
     End Sub
 
@@ -204,7 +204,7 @@ Public Class Print_Options
         end_img_cnt = 1
         For Each f As System.IO.FileInfo In Fileinfo
             If row = limit Then                           '***When the page is full start a new one.
-                main_img.Save(main_img_path + "\" + "B" & end_img_cnt & ".jpg")
+                main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
                 main_img = New System.Drawing.Bitmap(2480, 3508)
                 gg = System.Drawing.Graphics.FromImage(main_img)
                 w = 0
@@ -220,24 +220,24 @@ Public Class Print_Options
                 ElseIf cnt_h Mod 2 = 1 And cnt_h > 0 Then   '*****gives the horizantal width(no of image per column).
                     w = w + x
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "\" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
                 cnt_h = cnt_h + 1
             End If
             row = row + 0.5                                '***Gives the total number of rows
         Next
         If (tot_img Mod limit <> 0) Then
-            main_img.Save(main_img_path + "\" + "B" & end_img_cnt & ".jpg")
+            main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
         End If
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Process.Show()
         If CreateProject.cmb_card_type.Text = "Single Sided" Then
             imagelayout.Generate_Single_side()
-            NEWcombine_imgs_front(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards", output_loc + "\" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_front(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards", output_loc + "/" + CreateProject.txt_prj_nm.Text)
         Else
             imagelayout.Generate_Both_sides()
-            NEWcombine_imgs_front(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Front", output_loc + "\" + CreateProject.txt_prj_nm.Text)
-            NEWcombine_imgs_Back(output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Back", output_loc + "\" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_front(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Front", output_loc + "/" + CreateProject.txt_prj_nm.Text)
+            NEWcombine_imgs_Back(output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Back", output_loc + "/" + CreateProject.txt_prj_nm.Text)
         End If
         Process.Dispose()
         Process.Close()
@@ -353,7 +353,7 @@ Public Class Print_Options
                     ' overflowed is drawn at the top left of a fresh sheet. cnt is reset to 0 and
                     ' becomes 1 after this draw, so the next card moves right.
                     If col_cnt = no_of_row Then
-                        main_img.Save(main_img_path + "\" + "F" & end_img_cnt & ".jpg")
+                        main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
                         main_img = New System.Drawing.Bitmap(min_wt, min_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         ' Every new sheet gets the customer name again, at the same point.
@@ -369,13 +369,13 @@ Public Class Print_Options
                     ' here in pixels.
                     w = w + img_wt + Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4               '**moves right by one image width plus the gap.
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "\" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
                 cnt = cnt + 1
             End If
         Next
         ' The last sheet is always saved. A new sheet is only started when a card arrives, so it
         ' holds at least one card. If the folder has no .jpg files, it carries just the heading.
-        main_img.Save(main_img_path + "\" + "F" & end_img_cnt & ".jpg")
+        main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
     End Sub
     ''' <summary>
     ''' This is the same layout as the front, saved with the "B" prefix. A change to one routine
@@ -473,7 +473,7 @@ Public Class Print_Options
                     w = 0
                     col_cnt = col_cnt + 1
                     If col_cnt = no_of_row Then
-                        main_img.Save(main_img_path + "\" + "B" & end_img_cnt & ".jpg")
+                        main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
                         main_img = New System.Drawing.Bitmap(min_wt, min_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         gg.DrawString(txt_cust_name.Text, font, brush, point)
@@ -486,11 +486,11 @@ Public Class Print_Options
                 ElseIf cnt Mod no_of_col <> 0 And cnt > 0 Then
                     w = w + img_wt + Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "\" + f.Name), w, h, width, height)
+                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height)
                 cnt = cnt + 1
             End If
         Next
-        main_img.Save(main_img_path + "\" + "B" & end_img_cnt & ".jpg")
+        main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
     End Sub
 
     Private Sub NUD_custom_width_ValueChanged(sender As System.Object, e As System.EventArgs) Handles NUD_custom_width.ValueChanged

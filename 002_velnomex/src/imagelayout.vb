@@ -222,7 +222,7 @@ Public Class imagelayout
     ''' at design size.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim OFD As New OpenFileDialog With {.InitialDirectory = "C:\",
+        Dim OFD As New OpenFileDialog With {.InitialDirectory = "C:/",
                                              .Filter = "All Files Jpg files (*.jpg)|*.jpg|png Files (*.png)|*.png|bmp Files (*.bmp)|*bmp"}
         If OFD.ShowDialog(Me) = DialogResult.OK Then
             If panel1.Visible = True Then
@@ -597,7 +597,7 @@ Public Class imagelayout
         panel1.BorderStyle = BorderStyle.None
         Panel3.BorderStyle = BorderStyle.None
         ' CreateDirectory also creates the missing parent folders.
-        Dim str As String = output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Front"
+        Dim str As String = output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Front"
         If (Not System.IO.Directory.Exists(str)) Then
             System.IO.Directory.CreateDirectory(str)
         End If
@@ -611,7 +611,7 @@ Public Class imagelayout
         ' An empty sheet runs no iterations and writes no images.
         For idx = 0 To xlDs_F.Tables(0).Rows.Count - 1
             ' The path is reset each row because str is switched to the Back folder further down.
-            str = output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Front"
+            str = output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Front"
             If (Not System.IO.Directory.Exists(str)) Then
                 System.IO.Directory.CreateDirectory(str)
             End If
@@ -659,7 +659,7 @@ Public Class imagelayout
                         boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
                         ' The qrs folder under the startup path must already exist. This method
                         ' creates only the cards folders.
-                        Dim img_nam As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                        Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
                             pictureBox_co.Image = Image.FromFile(img_nam)
@@ -675,7 +675,7 @@ Public Class imagelayout
                         boundLabel.Resolution = 104
                         boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                         boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
-                        Dim img_nam As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                        Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
                             pictureBox_co.Image = Image.FromFile(img_nam)
@@ -695,7 +695,8 @@ Public Class imagelayout
             Dim bmp = New Bitmap(panel1.Width, panel1.Height)
 
             panel1.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
-            Dim path As String = str + "\ID" + (idx + 1).ToString + "z.jpg"
+            drawChildren(panel1, bmp, Point.Empty)
+            Dim path As String = str + "/ID" + (idx + 1).ToString + "z.jpg"
             ' Save without a format gives a new Bitmap the PNG encoding even with a .jpg name.
             ' This "z" file is only an intermediate.
             bmp.Save(path)
@@ -722,13 +723,13 @@ Public Class imagelayout
 
             g.Dispose()
             ' Front files are numbered from 1, so row idx becomes ID(idx + 1).jpg.
-            path = str + "\ID" + (idx + 1).ToString + ".jpg"
+            path = str + "/ID" + (idx + 1).ToString + ".jpg"
             bit.Save(path, Imaging.ImageFormat.Jpeg)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
             bit.Dispose()
-            System.IO.File.Delete(str + "\ID" + (idx + 1).ToString + "z.jpg")
+            System.IO.File.Delete(str + "/ID" + (idx + 1).ToString + "z.jpg")
             ' str now points at the Back folder and keeps that value after the loop.
-            str = output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards\Back"
+            str = output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards/Back"
             If (Not System.IO.Directory.Exists(str)) Then
                 System.IO.Directory.CreateDirectory(str)
             End If
@@ -762,7 +763,7 @@ Public Class imagelayout
                         boundLabel_back.Resolution = 104
                         boundLabel_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                         boundLabel_back.Format = System.Drawing.Imaging.ImageFormat.Png
-                        Dim img_back_nam As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                        Dim img_back_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel_back.drawBarcode2ImageFile(img_back_nam)
                         If pictureBox_co_back IsNot Nothing Then
                             pictureBox_co_back.Image = Image.FromFile(img_back_nam)
@@ -778,7 +779,7 @@ Public Class imagelayout
                         boundLabel_back.Resolution = 104
                         boundLabel_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                         boundLabel_back.Format = System.Drawing.Imaging.ImageFormat.Png
-                        Dim img_nam_back As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                        Dim img_nam_back As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel_back.drawBarcode2ImageFile(img_nam_back)
                         If pictureBox_co_back IsNot Nothing Then
                             pictureBox_co_back.Image = Image.FromFile(img_nam_back)
@@ -796,9 +797,10 @@ Public Class imagelayout
             Dim bitmap2 = New Bitmap(Panel3.Width, Panel3.Height)
 
             Panel3.DrawToBitmap(bitmap2, New Rectangle(0, 0, Panel3.Width, Panel3.Height))
+            drawChildren(Panel3, bitmap2, Point.Empty)
             ' Back numbering is offset by the row count minus one. With 3 rows the fronts are ID1
             ' to ID3 and the backs are ID2 to ID4. With 1 row the back is ID0.
-            Dim path_back As String = str + "\ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + "z.jpg"
+            Dim path_back As String = str + "/ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + "z.jpg"
             bitmap2.Save(path_back)
 
 
@@ -818,11 +820,11 @@ Public Class imagelayout
 
 
             g2.Dispose()
-            path_back = str + "\ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + ".jpg"
+            path_back = str + "/ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + ".jpg"
             bit2.Save(path_back, Imaging.ImageFormat.Jpeg)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
             bit2.Dispose()
-            System.IO.File.Delete(str + "\ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + "z.jpg")
+            System.IO.File.Delete(str + "/ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + "z.jpg")
 
             Threading.Thread.Sleep(100)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
@@ -876,7 +878,7 @@ Public Class imagelayout
 
         panel1.BorderStyle = BorderStyle.None
         Panel3.BorderStyle = BorderStyle.None
-        Dim str As String = output_loc + "\" + CreateProject.txt_prj_nm.Text + "\cards"
+        Dim str As String = output_loc + "/" + CreateProject.txt_prj_nm.Text + "/cards"
         If (Not System.IO.Directory.Exists(str)) Then
             System.IO.Directory.CreateDirectory(str)
         End If
@@ -918,7 +920,7 @@ Public Class imagelayout
                             boundLabel.Resolution = 104
                             boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                             boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
-                            Dim img_nam As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                            Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                             boundLabel.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
                                 pictureBox_co.Image = Image.FromFile(img_nam)
@@ -934,7 +936,7 @@ Public Class imagelayout
                             boundLabel.Resolution = 104
                             boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                             boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
-                            Dim img_nam As String = Application.StartupPath + "\qrs\" + (DateTime.Now.Ticks).ToString + ".png"
+                            Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                             System.Console.WriteLine(img_nam)
                             boundLabel.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
@@ -953,7 +955,8 @@ Public Class imagelayout
             Dim bmp = New Bitmap(panel1.Width, panel1.Height)
 
             panel1.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
-            Dim path As String = str + "\ID" + (idx + 1).ToString + "z.jpg"
+            drawChildren(panel1, bmp, Point.Empty)
+            Dim path As String = str + "/ID" + (idx + 1).ToString + "z.jpg"
             bmp.Save(path)
 
 
@@ -973,11 +976,11 @@ Public Class imagelayout
 
 
             g.Dispose()
-            path = str + "\ID" + (idx + 1).ToString + ".jpg"
+            path = str + "/ID" + (idx + 1).ToString + ".jpg"
             bit.Save(path, Imaging.ImageFormat.Jpeg)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
             bit.Dispose()
-            System.IO.File.Delete(str + "\ID" + (idx + 1).ToString + "z.jpg")
+            System.IO.File.Delete(str + "/ID" + (idx + 1).ToString + "z.jpg")
 
         Next
 
@@ -989,6 +992,19 @@ Public Class imagelayout
         ' As in Generate_Both_sides, this is the row count minus one.
         tot_imgs = idx - 1
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's DrawToBitmap paints no child controls, so there each visible element is painted over
+    ''' the capture at its place, bottom of the z-order first.
+    ''' </summary>
+    Private Sub drawChildren(ByVal parent As Control, ByVal bmp As Bitmap, ByVal at As Point)
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return
+        For i As Integer = parent.Controls.Count - 1 To 0 Step -1
+            Dim c As Control = parent.Controls(i)
+            Dim r As New Rectangle(at.X + c.Left, at.Y + c.Top, c.Width, c.Height)
+            If c.Visible Then c.DrawToBitmap(bmp, r) : drawChildren(c, bmp, r.Location)
+        Next
     End Sub
 
     ''' <summary>
@@ -1032,7 +1048,7 @@ Public Class imagelayout
             ' row_count grows by 0.5 per file, so a page is full after 8 files. It is saved only
             ' when a ninth file arrives.
             If row_count = total_rows Then
-                ml_img.Save(main_img_path + "\img" + CStr(ml_img_rows) + ".jpg")
+                ml_img.Save(main_img_path + "/img" + CStr(ml_img_rows) + ".jpg")
                 ml_img = New Bitmap(2480, 3508)
                 g = Drawing.Graphics.FromImage(ml_img)
                 marg_gap = 0
@@ -1055,7 +1071,7 @@ Public Class imagelayout
                     marg_gap = marg_gap + space_width
                 End If
 
-                g.DrawImage(Image.FromFile(path + "\" + file.Name), marg_gap, space_hgt, img_len, this_width)
+                g.DrawImage(Image.FromFile(path + "/" + file.Name), marg_gap, space_hgt, img_len, this_width)
 
                 index = index + 1
 
@@ -1065,7 +1081,7 @@ Public Class imagelayout
         Next
         ' The last partial page is saved only when tot_img is not a multiple of 4.
         If tot_img Mod total_rows <> 0 Then
-            ml_img.Save(main_img_path + "\img" + CStr(ml_img_rows) + ".jpg")
+            ml_img.Save(main_img_path + "/img" + CStr(ml_img_rows) + ".jpg")
         End If
     End Sub
 
@@ -1282,7 +1298,7 @@ Public Class imagelayout
         End If
 
         ' If the dialog is cancelled, the element stays on the face with the img_bk placeholder.
-        Dim OFD As New OpenFileDialog With {.InitialDirectory = "C:\",
+        Dim OFD As New OpenFileDialog With {.InitialDirectory = "C:/",
                                              .Filter = "Jpg files (*.jpg)|*.jpg|png Files (*.png)|*.png|bmp Files (*.bmp)|*bmp"}
         If OFD.ShowDialog(Me) = DialogResult.OK Then
             boundLabel.Image = Image.FromFile(OFD.FileName)
@@ -1501,8 +1517,8 @@ Public Class imagelayout
         qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
         qr.Format = System.Drawing.Imaging.ImageFormat.Png
         ' Each call overwrites the same QR.png in the startup folder.
-        qr.drawBarcode2ImageFile(Application.StartupPath + "\QR.png")
-        boundLabel.Image = Image.FromFile(Application.StartupPath + "\QR.png")
+        qr.drawBarcode2ImageFile(Application.StartupPath + "/QR.png")
+        boundLabel.Image = Image.FromFile(Application.StartupPath + "/QR.png")
 
         worker.boundControls.Add(New controlHandler.boundControl(Me, boundLabel))
         worker.bindControls()
@@ -1540,7 +1556,7 @@ Public Class imagelayout
                     boundLabel.Resolution = 104
                     boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                     boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
-                    Dim img_nam As String = Application.StartupPath + (DateTime.Now.Ticks).ToString + ".png"
+                    Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                     boundLabel.drawBarcode2ImageFile(img_nam)
                     If (Not pic Is Nothing) Then
                         pic.Image = Image.FromFile(img_nam)
@@ -1563,7 +1579,7 @@ Public Class imagelayout
 
                     boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
                     boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
-                    Dim img_nam As String = Application.StartupPath + (DateTime.Now.Ticks).ToString + ".png"
+                    Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                     boundLabel.drawBarcode2ImageFile(img_nam)
                     If (Not pic Is Nothing) Then
                         pic.Image = Image.FromFile(img_nam)

@@ -151,11 +151,15 @@ Public Class show_data
         imagelayout.rec_no = DataGridView1.CurrentRow.Index
 
         Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
-        Dim str As String = "select * from [Sheet1$]"
+        Dim str As String = "select * from " & table_name
         Dim myCommand = New OleDbDataAdapter(str, myConn)
         Dim dtsome = New DataSet
         myCommand.Fill(dtsome)
         Dim dt As DataTable = dtsome.Tables(0)
+        ' After a search the grid holds only the matches, so the chosen row is found in the whole sheet.
+        For Each r As DataRow In dt.Rows
+            If r.ItemArray.SequenceEqual(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.ItemArray) Then imagelayout.rec_no = dt.Rows.IndexOf(r) : Exit For
+        Next
         ' Each control's Name must match a column name. A panel gets the value in its first child,
         ' and a picture box loads the file whose path is in that column.
         For Each mycon As Control In imagelayout.Panel1.Controls
