@@ -94,6 +94,7 @@ namespace ObtaNex.Example
             Type type = property.PropertyType;
             object converted = type.IsEnum ? Enum.Parse(type, value, true)
                 : type == typeof(string) ? value
+                : type == typeof(System.Drawing.Imaging.ImageFormat) ? typeof(System.Drawing.Imaging.ImageFormat).GetProperty(value, BindingFlags.Public | BindingFlags.Static | BindingFlags.IgnoreCase).GetValue(null, null)
                 : Convert.ChangeType(value, type, System.Globalization.CultureInfo.InvariantCulture);
             property.SetValue(target, converted, null);
         }
