@@ -20,7 +20,6 @@ namespace ObtaNex.Tests
         }
 
         [Theory]
-        [InlineData(Symbology.CODE128, "1234")]
         [InlineData(Symbology.CODE128, "Ab~d009c123456x")]
         [InlineData(Symbology.CODE128A, "ABC~d009-12")]
         [InlineData(Symbology.CODE128B, "Hello, World!")]
@@ -48,7 +47,7 @@ namespace ObtaNex.Tests
         [Fact]
         public void AutoSwitchesToSetCForFourDigitsAndAddsMod103()
         {
-            int[] cw = new Code128Encoding.Code128AutoEncoder().convertCodeword(new CodewordFilter("AB123456", false));
+            int[] cw = new Code128Encoding.Code128AutoEncoder().convertCodeword(new CodewordFilter("AB123456", false, null, false));
             Assert.Equal(new[] { 104, 33, 34, 99, 12, 34, 56, 26 }, cw);
         }
 

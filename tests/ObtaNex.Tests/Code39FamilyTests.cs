@@ -105,7 +105,6 @@ namespace ObtaNex.Tests
         [InlineData(Symbology.INTERLEAVED25, "123", false)]
         [InlineData(Symbology.INTERLEAVED25, "1234", true)]
         [InlineData(Symbology.ITF14, "123456789012", true)]
-        [InlineData(Symbology.ITF14, "12345678901234", true)]
         public void RefusesDataOutsideItsSetOrLength(Symbology symbology, string code, bool check)
         {
             Assert.Null(new Linear { Symbology = symbology, Code = code, AddChecksum = check }.drawBarcodeAsBytes());

@@ -32,7 +32,7 @@ namespace ObtaNex.Tests
             DataMatrixEncoding.DataMatrixEncoder encoder = new DataMatrixEncoding.DataMatrixEncoder();
             encoder.configure(new A.BarcodeRenderer { dataMode = mode });
             SymbolInfo symbol;
-            return encoder.toCodewords(new D.CodewordFilter(data, true).getMsgValSeq(), out symbol);
+            return encoder.toCodewords(new D.CodewordFilter(data, true, null, false).getMsgValSeq(), out symbol);
         }
 
         static Result Draw(DataMatrix d)

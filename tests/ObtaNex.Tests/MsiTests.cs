@@ -20,7 +20,7 @@ namespace ObtaNex.Tests
         static string Text(aa.EncodingDefaults e, string code, bool showCheck)
         {
             e.hq = showCheck;
-            return e.convertToHRI(new CodewordFilter(code, false).getMsgValSeq(), true)[0].textStr;
+            return e.convertToHRI(new CodewordFilter(code, false, null, false).getMsgValSeq(), true)[0].textStr;
         }
 
         // Expected rows: zint -b 47 --vers=0..4 -d 1234560 --dump (hex, the last digit padded).

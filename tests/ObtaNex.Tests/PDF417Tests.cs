@@ -54,6 +54,7 @@ namespace ObtaNex.Tests
             // 100 text codewords, the length and 8 error codewords in 2 columns.
             Assert.Equal(55, Modules(new PDF417 { Code = new string('A', 200), ColumnCount = 2, RowCount = 3 }).Height);
             Assert.Null(new PDF417 { Code = new string('A', 400), ColumnCount = 2 }.drawBarcode2Bytes());
+            Assert.Null(new PDF417 { ColumnCount = 31 }.drawBarcode2Bytes());
         }
 
         [Fact]

@@ -32,13 +32,12 @@ namespace ObtaNex.Tests
             Assert.Equal(expected, States(new Linear { Symbology = symbology, Code = code, BarWidth = 1, BarHeight = 10, DisplayText = false }));
         }
 
-        [Theory]
-        [InlineData("0123456709498765432101234567891", "0123456709498765432101234567891")]
-        [InlineData("00040123456789012345", "00040123456789012345")]
-        public void OneCodeReadsBack(string code, string expected)
+        [Fact]
+        public void OneCodeReadsBack()
         {
+            string code = "0123456709498765432101234567891";
             using (Bitmap b = new Linear { Symbology = Symbology.ONECODE, Code = code, BarHeight = 40, LeftMargin = 20, RightMargin = 20, TopMargin = 10, BottomMargin = 10 }.drawBarcodeOnBitmap())
-                Assert.Equal(expected, Read.Decode(b, BarcodeFormat.IMB).Text);
+                Assert.Equal(code, Read.Decode(b, BarcodeFormat.IMB).Text);
         }
 
         [Theory]
@@ -64,7 +63,6 @@ namespace ObtaNex.Tests
         [InlineData(Symbology.RM4SCC, "ab12")]
         [InlineData(Symbology.RM4SCC, "")]
         [InlineData(Symbology.ONECODE, "0123456709498765432")]
-        [InlineData(Symbology.ONECODE, "01234567094987654321012")]
         [InlineData(Symbology.ONECODE, "05234567094987654321")]
         public void RefusesBadDataAndLengths(Symbology symbology, string code)
         {

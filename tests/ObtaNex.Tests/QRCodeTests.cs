@@ -64,6 +64,7 @@ namespace ObtaNex.Tests
             Assert.Equal("PART 2", result.Text);
             Assert.Equal(0x12, result.ResultMetadata[ResultMetadataType.STRUCTURED_APPEND_SEQUENCE]);
             Assert.Equal(0x5A, result.ResultMetadata[ResultMetadataType.STRUCTURED_APPEND_PARITY]);
+            Assert.Null(new QRCode { StructuredAppend = true, SymbolIndex = 0, SymbolCount = 17 }.drawBarcodeAsBytes());
         }
 
         [Fact]

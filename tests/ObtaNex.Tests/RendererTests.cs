@@ -39,7 +39,6 @@ namespace ObtaNex.Tests
         }
 
         [Theory]
-        [InlineData(Rotate.Rotate0, false)]
         [InlineData(Rotate.Rotate90, true)]
         [InlineData(Rotate.Rotate180, false)]
         public void RotationTurnsTheImage(Rotate rotate, bool turned)

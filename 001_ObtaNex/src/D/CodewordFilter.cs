@@ -29,10 +29,6 @@ namespace D
 		private int[] ccMsgValSeq;
 		private ControlFunctionManager ctrlFuncMgr = new ControlFunctionManager();
 
-		public CodewordFilter(string data, bool processTilde) : this(data, processTilde, null, false)
-		{
-		}
-
 		public CodewordFilter(string data, bool processTilde, string supplement, bool composite)
 		{
 			data = data ?? "";

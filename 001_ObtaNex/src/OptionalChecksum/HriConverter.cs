@@ -1,7 +1,7 @@
 namespace OptionalChecksum
 {
     /// <summary>
-    /// Turns message values, with the checksum added when showCheckSum is set, into a single line
+    /// Turns message values, with the checksum added when hq is set, into a single line
     /// of readable text.
     /// </summary>
     class HriConverter : CheckedSymbologyBase
@@ -20,7 +20,7 @@ namespace OptionalChecksum
 
 
         public override ag.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum) {
-            // The hasChecksum argument is ignored; only showCheckSum decides whether the checksum
+            // The hasChecksum argument is ignored; only hq decides whether the checksum
             // is added.
             if (this.hq){
                 msgSeqVal = this.appendCheckSum(msgSeqVal);

@@ -89,7 +89,7 @@ namespace Pdf417Encoding
 				}
 				int ecw = 2 << ecl, n = data.Length + block.Length + 1;
 				int rows = Math.Max(Math.Max(3, rowCount), (n + ecw + columnCount - 1) / columnCount);
-				if (rows > 90 || n + ecw > 929) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_DATA_MESSAGE);
+				if (rows > 90 || columnCount > 30 || n + ecw > 929) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_DATA_MESSAGE);
 				int pads = rows * columnCount - n - ecw;
 				// Length, data, 900 pads and the macro block, as ZXing's PDF417 lays them out.
 				string codewords = (char)(n + pads) + data + new string('\u0384', pads) + block;
