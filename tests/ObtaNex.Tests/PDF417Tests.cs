@@ -67,12 +67,15 @@ namespace ObtaNex.Tests
         }
 
         [Fact]
-        public void TruncatedWithReaderInitialisationMatchesZint()
+        public void ReaderInitialisationTruncatedAndEciMatchZint()
         {
             // zint -b 56 --cols=1 --rows=3 --secure=1 --init -d Hi --dump
             System.Func<PDF417> p = () => new PDF417 { Code = "Hi", ColumnCount = 1, RowCount = 3, ECL = PDF417ECL.Level_1, Truncated = true, FunctionMode = PDF417FunctionMode.Reader_Initialisation };
             Assert.Equal("FF 54 7D 5F 3D 4F 1|FF 54 7E A7 27 EB 1|FF 54 6A F8 24 4F 1|FF 54 6B CF B6 73 9|FF 54 75 C6 2E 87 D|FF 54 7D 70 A0 F2 9|FF 54 74 EF A0 B9 D|FF 54 57 E7 3E E6 5|", DataMatrixTests.Dump(Modules(p()), 1));
             Assert.Equal("Hi", Draw(p()).Text);
+            // zint -b 55 --eci=26 --cols=1 --rows=3 --secure=1 -d Hi --dump: the ECI designator first.
+            Assert.Equal("FF 54 7D 5F 3E A7 DD 5C 0F E8 A4|FF 54 7A 88 27 E5 9E A4 0F E8 A4|FF 54 6A F8 3F 5C D5 1E 0F E8 A4|FF 54 6B CF BD 93 9A F7 CF E8 A4|FF 54 7A E3 BF 69 9E B9 CF E8 A4|FF 54 7D 70 BE BC DE BC 4F E8 A4|FF 54 74 EF AA 04 14 EE 0F E8 A4|FF 54 57 E3 B9 1D 95 FB 8F E8 A4|FF 54 53 7C 24 43 DF A6 2F E8 A4|",
+                DataMatrixTests.Dump(Modules(new PDF417 { Code = "~e000026Hi", ColumnCount = 1, RowCount = 3, ECL = PDF417ECL.Level_1 }), 1));
         }
     }
 }

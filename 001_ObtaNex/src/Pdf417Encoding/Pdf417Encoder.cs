@@ -21,6 +21,7 @@ namespace Pdf417Encoding
 		private int dataMode, ecl, rowCount, columnCount;
 		private bool truncated;
 		private PDF417MacroMetadata macro;
+		private ControlFunctionManager controls;
 
 		public Pdf417Encoder()
 		{
@@ -44,7 +45,13 @@ namespace Pdf417Encoding
 
 		public override int[] validate(int[] srcValSeq)
 		{
-			return CodewordFilter.filterFunctionCharacter(srcValSeq, CodewordFilter.READER_PROGRAMMING);
+			return Array.FindAll(srcValSeq, v => !CodewordFilter.isFunctionCharacter(v) || v == CodewordFilter.READER_PROGRAMMING || v == CodewordFilter.ECI_MARK);
+		}
+
+		public override int[] convertCodeword(CodewordFilter userInput)
+		{
+			controls = userInput.getCtrlFuncMgr();
+			return base.convertCodeword(userInput);
 		}
 
 		private static object call(object target, string type, string method, params object[] args)
@@ -76,10 +83,20 @@ namespace Pdf417Encoding
 		{
 			try
 			{
-				StringBuilder msg = new StringBuilder();
-				foreach (int v in codewordSeq) if (v != CodewordFilter.READER_PROGRAMMING) msg.Append((char)v);
+				StringBuilder msg = new StringBuilder(), eci = new StringBuilder();
+				for (int i = 0; i < codewordSeq.Length; i++)
+				{
+					int v = codewordSeq[i];
+					// An ECI designator before the data: 927 e, 926 (e / 900 - 1) (e % 900), or 925 (e - 810900).
+					if (v == CodewordFilter.ECI_MARK && msg.Length == 0)
+					{
+						int e = controls.getECICtrlItem(i).getValue();
+						eci.Append(e < 900 ? "\u039f" + (char)e : e < 810900 ? "\u039e" + (char)(e / 900 - 1) + (char)(e % 900) : "\u039d" + (char)(e - 810900));
+					}
+					else if (!CodewordFilter.isFunctionCharacter(v)) msg.Append((char)v);
+				}
 				// 921 (reader initialisation) when the data held ~rp.
-				string data = (msg.Length < codewordSeq.Length ? "\u0399" : "") + compact(msg.ToString(), dataMode);
+				string data = (Array.IndexOf(codewordSeq, CodewordFilter.READER_PROGRAMMING) >= 0 ? "\u0399" : "") + eci + compact(msg.ToString(), dataMode);
 				object pdf = Activator.CreateInstance(zxing.GetType("ZXing.PDF417.Internal.PDF417"), any, null, new object[] { truncated }, null);
 				string block = "";
 				if (macro != null)
