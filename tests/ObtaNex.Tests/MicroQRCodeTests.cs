@@ -63,6 +63,7 @@ namespace ObtaNex.Tests
             Assert.Null(new MicroQRCode { Code = "123456", Version = MicroQRCodeVersion.M1 }.drawBarcodeAsBytes());
             Assert.Null(new MicroQRCode { Code = "A1", Version = MicroQRCodeVersion.M1 }.drawBarcodeAsBytes());
             Assert.Null(new MicroQRCode { Code = "ab", Version = MicroQRCodeVersion.M2_L }.drawBarcodeAsBytes());
+            Assert.Null(new MicroQRCode { Code = "~e000026AB" }.drawBarcodeAsBytes());
             Assert.Equal(Dump(new MicroQRCode { Code = "12345", Version = MicroQRCodeVersion.M1 }), Dump(new MicroQRCode { Code = "~d0492345", Version = MicroQRCodeVersion.M1 }));
             MicroQRCode code = new MicroQRCode();
             code.drawBarcodeAsBytes();

@@ -23,6 +23,11 @@ namespace Segments
 			mode = r.dataMode;
 			version = r.version;
 		}
+		/// <summary>Micro QR has no ECI, so data with an ECI designator (~e) is refused.</summary>
+		public override int[] validate(int[] srcValSeq)
+		{
+			return System.Array.IndexOf(srcValSeq, CodewordFilter.ECI_MARK) >= 0 ? null : base.validate(srcValSeq);
+		}
 		protected override bool validate(int aCharVal)
 		{
 			return fits(0, aCharVal);
