@@ -98,12 +98,7 @@ namespace Codewords
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
-			int sum = 0;
-			for (int i = 0; i < codewordSeq.Length; i++)
-			{
-				sum += (codewordSeq[codewordSeq.Length - 1 - i] - 48) * (i % 2 == 0 ? 3 : 1);
-			}
-			return CodewordConverter.appendChecksum(codewordSeq, 48 + (10 - sum % 10) % 10);
+			return CodewordConverter.appendMod10(codewordSeq);
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{

@@ -13,7 +13,7 @@ namespace Symbologies
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
-			return mod10(codewordSeq);
+			return f.CodewordConverter.appendMod10(codewordSeq);
 		}
 		/// <summary>Start is wide, wide, narrow bar and stop wide, narrow, wide bar, narrow spaces between.</summary>
 		protected override void addBars(List<BarElement> bars, int[] codewordSeq)

@@ -13,7 +13,7 @@ namespace Symbologies
 		}
 		public override int[] convertCodeword(CodewordFilter userInput)
 		{
-			return mod10(userInput.getValidMsgValSeq(false));
+			return CodewordConverter.appendMod10(userInput.getValidMsgValSeq(false));
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
@@ -21,7 +21,7 @@ namespace Symbologies
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			return this.text(CodewordConverter.convertToString(this.hq ? mod10(msgSeqVal) : msgSeqVal));
+			return this.text(CodewordConverter.convertToString(this.hq ? CodewordConverter.appendMod10(msgSeqVal) : msgSeqVal));
 		}
 	}
 }

@@ -66,15 +66,5 @@ namespace Symbologies
 			}
 			return CodewordConverter.appendChecksum(codewordSeq, set[sum % modulus]);
 		}
-		/// <summary>Appends the mod 10 check digit, the digits weighted 3 and 1 from the right.</summary>
-		protected static int[] mod10(int[] digits)
-		{
-			int sum = 0;
-			for (int k = 0; k < digits.Length; k++)
-			{
-				sum += (digits[digits.Length - 1 - k] - '0') * (k % 2 == 0 ? 3 : 1);
-			}
-			return CodewordConverter.appendChecksum(digits, '0' + (10 - sum % 10) % 10);
-		}
 	}
 }

@@ -16,6 +16,17 @@ namespace f
 			return sb.ToString();
 		}
 
+		/// <summary>Appends the mod 10 check digit, the digits weighted 3 and 1 from the right.</summary>
+		public static int[] appendMod10(int[] digits)
+		{
+			int sum = 0;
+			for (int k = 0; k < digits.Length; k++)
+			{
+				sum += (digits[digits.Length - 1 - k] - '0') * (k % 2 == 0 ? 3 : 1);
+			}
+			return appendChecksum(digits, '0' + (10 - sum % 10) % 10);
+		}
+
 		public static int[] appendChecksum(int[] codewordSeq, int checkSum)
 		{
 			int[] result = new int[codewordSeq.Length + 1];
