@@ -1,4 +1,3 @@
-using System.Collections.Generic;
 using System.Text;
 using ag;
 using D;
@@ -10,14 +9,19 @@ namespace OptionalChecksum
 	/// </summary>
 	internal class IdentcodeEncoder : CheckedSymbologyBase
 	{
-		/// <summary>Wide elements (1) of digits 0 to 9, five each.</summary>
-		private const string itf = "00110100010100111000001011010001100000111001001010";
+		/// <summary>Draws the digits.</summary>
+		private Symbologies.Interleaved25Encoder itf = new Symbologies.Interleaved25Encoder();
 		protected int length = 11;
 		protected string grouping = "##.### ###.### #";
 		public IdentcodeEncoder()
 		{
 			this.hd = 20;
 			this.ht = aa.EncodingDefaults.hc;
+		}
+		internal override void configure(A.BarcodeRenderer r)
+		{
+			base.configure(r);
+			this.itf.configure(r);
 		}
 		public override int[] validate(int[] srcValSeq)
 		{
@@ -40,14 +44,7 @@ namespace OptionalChecksum
 		}
 		public override BarElement[] translate(int[] codewordSeq)
 		{
-			List<BarElement> bars = new List<BarElement>();
-			add(bars, 1, 1, 1, 1);
-			for (int i = 0; i + 1 < codewordSeq.Length; i += 2)
-			{
-				for (int k = 0; k < 10; k++) add(bars, itf[(codewordSeq[i + k % 2] - '0') * 5 + k / 2] == '1' ? this.wide : 1);
-			}
-			add(bars, this.wide, 1, 1);
-			return bars.ToArray();
+			return this.itf.translate(codewordSeq);
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
