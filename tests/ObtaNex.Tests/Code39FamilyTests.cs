@@ -1,5 +1,4 @@
 using System.Drawing;
-using System.Text;
 using A;
 using ag;
 using BarcodeDefinitions;
@@ -51,12 +50,10 @@ namespace ObtaNex.Tests
         public void ModulesMatchZint(Symbology symbology, string code, bool check, float ratio, string expected)
         {
             Linear linear = new Linear { Symbology = symbology, Code = code, AddChecksum = check, BarRatio = ratio, BarWidth = 1, DisplayText = false };
-            StringBuilder modules = new StringBuilder();
             using (Bitmap bitmap = linear.drawBarcodeOnBitmap())
             {
-                for (int x = 0; x < bitmap.Width; x++) modules.Append(bitmap.GetPixel(x, bitmap.Height / 2).R < 128 ? '1' : '0');
+                Assert.Equal(expected, Read.Row(bitmap, bitmap.Height / 2));
             }
-            Assert.Equal(expected, modules.ToString());
         }
 
         [Fact]

@@ -20,7 +20,7 @@ namespace ObtaNex.Tests
             {
                 for (int y = 0; y < b.Height; y++)
                 {
-                    string row = string.Concat(Enumerable.Range(0, b.Width).Select(x => b.GetPixel(x, y).R < 128 ? '1' : '0'));
+                    string row = Read.Row(b, y);
                     if (row.Contains('1') && (rows.Count == 0 || rows[rows.Count - 1] != row)) rows.Add(row);
                 }
             }

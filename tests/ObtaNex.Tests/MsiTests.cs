@@ -14,7 +14,7 @@ namespace ObtaNex.Tests
         static string Modules(Symbology s, string code)
         {
             using (Bitmap b = new Linear { Symbology = s, Code = code, BarWidth = 1, BarHeight = 5, DisplayText = false }.drawBarcodeOnBitmap())
-                return string.Concat(Enumerable.Range(0, b.Width).Select(x => b.GetPixel(x, 0).R < 128 ? '1' : '0'));
+                return Read.Row(b, 0);
         }
 
         static string Text(aa.EncodingDefaults e, string code, bool showCheck)

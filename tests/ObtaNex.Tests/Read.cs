@@ -14,5 +14,13 @@ namespace ObtaNex.Tests
             if (formats.Length > 0) reader.Options.PossibleFormats = formats;
             return reader.Decode(bitmap);
         }
+
+        /// <summary>Pixel row y as 0/1 characters, 1 for dark.</summary>
+        public static string Row(Bitmap bitmap, int y)
+        {
+            char[] row = new char[bitmap.Width];
+            for (int x = 0; x < row.Length; x++) row[x] = bitmap.GetPixel(x, y).R < 128 ? '1' : '0';
+            return new string(row);
+        }
     }
 }
