@@ -45,6 +45,14 @@ namespace ObtaNex.Tests
         }
 
         [Fact]
+        public void LowerFIsDataNotFnc1AndALoneControlCharacterDraws()
+        {
+            Assert.Equal("proof of life", ReadBack(Symbology.CODE128, "proof of life"));
+            Assert.Equal("]C110abcdef\u001d2112", ReadBack(Symbology.EAN128, "(10)abcdef(21)12", true));
+            Assert.Equal("\t", ReadBack(Symbology.CODE128, "~d009"));
+        }
+
+        [Fact]
         public void AutoSwitchesToSetCForFourDigitsAndAddsMod103()
         {
             int[] cw = new Code128Encoding.Code128AutoEncoder().convertCodeword(new CodewordFilter("AB123456", false, null, false));

@@ -51,6 +51,7 @@ namespace ObtaNex.Tests
         [InlineData("micro-QRCode", MicroQRCodeVersion.M4_L, "FE AA 8 82 C5 8 BA 49 8 BA C8 8 BA 2C 8 82 9D 0 FE E5 0 00 0E 8 97 68 8 03 19 0 E6 7C 0 1D 06 8 8C EA 8 77 EC 0 92 DA 0 32 70 0 E9 EA 8")]
         [InlineData("12345", MicroQRCodeVersion.M1, "FE A 82 C BA 8 BA 0 BA E 82 6 FE 8 00 6 CE 6 51 8 F0 6")]
         [InlineData("12345", MicroQRCodeVersion.M2_L, "FE A8 82 00 BA E8 BA 98 BA F0 82 68 FE C8 00 78 D5 E0 05 20 81 30 6F 88 CB F8")]
+        [InlineData("AB.12", MicroQRCodeVersion.M2_L, "FE A8 82 68 BA 60 BA 38 BA 60 82 20 FE 70 00 98 DF E0 39 10 BE 18 79 28 90 60")]
         [InlineData("12345", MicroQRCodeVersion.M3_M, "FE AA 82 0E BA 4C BA 36 BA 54 82 E2 FE DC 00 0A 8C DA 54 AC F5 CA 5D E2 EB F4 61 56 98 EC")]
         public void SymbolEqualsZint(string data, MicroQRCodeVersion version, string zint)
         {

@@ -55,16 +55,20 @@ namespace ObtaNex.Tests
             Assert.Null(new QRCode { Code = "abc", DataMode = QRCodeDataMode.Kanji }.drawBarcodeAsBytes());
             Assert.Equal("漢字", Decode(new QRCode { Code = "漢字", DataMode = QRCodeDataMode.Kanji }).Text);
             Assert.Equal("AB%C", Decode(new QRCode { Code = "AB%C", DataMode = QRCodeDataMode.AlphaNumeric }).Text);
+            Assert.Equal("3.14", Decode(new QRCode { Code = "3.14", DataMode = QRCodeDataMode.AlphaNumeric }).Text);
         }
 
         [Fact]
         public void StructuredAppendHeaderCarriesIndexCountAndParity()
         {
-            Result result = Decode(new QRCode { Code = "PART 2", StructuredAppend = true, SymbolIndex = 1, SymbolCount = 3, Parity = 0x5A });
+            // SymbolIndex counts from 1; the header holds it less one.
+            Result result = Decode(new QRCode { Code = "PART 2", StructuredAppend = true, SymbolIndex = 2, SymbolCount = 3, Parity = 0x5A });
             Assert.Equal("PART 2", result.Text);
             Assert.Equal(0x12, result.ResultMetadata[ResultMetadataType.STRUCTURED_APPEND_SEQUENCE]);
             Assert.Equal(0x5A, result.ResultMetadata[ResultMetadataType.STRUCTURED_APPEND_PARITY]);
-            Assert.Null(new QRCode { StructuredAppend = true, SymbolIndex = 0, SymbolCount = 17 }.drawBarcodeAsBytes());
+            Assert.Equal(0x22, Decode(new QRCode { Code = "PART 3", StructuredAppend = true, SymbolIndex = 3, SymbolCount = 3 }).ResultMetadata[ResultMetadataType.STRUCTURED_APPEND_SEQUENCE]);
+            Assert.Null(new QRCode { StructuredAppend = true, SymbolIndex = 0, SymbolCount = 3 }.drawBarcodeAsBytes());
+            Assert.Null(new QRCode { StructuredAppend = true, SymbolIndex = 1, SymbolCount = 17 }.drawBarcodeAsBytes());
         }
 
         [Fact]

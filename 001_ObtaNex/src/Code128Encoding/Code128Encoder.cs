@@ -243,7 +243,6 @@ namespace Code128Encoding
 			int sc;
 
 			if (c1 == 1704224) return 102; //FNC1
-			if (c1 == 102) return 102; //FNC1
 
 			int tp = type;
 			switch (tp)
@@ -273,8 +272,8 @@ namespace Code128Encoding
 			{
 				return 105;
 			}
-			// Needs at least two values; a one-character non-digit input reads past the end.
-			if (misCTRL(srcVal[0]) && misLOWER(srcVal[1]))
+			// A lone control character starts in the control set too.
+			if (misCTRL(srcVal[0]) && (srcVal.Length == 1 || misLOWER(srcVal[1])))
 			{
 				return 103;
 			}

@@ -90,10 +90,10 @@ namespace QrEncoding
 			BitBuffer b = new BitBuffer();
 			if (structuredAppend)
 			{
-				// The header holds the index and count less one in 4 bits each: up to 16 symbols.
-				if (symbolCount < 1 || symbolCount > 16 || symbolIndex < 0 || symbolIndex >= symbolCount) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_PARAMETERS);
+				// The header holds the index (from 1) and the count, each less one, in 4 bits: up to 16 symbols.
+				if (symbolCount < 1 || symbolCount > 16 || symbolIndex < 1 || symbolIndex > symbolCount) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_PARAMETERS);
 				b.assign(3, 4);
-				b.assign(symbolIndex, 4);
+				b.assign(symbolIndex - 1, 4);
 				b.assign(symbolCount - 1, 4);
 				b.assign(parity, 8);
 			}

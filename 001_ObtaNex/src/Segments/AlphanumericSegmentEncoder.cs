@@ -19,9 +19,9 @@ namespace Segments
 		}
 		internal static bool isAlphanumericCodeword(int codeword)
 		{
-			// Accepts the two special ranges, digits, uppercase letters and space $ % * + - / :
+			// Accepts the two special ranges, digits, uppercase letters and space $ % * + - . / :
 			// only.
-			return (codeword >= 1704194 && codeword <= 1704199) || (codeword >= 1704210 && codeword <= 1704215) || (codeword >= 48 && codeword <= 57) || (codeword >= 65 && codeword <= 90) || codeword == 32 || codeword == 36 || codeword == 37 || codeword == 42 || codeword == 43 || codeword == 45 || codeword == 47 || codeword == 58;
+			return (codeword >= 1704194 && codeword <= 1704199) || (codeword >= 1704210 && codeword <= 1704215) || (codeword >= 48 && codeword <= 57) || (codeword >= 65 && codeword <= 90) || codeword == 32 || codeword == 36 || codeword == 37 || codeword == 42 || codeword == 43 || codeword == 45 || codeword == 46 || codeword == 47 || codeword == 58;
 		}
 		public static void convert(int[] srcStream, int offset, int dataLen, BitBuffer bufStream, bool gs1Enable)
 		{
