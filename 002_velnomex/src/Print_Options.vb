@@ -131,7 +131,7 @@ Public Class Print_Options
 
     Private Sub combine_imgs_front(ByVal path As String, ByVal main_img_path As String, ByVal tot_img As Long)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles()
+        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
         Dim cnt_h As Long
         cnt_h = 0
         Dim row As Double
@@ -184,7 +184,7 @@ Public Class Print_Options
 
     Private Sub combine_imgs_Back(ByVal path As String, ByVal main_img_path As String, ByVal tot_img As Long)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles()
+        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
         Dim cnt_h As Long
         cnt_h = 0
         Dim row As Double
@@ -245,7 +245,7 @@ Public Class Print_Options
     End Sub
     Private Sub NEWcombine_imgs_front(ByVal path As String, ByVal main_img_path As String)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles()
+        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
         Dim cnt As Long
         cnt = 0
         Dim row As Double
@@ -335,8 +335,8 @@ Public Class Print_Options
 
         limit = Math.Floor(min_ht / (height))
         end_img_cnt = 1
-        ' GetFiles returns files in no guaranteed order. Cards are placed in whatever order it
-        ' gives.
+        ' Cards are placed in card-number order (ID1, ID2, ... ID10, by the number after "ID"), as
+        ' GetFiles keeps no order, so each back on B1 stands where its front stands on F1.
         For Each f As System.IO.FileInfo In Fileinfo
 
             ' Any name containing ".jpg" counts as a card. All other files are skipped without
@@ -384,7 +384,7 @@ Public Class Print_Options
     Private Sub NEWcombine_imgs_Back(ByVal path As String, ByVal main_img_path As String)
 
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles()
+        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
         Dim cnt As Long
         cnt = 0
         Dim row As Double

@@ -995,15 +995,17 @@ Public Class imagelayout
     End Sub
 
     ''' <summary>
-    ''' Mono's DrawToBitmap paints no child controls, so there each visible element is painted over
-    ''' the capture at its place, bottom of the z-order first.
+    ''' Mono's DrawToBitmap paints no child controls, so there each element is painted over the
+    ''' capture at its place, bottom of the z-order first. As Windows' DrawToBitmap does, it paints
+    ''' the elements of a hidden face too: it asks the element's own visibility (Mono's is_visible),
+    ''' for Visible is False for every element of a hidden face.
     ''' </summary>
     Private Sub drawChildren(ByVal parent As Control, ByVal bmp As Bitmap, ByVal at As Point)
         If Type.GetType("Mono.Runtime") Is Nothing Then Return
         For i As Integer = parent.Controls.Count - 1 To 0 Step -1
             Dim c As Control = parent.Controls(i)
             Dim r As New Rectangle(at.X + c.Left, at.Y + c.Top, c.Width, c.Height)
-            If c.Visible Then c.DrawToBitmap(bmp, r) : drawChildren(c, bmp, r.Location)
+            If GetType(Control).GetField("is_visible", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c) Then c.DrawToBitmap(bmp, r) : drawChildren(c, bmp, r.Location)
         Next
     End Sub
 
@@ -1024,7 +1026,7 @@ Public Class imagelayout
     ''' </summary>
     Private Sub combine_imgs(path As String, main_img_path As String, tot_img As Long)
         Dim di As New IO.DirectoryInfo(path)
-        Dim im_Info As IO.FileInfo() = di.GetFiles()
+        Dim im_Info As IO.FileInfo() = di.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
         Dim file As IO.FileInfo
         Dim index As Long = 0
         Dim space_hgt As Long = 100
@@ -1035,8 +1037,7 @@ Public Class imagelayout
         Dim img_len As Long = 1000
         Dim marg_gap As Long
         Dim row_count As Double = 0
-        ' Files are placed in the order GetFiles returns them, which .NET does not promise to be
-        ' sorted.
+        ' Files are placed in card-number order (ID1, ID2, ... ID10), as GetFiles keeps no order.
         Dim ml_img As New Bitmap(2480, 3508)
         Dim g As System.Drawing.Graphics = Drawing.Graphics.FromImage(ml_img)
         ' Floor(3508 / 775) = 4 rows per page. The last row ends at 2500 + 775 = 3275, inside the

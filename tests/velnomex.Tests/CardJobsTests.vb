@@ -146,6 +146,37 @@ Public Class CardJobsTests
     End Sub
 
     <Fact>
+    Public Sub DoubleSidedPrintPaintsTheHiddenBackAndTilesEachBackWhereItsFrontStands()
+        Dim lay = Designer("Double Sided")
+        Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
+        Place(lay, "ToolStripMenuItem2_Click", "Photo", 600, 20)
+        Place(lay, "Label8_Click", Nothing, 300, 300)
+        Run(lay, "btn_back_Click")
+        Dim txt = Place(lay, "TEST2ToolStripMenuItem_Click", "Dept", 10, 15)
+        Place(lay, "Label8_Click", Nothing, 600, 300)
+        lay.cmb_CODE_Fields.SelectedItem = "Name"
+        Run(lay, "btn_front_Click")
+        lay.Button3.PerformClick()
+        Answer("OK")
+        Forms.Print_Options.Button1.PerformClick()
+        Dim inks As New List(Of Integer)
+        For i = 0 To 2
+            Using card As New Bitmap(Path.Combine(Dir, "p/cards/Back/ID" & i + 2 & ".jpg"))
+                Assert.Equal(Rows(i)(0), Decode(card))
+                inks.Add(Count(card, txt.Bounds, Function(p) p.GetBrightness() < 0.4))
+                Assert.InRange(Count(card, New Rectangle(80, 250, 400, 25), Function(p) p.R > 180 AndAlso p.G < 150 AndAlso p.B < 150), 300, 10000)
+            End Using
+        Next
+        Assert.True(inks.Min() > 30 AndAlso inks.Distinct().Count() = 3, String.Join(",", inks))
+        ' On A4 at 300 DPI with 30 mm gaps the 1016 x 638 px cards stand at x 0 or 1370 and y 100 or 1092.
+        For Each s In {"F1", "B1"}
+            Using sheet As New Bitmap(Path.Combine(Dir, "p", s & ".jpg"))
+                Assert.Equal(Rows.Select(Function(r) r(0)), {0, 1, 2}.Select(Function(k) Decode(sheet.Clone(New Rectangle(1370 * (k Mod 2), 100 + 992 * (k \ 2), 1016, 638), sheet.PixelFormat))))
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub GenerateQrCodeShowsTheTickedFieldsNameClearsForAnUntickedOneAndTestsTheCode()
         Forms.Form1.Show()
         Forms.Form1.btn_qr.PerformClick()
