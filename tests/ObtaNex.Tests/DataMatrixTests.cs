@@ -27,10 +27,10 @@ namespace ObtaNex.Tests
             return s.ToString();
         }
 
-        static string Codewords(string data, int mode = 0)
+        static string Codewords(string data, int mode = 0, int fnc1 = 0)
         {
             DataMatrixEncoding.DataMatrixEncoder encoder = new DataMatrixEncoding.DataMatrixEncoder();
-            encoder.configure(new A.BarcodeRenderer { dataMode = mode });
+            encoder.configure(new A.BarcodeRenderer { dataMode = mode, fnc1Mode = fnc1 });
             SymbolInfo symbol;
             return encoder.toCodewords(new D.CodewordFilter(data, true, null, false).getMsgValSeq(), out symbol);
         }
@@ -51,6 +51,17 @@ namespace ObtaNex.Tests
                 Assert.Equal("DataMatrix", Draw(new DataMatrix { DataMode = mode }).Text);
                 Assert.Equal(text, Draw(new DataMatrix { Code = text, DataMode = mode }).Text);
             }
+        }
+
+        [Theory]
+        [InlineData("|a\u00e9", DataMatrixDataMode.C40)]
+        [InlineData("\u00dcAa\u00e9", DataMatrixDataMode.C40)]
+        [InlineData("AB\u00fc", DataMatrixDataMode.Text)]
+        [InlineData("\u00fc\u00f1\u00fc", DataMatrixDataMode.Text)]
+        [InlineData("a\u00e9\u00dc|1|\u00e9", DataMatrixDataMode.Text)]
+        public void C40AndTextHoldShiftedCharacters(string text, DataMatrixDataMode mode)
+        {
+            Assert.Equal(text, Draw(new DataMatrix { Code = text, DataMode = mode }).Text);
         }
 
         [Fact]
@@ -76,6 +87,8 @@ namespace ObtaNex.Tests
         {
             Assert.Equal("[)>\u001e05\u001dABC\u001e\u0004", Draw(new DataMatrix { Code = "ABC", FunctionMode = DataMatrixFunctionMode.Macro5 }).Text);
             Assert.Equal("\u00ea\u0042", Codewords("~rpAB").Substring(0, 2));
+            // FNC1 in the second position: 'A' + 1, or 130 + 12, then FNC1.
+            Assert.Equal(new[] { "\u0042\u00e8", "\u008e\u00e8" }, new[] { "A123", "12ABC" }.Select(d => Codewords(d, 0, 2).Substring(0, 2)));
             Result gs1 = Draw(new DataMatrix { Code = "0109501101530003~110ABC~121XYZ", FNC1Mode = FNC1.FNC1_1ST_POS });
             Assert.Equal("]d2", gs1.ResultMetadata[ResultMetadataType.SYMBOLOGY_IDENTIFIER]);
             Assert.Equal("\u001d0109501101530003\u001d10ABC\u001d21XYZ", gs1.Text);

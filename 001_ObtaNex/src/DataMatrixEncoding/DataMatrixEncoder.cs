@@ -68,11 +68,33 @@ namespace DataMatrixEncoding
 			object context = Activator.CreateInstance(zxing.GetType("ZXing.Datamatrix.Encoder.EncoderContext"), msg, null, true);
 			call(context, "setSymbolShape", shape);
 			call(context, "setSizeConstraints", minSize, null);
-			// The latch to C40, Text, X12, EDIFACT or Base256.
-			call(context, "writeCodewords", head + (mode == 0 ? "" : "\0\u00e6\u00ef\u00ee\u00f0\u00e7".Substring(mode, 1)));
 			object[] encoders = new object[6];
 			string[] names = { "ASCII", "C40", "Text", "X12", "Edifact", "Base256" };
 			for (int i = 0; i < 6; i++) encoders[i] = Activator.CreateInstance(zxing.GetType("ZXing.Datamatrix.Encoder." + names[i] + "Encoder"));
+			// C40 and Text take the data up to its last whole triplet and ASCII the rest, after an unlatch:
+			// ZXing.Net's C40 and Text encoders step back over the wrong values at the end of the data.
+			StringBuilder values = new StringBuilder();
+			int end = 0, whole = 0;
+			for (int i = 0; i < msg.Length && (mode == 1 || mode == 2); i++)
+			{
+				call(encoders[mode], "encodeChar", msg[i], values);
+				if (values.Length % 3 == 0)
+				{
+					end = i + 1;
+					whole = values.Length;
+				}
+			}
+			values.Length = whole;
+			if (whole == 0 && mode < 3) mode = 0;
+			// The latch to C40, Text, X12, EDIFACT or Base256.
+			call(context, "writeCodewords", head + (mode == 0 ? "" : "\0\u00e6\u00ef\u00ee\u00f0\u00e7".Substring(mode, 1)));
+			while (values.Length > 0) call(encoders[1], "writeNextTriplet", context, values);
+			call(context, "set_Pos", end);
+			if (whole > 0 && end < msg.Length)
+			{
+				call(context, "writeCodeword", '\u00fe');
+				mode = 0;
+			}
 			while ((bool)call(context, "get_HasMoreCharacters"))
 			{
 				// The ASCII encoder writes GS as FNC1 only while this is false.
@@ -116,6 +138,14 @@ namespace DataMatrixEncoding
 				else if (v == CodewordFilter.MACRO_05 || v == CodewordFilter.MACRO_06) head.Append(v == CodewordFilter.MACRO_05 ? '\u00ec' : '\u00ed');
 				else if (v == CodewordFilter.FNC1) msg.Append('\u001d');
 				else if (!CodewordFilter.isFunctionCharacter(v)) msg.Append((char)v);
+			}
+			if (fnc1Mode == 2)
+			{
+				// FNC1 in the second position follows the first letter or pair of digits, in ASCII.
+				int n = msg.Length > 1 && char.IsDigit(msg[0]) && char.IsDigit(msg[1]) ? 2 : msg.Length > 0 && msg[0] < 128 && char.IsLetter(msg[0]) ? 1 : 0;
+				if (n == 0) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_DATA_MESSAGE);
+				head.Append((char)(n == 2 ? 130 + (msg[0] - '0') * 10 + msg[1] - '0' : msg[0] + 1)).Append('\u00e8');
+				msg.Remove(0, n);
 			}
 			bool rectangular = formatMode >= 24;
 			Dimension size = new Dimension(sizes[rectangular ? 2 * formatMode - 23 : formatMode], sizes[rectangular ? 2 * formatMode - 24 : formatMode]);
