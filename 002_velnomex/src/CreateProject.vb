@@ -62,7 +62,8 @@ Public Class CreateProject
                 txt_datafile_path.Text = dt.Tables(0).Rows(0)("data_file")
                 excel_file_path = txt_datafile_path.Text
                 txt_prj_nm.Text = dt.Tables(0).Rows(0)("proj_nm")
-                output_loc = dt.Tables(0).Rows(0)("output_loc")
+                txt_output_path.Text = dt.Tables(0).Rows(0)("output_loc")
+                output_loc = txt_output_path.Text
             End If
         End If
 
@@ -114,6 +115,20 @@ Public Class CreateProject
             MsgBox("Please Select Output Location Path", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Warning")
             cmb_card_type.Focus()
         Else
+
+            ' A new card (ICARD_ID 0) takes its id from the store; a positive ICARD_ID rewrites that row.
+            Dim cmd As New OleDb.OleDbCommand(If(ICARD_ID = 0, "insert into master_card_Main (resolution, m_width, m_height, card_type, data_file, proj_nm, output_loc) values (?, ?, ?, ?, ?, ?, ?)", "update master_card_Main set resolution=?, m_width=?, m_height=?, card_type=?, data_file=?, proj_nm=?, output_loc=? WHERE id=?"), con_acc)
+            cmd.Parameters.AddWithValue("@resolution", NUD_resolution.Value)
+            cmd.Parameters.AddWithValue("@m_width", NUD_width.Value)
+            cmd.Parameters.AddWithValue("@m_height", NUD_height.Value)
+            cmd.Parameters.AddWithValue("@card_type", cmb_card_type.Text)
+            cmd.Parameters.AddWithValue("@data_file", excel_file_path)
+            cmd.Parameters.AddWithValue("@proj_nm", txt_prj_nm.Text)
+            cmd.Parameters.AddWithValue("@output_loc", output_loc)
+            If ICARD_ID > 0 Then cmd.Parameters.AddWithValue("@id", ICARD_ID)
+            con_acc.Open()
+            cmd.ExecuteNonQuery()
+            con_acc.Close()
 
             ' Hides instead of closing, so FormClosing does not run and Form1 stays disabled.
             imagelayout.Show()

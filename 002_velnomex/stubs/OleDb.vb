@@ -1,5 +1,6 @@
 ' Stands in for the ACE OLE DB provider (System.Data.OleDb), which this machine lacks. It answers only
 ' the SQL the forms send: select * from [Sheet$] or from a table, with WHERE [column] like ? or WHERE
+' id=?, and on a table's .csv insert into t (columns) values (?, ..) or update t set column=?, .. WHERE
 ' id=?. Data Source is an .xlsx, .xls or .csv file, or a folder holding one <table>.csv per table; the
 ' first row gives the column names. ExcelDataReader reads the files. OleDbDataReader and OleDbException
 ' stay System.Data's.
@@ -11,6 +12,13 @@ Namespace Global.System.Data.OleDb
         Public ConnectionString As String
         Public Sub New(connectionString As String)
             Me.ConnectionString = connectionString
+        End Sub
+
+        ''' <summary>Each command reads and writes its file itself.</summary>
+        Public Sub Open()
+        End Sub
+
+        Public Sub Close()
         End Sub
     End Class
 
@@ -26,6 +34,31 @@ Namespace Global.System.Data.OleDb
         Public CommandText As String
         Public Connection As OleDbConnection
         Public ReadOnly Parameters As New OleDbParameterCollection
+        Public Sub New(Optional cmdText As String = Nothing, Optional connection As OleDbConnection = Nothing)
+            CommandText = cmdText
+            Me.Connection = connection
+        End Sub
+
+        ''' <summary>An insert gives its row the next id (the largest plus one); the whole table is then written back, every value quoted.</summary>
+        Public Function ExecuteNonQuery() As Integer
+            Dim q = Regex.Match(CommandText, "^\s*(?:insert into\s*(\w+)\s*\(([^)]*)\)\s*values\s*\([?,\s]*\)|update\s*(\w+)\s*set\s*(.+?)\s*where\s*id\s*=\s*\?)\s*$", RegexOptions.IgnoreCase)
+            If Not q.Success Then Throw New InvalidOperationException("Syntax error in query: " & CommandText)
+            Dim src = Regex.Match(Connection.ConnectionString, "Data Source=([^;]*)").Groups(1).Value
+            Dim tbl = q.Groups(1).Value & q.Groups(3).Value
+            Dim t = OleDbDataAdapter.ReadSheet(src, tbl)
+            Dim cols = Regex.Matches(q.Groups(2).Value & q.Groups(4).Value, "\w+")
+            Dim id = If(q.Groups(1).Success, t.Select().Select(Function(r) CInt(r("id"))).DefaultIfEmpty().Max() + 1, Parameters(cols.Count))
+            If q.Groups(1).Success Then t.Rows.Add().Item("id") = id
+            Dim rows = t.Select().Where(Function(r) CStr(r("id")) = CStr(id)).ToArray()
+            For Each r In rows
+                For i = 0 To cols.Count - 1
+                    r(cols(i).Value) = Parameters(i)
+                Next
+            Next
+            If IO.Directory.Exists(src) Then src = IO.Path.Combine(src, tbl & ".csv")
+            IO.File.WriteAllLines(src, {String.Join(",", t.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))}.Concat(t.Select().Select(Function(r) String.Join(",", r.ItemArray.Select(Function(v) """" & Convert.ToString(v).Replace("""", """""") & """")))))
+            Return rows.Length
+        End Function
     End Class
 
     Public Class OleDbDataAdapter

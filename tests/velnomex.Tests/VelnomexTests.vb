@@ -29,11 +29,17 @@ Public Class VelnomexTests
         End Using
     End Sub
 
+    ' Create saves every card, here and in CardJobsTests: each test starts from the store's header alone.
+    Public Sub New()
+        File.WriteAllText(Store, File.ReadLines(Store).First() & vbCrLf)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each frm In Application.OpenForms.Cast(Of Form)().ToArray()
             frm.Dispose()
         Next
         excel_file_path = ""
+        ICARD_ID = 0
     End Sub
 
     <Theory>
@@ -69,6 +75,41 @@ Public Class VelnomexTests
         Finally
             IO.File.WriteAllText(Store, header)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub CreateSavesTheCardSoForm1ListsItAndEditBringsItBack()
+        Dim f1 = Forms.Form1, out = Path.Combine(Dir, "out, ""q""")
+        Dim listed = Function() String.Join("|", CType(f1.DataGridView1.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("id") & ":" & r("proj_nm")))
+        Dim create = Sub(nm As String)
+                         Forms.CreateProject.txt_prj_nm.Text = nm
+                         Forms.CreateProject.btn_create_project.PerformClick()
+                         Forms.imagelayout.Close()
+                     End Sub
+        f1.Show()
+        f1.btn_new.PerformClick()
+        Dim cp = Forms.CreateProject
+        cp.NUD_resolution.Value = 250
+        cp.NUD_width.Value = 90
+        cp.NUD_height.Value = 60
+        cp.cmb_card_type.SelectedIndex = 1
+        cp.txt_datafile_path.Text = Path.Combine(Dir, "people.csv")
+        excel_file_path = cp.txt_datafile_path.Text
+        cp.txt_output_path.Text = out
+        output_loc = out
+        create("Card, ""one""")
+        Assert.Equal("1:Card, ""one""", listed())
+        f1.btn_new.PerformClick()
+        Forms.CreateProject.cmb_card_type.SelectedIndex = 0
+        excel_file_path = Path.Combine(Dir, "people.csv")
+        create("tst1")
+        Assert.Equal("1:Card, ""one""|2:tst1", listed())
+        f1.DataGridView1.CurrentCell = f1.DataGridView1.Rows(0).Cells(0)
+        f1.btn_edit.PerformClick()
+        cp = Forms.CreateProject
+        Assert.Equal("Edit ID Card Settings|250|90|60|Double Sided|" & excel_file_path & "|Card, ""one""|" & out, String.Join("|", cp.Text, cp.NUD_resolution.Value, cp.NUD_width.Value, cp.NUD_height.Value, cp.cmb_card_type.Text, cp.txt_datafile_path.Text, cp.txt_prj_nm.Text, cp.txt_output_path.Text))
+        create("Card, ""two""")
+        Assert.Equal("1:Card, ""two""|2:tst1", listed())
     End Sub
 
     <Fact>
