@@ -14,4 +14,9 @@ Module Module1
     ''' <summary>Folder of the last generated cards, and their count less one.</summary>
     Public global_path As String
     Public tot_imgs As Long
+
+    ''' <summary>The card images of a folder in card-number order (ID1, ID2, ... ID10), as the sheets tile them.</summary>
+    Public Function InCardOrder(cards As IO.FileInfo()) As IO.FileInfo()
+        Return cards.OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+    End Function
 End Module

@@ -131,7 +131,7 @@ Public Class Print_Options
 
     Private Sub combine_imgs_front(ByVal path As String, ByVal main_img_path As String, ByVal tot_img As Long)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+        Dim Fileinfo As System.IO.FileInfo() = InCardOrder(directoryInfo.GetFiles())
         Dim cnt_h As Long
         cnt_h = 0
         Dim row As Double
@@ -184,7 +184,7 @@ Public Class Print_Options
 
     Private Sub combine_imgs_Back(ByVal path As String, ByVal main_img_path As String, ByVal tot_img As Long)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+        Dim Fileinfo As System.IO.FileInfo() = InCardOrder(directoryInfo.GetFiles())
         Dim cnt_h As Long
         cnt_h = 0
         Dim row As Double
@@ -245,7 +245,7 @@ Public Class Print_Options
     End Sub
     Private Sub NEWcombine_imgs_front(ByVal path As String, ByVal main_img_path As String)
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+        Dim Fileinfo As System.IO.FileInfo() = InCardOrder(directoryInfo.GetFiles())
         Dim cnt As Long
         cnt = 0
         Dim row As Double
@@ -384,7 +384,7 @@ Public Class Print_Options
     Private Sub NEWcombine_imgs_Back(ByVal path As String, ByVal main_img_path As String)
 
         Dim directoryInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(path)
-        Dim Fileinfo As System.IO.FileInfo() = directoryInfo.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+        Dim Fileinfo As System.IO.FileInfo() = InCardOrder(directoryInfo.GetFiles())
         Dim cnt As Long
         cnt = 0
         Dim row As Double

@@ -1026,7 +1026,7 @@ Public Class imagelayout
     ''' </summary>
     Private Sub combine_imgs(path As String, main_img_path As String, tot_img As Long)
         Dim di As New IO.DirectoryInfo(path)
-        Dim im_Info As IO.FileInfo() = di.GetFiles().OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
+        Dim im_Info As IO.FileInfo() = InCardOrder(di.GetFiles())
         Dim file As IO.FileInfo
         Dim index As Long = 0
         Dim space_hgt As Long = 100

@@ -55,8 +55,7 @@ Namespace Global.System.Data.OleDb
                     r(cols(i).Value) = Parameters(i)
                 Next
             Next
-            If IO.Directory.Exists(src) Then src = IO.Path.Combine(src, tbl & ".csv")
-            IO.File.WriteAllLines(src, {String.Join(",", t.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))}.Concat(t.Select().Select(Function(r) String.Join(",", r.ItemArray.Select(Function(v) """" & Convert.ToString(v).Replace("""", """""") & """")))))
+            IO.File.WriteAllLines(OleDbDataAdapter.SheetFile(src, tbl), {String.Join(",", t.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))}.Concat(t.Select().Select(Function(r) String.Join(",", r.ItemArray.Select(Function(v) """" & Convert.ToString(v).Replace("""", """""") & """")))))
             Return rows.Length
         End Function
     End Class
@@ -89,7 +88,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The named sheet of a workbook, any csv file's one sheet, or table.csv in a folder.</summary>
         Friend Shared Function ReadSheet(src As String, sheet As String) As DataTable
-            If IO.Directory.Exists(src) Then src = IO.Path.Combine(src, sheet & ".csv")
+            src = SheetFile(src, sheet)
             Using rd = OpenBook(src)
                 Do While rd.Name <> sheet AndAlso Not src.EndsWith(".csv", StringComparison.OrdinalIgnoreCase)
                     If Not rd.NextResult() Then Throw New InvalidOperationException("The Microsoft Access database engine could not find the object '" & sheet & "$'.")
@@ -108,6 +107,11 @@ Namespace Global.System.Data.OleDb
                 Loop
                 Return t
             End Using
+        End Function
+
+        ''' <summary>The workbook or csv file itself, or table.csv when the source is a folder.</summary>
+        Friend Shared Function SheetFile(src As String, sheet As String) As String
+            Return If(IO.Directory.Exists(src), IO.Path.Combine(src, sheet & ".csv"), src)
         End Function
 
         Friend Shared Function OpenBook(path As String) As IExcelDataReader
