@@ -33,5 +33,13 @@ namespace ObtaNex.Tests
             Assert.Equal(60, linear.drawBarcodeOnBitmap().Height);
             Assert.True(withText > 60);
         }
+
+        [Fact]
+        public void TranslateSkipsACharacterOutsideTheSet()
+        {
+            Codabar.CodabarEncoder encoder = new Codabar.CodabarEncoder();
+            ag.BarElement[] plain = encoder.translate(new int[] { '1', '2' }), skipped = encoder.translate(new int[] { '1', 'X', '2' });
+            for (int i = 0; i < plain.Length; i++) Assert.Equal(plain[i].getModuleWidth(), skipped[i].getModuleWidth());
+        }
     }
 }

@@ -63,5 +63,13 @@ namespace ObtaNex.Tests
         {
             Assert.Null(new Linear { Symbology = symbology, Code = code, SupplementCode = supplement }.drawBarcodeAsBytes());
         }
+
+        [Theory]
+        [InlineData("12X45670")]
+        [InlineData("12345X70")]
+        public void Ean8TranslateSkipsANonDigit(string values)
+        {
+            Assert.Equal(67, new Codewords.EightDigitEncoder().translate(System.Array.ConvertAll(values.ToCharArray(), c => (int)c)).Length);
+        }
     }
 }

@@ -1,3 +1,4 @@
+using System;
 using System.Drawing;
 using System.IO;
 using System.Reflection;
@@ -20,9 +21,14 @@ namespace ObtaNex.Tests
             Bitmap bitmap = new Bitmap(control.Width, control.Height);
             Graphics g = Graphics.FromImage(bitmap);
             g.Clear(Color.White);
+            OnPaint(control, g);
+            return bitmap;
+        }
+
+        static void OnPaint(Control control, Graphics g)
+        {
             typeof(Control).GetMethod("OnPaint", BindingFlags.NonPublic | BindingFlags.Instance)
                 .Invoke(control, new object[] { new PaintEventArgs(g, new Rectangle(Point.Empty, control.Size)) });
-            return bitmap;
         }
 
         [Fact]
@@ -63,6 +69,56 @@ namespace ObtaNex.Tests
             using (Bitmap saved = new Bitmap(file))
             {
                 Assert.Equal("second", Read.Decode(saved, BarcodeFormat.QR_CODE).Text);
+            }
+        }
+
+        [Theory]
+        [InlineData(typeof(WinLinearBarcode))]
+        [InlineData(typeof(WinQRCode))]
+        [InlineData(typeof(WinDataMatrix))]
+        [InlineData(typeof(WinMicroQRCode))]
+        public void PaintLeavesTheGraphicsOfThePaintEventOpen(Type type)
+        {
+            using (Bitmap bitmap = new Bitmap(100, 100))
+            using (Graphics g = Graphics.FromImage(bitmap))
+            {
+                OnPaint((Control)Activator.CreateInstance(type), g);
+                g.Clear(Color.White);
+            }
+        }
+
+        [Theory]
+        [InlineData(typeof(WinLinearBarcode), BarcodeFormat.CODE_128)]
+        [InlineData(typeof(WinQRCode), BarcodeFormat.QR_CODE)]
+        [InlineData(typeof(WinDataMatrix), BarcodeFormat.DATA_MATRIX)]
+        public void Save2ImageBeforeAnyPaintTakesTheCurrentCode(Type type, BarcodeFormat format)
+        {
+            Control control = (Control)Activator.CreateInstance(type);
+            type.GetProperty("Code").SetValue(control, "SAVED 1");
+            foreach (string margin in new[] { "LeftMargin", "RightMargin", "TopMargin", "BottomMargin" }) type.GetProperty(margin).SetValue(control, 10f);
+            MemoryStream stream = new MemoryStream();
+            type.GetMethod("Save2Image", new[] { typeof(Stream) }).Invoke(control, new object[] { stream });
+            Assert.Equal("SAVED 1", Read.Decode(new Bitmap(stream), format).Text);
+            string file = Path.GetTempFileName();
+            type.GetMethod("Save2Image", new[] { typeof(string) }).Invoke(control, new object[] { file });
+            using (Bitmap saved = new Bitmap(file)) Assert.Equal("SAVED 1", Read.Decode(saved, format).Text);
+        }
+
+        [Theory]
+        [InlineData(typeof(WinQRCode))]
+        [InlineData(typeof(WinDataMatrix))]
+        [InlineData(typeof(WinMicroQRCode))]
+        public void SettingCodeInvalidatesTheShownControl(Type type)
+        {
+            Control control = (Control)Activator.CreateInstance(type);
+            using (Form form = new Form())
+            {
+                form.Controls.Add(control);
+                form.Show();
+                bool invalidated = false;
+                control.Invalidated += (s, e) => invalidated = true;
+                type.GetProperty("Code").SetValue(control, "12");
+                Assert.True(invalidated);
             }
         }
     }

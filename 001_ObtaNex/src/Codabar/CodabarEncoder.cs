@@ -102,7 +102,7 @@ namespace Codabar
 				int num2 = this.indexOfCharacter(codewordSeq[j]);
 				// indexOfCharacter returns -1 for characters not in the set, and those are
 				// skipped.
-				if (num2 < 20)
+				if (num2 >= 0)
 				{
 					num = this.appendPattern(array, num, CodabarEncoder.patterns[num2], false);
 				}

@@ -273,7 +273,7 @@ namespace Code128Encoding
 				return 105;
 			}
 			// A lone control character starts in the control set too.
-			if (misCTRL(srcVal[0]) && (srcVal.Length == 1 || misLOWER(srcVal[1])))
+			if (srcVal.Length > 0 && misCTRL(srcVal[0]) && (srcVal.Length == 1 || misLOWER(srcVal[1])))
 			{
 				return 103;
 			}

@@ -76,7 +76,7 @@ namespace Codewords
 			for (int j = 0; j < 4; j++)
 			{
 				int num3 = codewordSeq[j] - 48;
-				if (num3 >= 0 | num3 <= 9)
+				if (num3 >= 0 && num3 <= 9)
 				{
 					num = this.jb(array, num, GuardedBase.iv[num3], false, false);
 				}
@@ -89,7 +89,7 @@ namespace Codewords
 			for (int k = 4; k < 8; k++)
 			{
 				int num4 = codewordSeq[k] - 48;
-				if (num4 >= 0 | num4 <= 9)
+				if (num4 >= 0 && num4 <= 9)
 				{
 					num = this.jb(array, num, GuardedBase.ix[num4], false, true);
 				}

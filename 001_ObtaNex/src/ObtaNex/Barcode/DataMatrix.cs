@@ -224,16 +224,21 @@ namespace ObtaNex.Barcode
         }
 
         /// <summary>
-        /// FileMode.Create truncates an existing file. If drawing throws, the close below is
-        /// skipped.
+        /// FileMode.Create truncates an existing file. The file is closed even if drawing throws.
         /// </summary>
         public void drawBarcode2ImageFile(string filename)
         {
             FileStream fileStream = File.Open(filename, FileMode.Create, FileAccess.ReadWrite);
-            this.drawBarcode2Stream(fileStream);
-            if (fileStream != null)
+            try
             {
-                fileStream.Close();
+                this.drawBarcode2Stream(fileStream);
+            }
+            finally
+            {
+                if (fileStream != null)
+                {
+                    fileStream.Close();
+                }
             }
         }
 

@@ -127,17 +127,22 @@ namespace ObtaNex.Barcode
         }
 
         /// <summary>
-        /// FileMode.Create truncates an existing file. If drawing throws, the stream is not closed.
+        /// FileMode.Create truncates an existing file. The stream is closed even if drawing throws.
         /// </summary>
         public void drawBarcode2ImageFile(string filename)
         {
             System.IO.FileStream fs = System.IO.File.Open(filename,
                 System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite);
-            drawBarcode2Stream(fs);
-
-            if (fs != null)
+            try
             {
-                fs.Close();
+                drawBarcode2Stream(fs);
+            }
+            finally
+            {
+                if (fs != null)
+                {
+                    fs.Close();
+                }
             }
         }
 

@@ -411,11 +411,14 @@ namespace ObtaNex.Barcode
             // FileMode.Create overwrites an existing file, and the file is created even if drawing
             // then fails.
             FileStream stream = File.Open(filename, FileMode.Create, FileAccess.ReadWrite);            
-            this.drawBarcode2Stream(stream);
-            // If drawBarcode2Stream throws, this close is skipped and the file handle stays open
-            // until finalization.
-            if (stream != null) {
-                stream.Close();
+            // The file is closed even if drawBarcode2Stream throws.
+            try {
+                this.drawBarcode2Stream(stream);
+            }
+            finally {
+                if (stream != null) {
+                    stream.Close();
+                }
             }
         }
         

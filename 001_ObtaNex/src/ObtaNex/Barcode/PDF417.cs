@@ -195,11 +195,14 @@ namespace ObtaNex.Barcode
         {
 			// FileMode.Create truncates an existing file of that name.
 			FileStream fs = File.Open(filename, FileMode.Create, FileAccess.ReadWrite);			
-			drawBarcode2Stream(fs);
-			
-			if (fs != null) {
-				fs.Close();
-			}	
+			try {
+				drawBarcode2Stream(fs);
+			}
+			finally {
+				if (fs != null) {
+					fs.Close();
+				}
+			}
 		}
 
         /// <summary>

@@ -114,8 +114,14 @@ namespace ObtaNex.Barcode
         public void drawBarcode2ImageFile(string filename)
         {
             FileStream fileStream = File.Open(filename, FileMode.Create, FileAccess.ReadWrite);
-            this.drawBarcode2Stream(fileStream);
-            fileStream.Close();
+            try
+            {
+                this.drawBarcode2Stream(fileStream);
+            }
+            finally
+            {
+                fileStream.Close();
+            }
         }
 
         public void drawBarcode2Stream(Stream fileStream)

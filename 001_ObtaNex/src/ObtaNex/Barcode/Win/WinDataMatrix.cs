@@ -14,7 +14,7 @@ namespace ObtaNex.Barcode.Win
         #region Private Variables
 
         /// <summary>
-        /// Settings are copied into dataMatrixEngine only in OnPaint.
+        /// Settings are copied into dataMatrixEngine in OnPaint, which Save2Image runs too.
         /// </summary>
         private string code;
         private bool processTilde;
@@ -35,8 +35,7 @@ namespace ObtaNex.Barcode.Win
         private float barcodeWidth, barcodeHeight;
 
         /// <summary>
-        /// Receives the settings only during painting, so saving before the first paint uses the
-        /// engine's own defaults.
+        /// Receives the settings during painting; Save2Image paints on a scratch bitmap first.
         /// </summary>
         private DataMatrix dataMatrixEngine;
 
@@ -117,27 +116,21 @@ namespace ObtaNex.Barcode.Win
 
             // Actually painting
             dataMatrixEngine.drawBarcodeOnGraphics(graphics);
-
-            if (graphics != null)
-            {
-                // This disposes the Graphics owned by PaintEventArgs.
-                graphics.Dispose();
-                graphics = null;
-            }
         }
 
         /// <param name="fileStream"></param>
         public void Save2Image(System.IO.Stream fileStream)
         {
-            // No settings are copied here, so the output reflects the values from the last paint;
-            // if the control has never painted, it reflects the engine's defaults.
+            // A paint on a scratch bitmap copies the current settings into the engine first.
+            using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) OnPaint(new PaintEventArgs(g, Rectangle.Empty));
             dataMatrixEngine.drawBarcode2Stream(fileStream);
         }
 
         /// <param name="filename"></param>
         public void Save2Image(string filename)
         {
-            // Like the stream overload, this uses the engine state from the last paint.
+            // Like the stream overload, this copies the current settings first.
+            using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) OnPaint(new PaintEventArgs(g, Rectangle.Empty));
             dataMatrixEngine.drawBarcode2ImageFile(filename);
         }
 
@@ -151,7 +144,7 @@ namespace ObtaNex.Barcode.Win
         public string Code
         {
             get { return code; }
-            set { code = value; }
+            set { code = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -159,7 +152,7 @@ namespace ObtaNex.Barcode.Win
         public bool ProcessTilde
         {
             get { return processTilde; }
-            set { processTilde = value; }
+            set { processTilde = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -167,7 +160,7 @@ namespace ObtaNex.Barcode.Win
         public DataMatrixDataMode DataMode
         {
             get { return dataMode; }
-            set { dataMode = value; }
+            set { dataMode = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -175,7 +168,7 @@ namespace ObtaNex.Barcode.Win
         public DataMatrixFormatMode FormatMode
         {
             get { return formatMode; }
-            set { formatMode = value; }
+            set { formatMode = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -183,7 +176,7 @@ namespace ObtaNex.Barcode.Win
         public FNC1 FNC1Mode
         {
             get { return fnc1Mode; }
-            set { fnc1Mode = value; }
+            set { fnc1Mode = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -191,7 +184,7 @@ namespace ObtaNex.Barcode.Win
         public DataMatrixFunctionMode FunctionMode
         {
             get { return functionMode; }
-            set { functionMode = value; }
+            set { functionMode = value; Invalidate(); }
         }
 
         /// <summary>
@@ -203,7 +196,7 @@ namespace ObtaNex.Barcode.Win
         public bool StructuredAppend
         {
             get { return appendMultiSymbols; }
-            set { appendMultiSymbols = value; }
+            set { appendMultiSymbols = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -211,7 +204,7 @@ namespace ObtaNex.Barcode.Win
         public int SymbolCount
         {
             get { return symbolCount; }
-            set { symbolCount = value; }
+            set { symbolCount = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -219,7 +212,7 @@ namespace ObtaNex.Barcode.Win
         public int SymbolIndex
         {
             get { return symbolIndex; }
-            set { symbolIndex = value; }
+            set { symbolIndex = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -227,7 +220,7 @@ namespace ObtaNex.Barcode.Win
         public int FileID
         {
             get { return fileID; }
-            set { fileID = value; }
+            set { fileID = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -235,7 +228,7 @@ namespace ObtaNex.Barcode.Win
         public BarcodeUnit BarcodeUnit
         {
             get { return barcodeUnit; }
-            set { barcodeUnit = value; }
+            set { barcodeUnit = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -243,7 +236,7 @@ namespace ObtaNex.Barcode.Win
         public float ModuleSize
         {
             get { return moduleSize; }
-            set { moduleSize = value; }
+            set { moduleSize = value; Invalidate(); }
         }
 
         [Category("Barcode Size"), 
@@ -251,7 +244,7 @@ namespace ObtaNex.Barcode.Win
         public float LeftMargin
         {
             get { return leftMargin; }
-            set { leftMargin = value; }
+            set { leftMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -259,7 +252,7 @@ namespace ObtaNex.Barcode.Win
         public float RightMargin
         {
             get { return rightMargin; }
-            set { rightMargin = value; }
+            set { rightMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -267,7 +260,7 @@ namespace ObtaNex.Barcode.Win
         public float TopMargin
         {
             get { return topMargin; }
-            set { topMargin = value; }
+            set { topMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -275,7 +268,7 @@ namespace ObtaNex.Barcode.Win
         public float BottomMargin
         {
             get { return bottomMargin; }
-            set { bottomMargin = value; }
+            set { bottomMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -283,7 +276,7 @@ namespace ObtaNex.Barcode.Win
         public int Resolution
         {
             get { return resolution; }
-            set { resolution = value; }
+            set { resolution = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -291,7 +284,7 @@ namespace ObtaNex.Barcode.Win
         public Rotate Rotate
         {
             get { return rotate; }
-            set { rotate = value; }
+            set { rotate = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -299,7 +292,7 @@ namespace ObtaNex.Barcode.Win
         public float BarcodeWidth
         {
             get { return barcodeWidth; }
-            set { barcodeWidth = value; }
+            set { barcodeWidth = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -307,7 +300,7 @@ namespace ObtaNex.Barcode.Win
         public float BarcodeHeight
         {
             get { return barcodeHeight; }
-            set { barcodeHeight = value; }
+            set { barcodeHeight = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -315,7 +308,7 @@ namespace ObtaNex.Barcode.Win
         public ImageFormat Format
         {
             get { return imageFormat; }
-            set { imageFormat = value; }
+            set { imageFormat = value; Invalidate(); }
         }
 
         #endregion

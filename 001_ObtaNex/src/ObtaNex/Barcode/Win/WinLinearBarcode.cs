@@ -121,9 +121,8 @@ namespace ObtaNex.Barcode.Win
         }
 
         /// <summary>
-        /// Every setting is copied into the shared Linear instance on each call, and the property
-        /// setters only store values. A change shows only after the control repaints or this method
-        /// runs again.
+        /// Every setting is copied into the shared Linear instance on each call; the property
+        /// setters store values and ask for a repaint.
         /// </summary>
         public void drawBarcodeOnGraphics(Graphics graphics)
         {
@@ -170,27 +169,20 @@ namespace ObtaNex.Barcode.Win
 			graphics.PageScale = 1f;
             
             linear.drawBarcodeOnGraphics(graphics);
-            
-            // The Graphics passed in is disposed here, including the one from PaintEventArgs, so
-            // callers cannot use it after this returns. Clearing the parameter has no effect
-            // outside.
-            if (graphics != null)
-            {
-                graphics.Dispose();
-                graphics = null;
-            }          
         }
         
        	/// <summary>
-       	/// Uses whatever settings drawBarcodeOnGraphics last copied. Before the first draw it saves
-       	/// with Linear's own defaults, and changes made since the last draw are left out.
+       	/// Draws on a scratch bitmap first, so that drawBarcodeOnGraphics copies the current
+       	/// settings into Linear.
        	/// </summary>
        	public void Save2Image(System.IO.Stream fileStream) {
+			using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) drawBarcodeOnGraphics(g);
 			linear.drawBarcode2Stream(fileStream);
         }
 
 		
 		public void Save2Image(string filename) {
+			using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) drawBarcodeOnGraphics(g);
 			linear.drawBarcode2ImageFile(filename);
 		}
 
@@ -203,7 +195,7 @@ namespace ObtaNex.Barcode.Win
 				return symbology;
 			}
 			set {
-				symbology = value;
+				symbology = value; Invalidate();
 			}
 		}
 		
@@ -213,7 +205,7 @@ namespace ObtaNex.Barcode.Win
 				return code;
 			}
 			set {
-				code = value;
+				code = value; Invalidate();
 			}
 		}
 		
@@ -223,7 +215,7 @@ namespace ObtaNex.Barcode.Win
 				return addChecksum;
 			}
 			set {
-				addChecksum = value;
+				addChecksum = value; Invalidate();
 			}
 		}
 		
@@ -234,7 +226,7 @@ namespace ObtaNex.Barcode.Win
 				return imageFormat;
 			}
 			set {
-				imageFormat = value;
+				imageFormat = value; Invalidate();
 			}
 		}		
 
@@ -250,7 +242,7 @@ namespace ObtaNex.Barcode.Win
 			// Changing the unit here does not rescale BarWidth, margins or sizes already set; they
 			// reach Linear as they stand.
 			set {
-				barcodeUnit = value;
+				barcodeUnit = value; Invalidate();
 			}
 		}
 
@@ -266,7 +258,7 @@ namespace ObtaNex.Barcode.Win
             }
             set
             {
-                barWidth = value;
+                barWidth = value; Invalidate();
             }
         }
 
@@ -282,7 +274,7 @@ namespace ObtaNex.Barcode.Win
             }
             set
             {
-                barHeight = value;
+                barHeight = value; Invalidate();
             }
         }
 		
@@ -292,7 +284,7 @@ namespace ObtaNex.Barcode.Win
 				return leftMargin;
 			}
 			set {
-				leftMargin = value;
+				leftMargin = value; Invalidate();
 			}
 		}
 
@@ -303,7 +295,7 @@ namespace ObtaNex.Barcode.Win
 				return rightMargin;
 			}
 			set {
-				rightMargin = value;
+				rightMargin = value; Invalidate();
 			}
 		}
 
@@ -314,7 +306,7 @@ namespace ObtaNex.Barcode.Win
 				return topMargin;
 			}
 			set {
-				topMargin = value;
+				topMargin = value; Invalidate();
 			}
 		}
 
@@ -325,7 +317,7 @@ namespace ObtaNex.Barcode.Win
 				return bottomMargin;
 			}
 			set {
-				bottomMargin = value;
+				bottomMargin = value; Invalidate();
 			}
 		}
 
@@ -336,7 +328,7 @@ namespace ObtaNex.Barcode.Win
 				return resolution;
 			}
 			set {
-				resolution = value;
+				resolution = value; Invalidate();
 			}
 		}
 
@@ -349,7 +341,7 @@ namespace ObtaNex.Barcode.Win
 			}
             set
             {
-				rotate = value;
+				rotate = value; Invalidate();
 			}
 		}
 
@@ -360,7 +352,7 @@ namespace ObtaNex.Barcode.Win
 				return barcodeWidth;
 			}
 			set {
-				barcodeWidth = value;
+				barcodeWidth = value; Invalidate();
 			}
 		}
 		
@@ -370,7 +362,7 @@ namespace ObtaNex.Barcode.Win
 				return barcodeHeight;
 			}
 			set {
-				barcodeHeight = value;
+				barcodeHeight = value; Invalidate();
 			}
 		}
 
@@ -383,7 +375,7 @@ namespace ObtaNex.Barcode.Win
             }
             set
             {
-                displayText = value;
+                displayText = value; Invalidate();
             }
         }
 
@@ -394,7 +386,7 @@ namespace ObtaNex.Barcode.Win
 				return displayChecksumDigit;
 			}
 			set {
-				displayChecksumDigit = value;
+				displayChecksumDigit = value; Invalidate();
 			}
 		}
 
@@ -404,7 +396,7 @@ namespace ObtaNex.Barcode.Win
 				return textFont;
 			}
 			set {
-				textFont = value;
+				textFont = value; Invalidate();
 			}
 		}
 		
@@ -415,7 +407,7 @@ namespace ObtaNex.Barcode.Win
 			}
             set
             {
-				textMargin = value;
+				textMargin = value; Invalidate();
 			}
 		}		
 
@@ -426,7 +418,7 @@ namespace ObtaNex.Barcode.Win
 				return supplementCode;
 			}
 			set {
-				supplementCode = value;
+				supplementCode = value; Invalidate();
 			}
 		}
 
@@ -437,7 +429,7 @@ namespace ObtaNex.Barcode.Win
 				return supplementHeight;
 			}
 			set {
-				supplementHeight = value;
+				supplementHeight = value; Invalidate();
 			}
 		}
 
@@ -447,7 +439,7 @@ namespace ObtaNex.Barcode.Win
 				return supplementSpace;
 			}
 			set {
-				supplementSpace = value;
+				supplementSpace = value; Invalidate();
 			}
 		}		
 		
@@ -457,7 +449,7 @@ namespace ObtaNex.Barcode.Win
 				return code39Spacing;
 			}
 			set {
-				code39Spacing = value;
+				code39Spacing = value; Invalidate();
 			}
 		}
 
@@ -470,7 +462,7 @@ namespace ObtaNex.Barcode.Win
 				return barRatio;
 			}
 			set {
-				barRatio = value;
+				barRatio = value; Invalidate();
 			}
 		}
 		
@@ -480,7 +472,7 @@ namespace ObtaNex.Barcode.Win
 				return displayStartStopChar;
 			}
 			set {
-				displayStartStopChar = value;
+				displayStartStopChar = value; Invalidate();
 			}
 		}
 
@@ -490,7 +482,7 @@ namespace ObtaNex.Barcode.Win
 				return bearerBarStyle;
 			}
 			set {
-				bearerBarStyle = value;
+				bearerBarStyle = value; Invalidate();
 			}
 		}
 
@@ -503,7 +495,7 @@ namespace ObtaNex.Barcode.Win
 			}
             set
             {
-				bearerBarWidth = value;
+				bearerBarWidth = value; Invalidate();
 			}
 		}
 
@@ -514,7 +506,7 @@ namespace ObtaNex.Barcode.Win
 				return processTilde;
 			}
 			set {
-				processTilde = value;
+				processTilde = value; Invalidate();
 			}
 		}
 		
@@ -528,7 +520,7 @@ namespace ObtaNex.Barcode.Win
 				return eci;
 			}
 			set {
-				eci = value;
+				eci = value; Invalidate();
 			}
 		}
 		
@@ -539,7 +531,7 @@ namespace ObtaNex.Barcode.Win
 				return fnc1Mode;
 			}
 			set {
-				fnc1Mode = value;
+				fnc1Mode = value; Invalidate();
 			}
 		}
 		
@@ -549,7 +541,7 @@ namespace ObtaNex.Barcode.Win
 				return codabarStartChar;
 			}
 			set {
-				codabarStartChar = value;
+				codabarStartChar = value; Invalidate();
 			}
 		}
 		
@@ -559,7 +551,7 @@ namespace ObtaNex.Barcode.Win
 				return codabarStopChar;
 			}
 			set {
-				codabarStopChar = value;
+				codabarStopChar = value; Invalidate();
 			}
 		}
 
@@ -570,7 +562,7 @@ namespace ObtaNex.Barcode.Win
 				return shortTallRatio;
 			}
 			set {
-				shortTallRatio = value;
+				shortTallRatio = value; Invalidate();
 			}
 		}
 		
@@ -580,7 +572,7 @@ namespace ObtaNex.Barcode.Win
 				return upceNumber;
 			}
 			set {
-				upceNumber = value;
+				upceNumber = value; Invalidate();
 			}
 		}
 		
@@ -590,7 +582,7 @@ namespace ObtaNex.Barcode.Win
 				return compositeSymbol;
 			}
 			set {
-				compositeSymbol = value;
+				compositeSymbol = value; Invalidate();
 			}
 		}
 		
@@ -600,7 +592,7 @@ namespace ObtaNex.Barcode.Win
 				return segmentWidth;
 			}
 			set {
-				segmentWidth = value;
+				segmentWidth = value; Invalidate();
 			}
 		}
     }

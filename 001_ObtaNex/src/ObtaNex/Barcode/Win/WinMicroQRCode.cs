@@ -130,14 +130,6 @@ namespace ObtaNex.Barcode.Win
             // This restore is skipped if drawing throws.
             qrCode.Resolution = originalRes;
 
-            if (graphics != null)
-            {
-                // The graphics object passed in is disposed here, so callers must not reuse it
-                // after this call.
-                graphics.Dispose();
-                graphics = null;
-            }
-
             // For 90 and 270 degrees the rendered image is turned on its side, so the control
             // swaps width and height to fit it.
             if (this.Rotate == Barcode.Rotate.Rotate0 || 
@@ -179,7 +171,7 @@ namespace ObtaNex.Barcode.Win
         public string Code
         {
             get { return data; }
-            set { data = value; }
+            set { data = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -187,7 +179,7 @@ namespace ObtaNex.Barcode.Win
         public bool ProcessTilde
         {
             get { return processTilde; }
-            set { processTilde = value; }
+            set { processTilde = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -195,7 +187,7 @@ namespace ObtaNex.Barcode.Win
         public QRCodeDataMode DataMode
         {
             get { return dataMode; }
-            set { dataMode = value; }
+            set { dataMode = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -203,7 +195,7 @@ namespace ObtaNex.Barcode.Win
         public MicroQRCodeVersion Version
         {
             get { return version; }
-            set { version = value; }
+            set { version = value; Invalidate(); }
         }
 
         [Category("Barcode Basic"),
@@ -211,7 +203,7 @@ namespace ObtaNex.Barcode.Win
         public ImageFormat Format
         {
             get { return imageFormat; }
-            set { imageFormat = value; }
+            set { imageFormat = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -221,7 +213,7 @@ namespace ObtaNex.Barcode.Win
             get { return uom; }
             // Unlike MicroQRCode.BarcodeUnit, this setter does not rescale the sizes. Changing the
             // unit keeps the same numbers in the new unit.
-            set { uom = value; }
+            set { uom = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -229,7 +221,7 @@ namespace ObtaNex.Barcode.Win
         public float ModuleSize
         {
             get { return moduleSize; }
-            set { moduleSize = value; }
+            set { moduleSize = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -237,7 +229,7 @@ namespace ObtaNex.Barcode.Win
         public float LeftMargin
         {
             get { return leftMargin; }
-            set { leftMargin = value; }
+            set { leftMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -245,7 +237,7 @@ namespace ObtaNex.Barcode.Win
         public float RightMargin
         {
             get { return rightMargin; }
-            set { rightMargin = value; }
+            set { rightMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -253,7 +245,7 @@ namespace ObtaNex.Barcode.Win
         public float TopMargin
         {
             get { return topMargin; }
-            set { topMargin = value; }
+            set { topMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -261,7 +253,7 @@ namespace ObtaNex.Barcode.Win
         public float BottomMargin
         {
             get { return bottomMargin; }
-            set { bottomMargin = value; }
+            set { bottomMargin = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -269,7 +261,7 @@ namespace ObtaNex.Barcode.Win
         public int Resolution
         {
             get { return resolution; }
-            set { resolution = value; }
+            set { resolution = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -277,7 +269,7 @@ namespace ObtaNex.Barcode.Win
         public Rotate Rotate
         {
             get { return rotate; }
-            set { rotate = value; }
+            set { rotate = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -285,7 +277,7 @@ namespace ObtaNex.Barcode.Win
         public float BarcodeWidth
         {
             get { return barcodeWidth; }
-            set { barcodeWidth = value; }
+            set { barcodeWidth = value; Invalidate(); }
         }
 
         [Category("Barcode Size"),
@@ -293,7 +285,7 @@ namespace ObtaNex.Barcode.Win
         public float BarcodeHeight
         {
             get { return barcodeHeight; }
-            set { barcodeHeight = value; }
+            set { barcodeHeight = value; Invalidate(); }
         }
 
         #endregion

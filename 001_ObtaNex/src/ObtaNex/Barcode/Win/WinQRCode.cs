@@ -78,7 +78,7 @@ namespace ObtaNex.Barcode.Win
 			barcodeHeight = QRCode.DefaultBarcodeHeight;
 
 			// One QRCode instance is reused for painting and saving; its settings are copied from
-			// the fields only in OnPaint.
+			// the fields in OnPaint, which Save2Image runs too.
 			qrCode = new QRCode();
 		}
 
@@ -98,8 +98,7 @@ namespace ObtaNex.Barcode.Win
 		/// <param name="e">PaintEventArgs</param>
 		protected override void OnPaint(PaintEventArgs e)
 		{
-			// All properties are pushed on every paint, so changes made through the setters show
-			// up only after the next repaint.
+			// All properties are pushed on every paint; each setter asks for a repaint.
 			qrCode.Code = (code);
 			qrCode.ProcessTilde = (processTilde);
 			qrCode.DataMode = (dataMode);
@@ -130,12 +129,6 @@ namespace ObtaNex.Barcode.Win
 			gp.PageUnit = GraphicsUnit.Pixel;
 			gp.PageScale = 1f;
 			qrCode.drawBarcodeOnGraphics(gp);
-			// Disposes the Graphics handed in by the paint event, which belongs to the caller.
-			if (gp != null)
-			{
-				gp.Dispose();
-				gp = null;
-			}
 		}
 
 		/// <summary>
@@ -145,8 +138,8 @@ namespace ObtaNex.Barcode.Win
 		/// <param name="fileStream">output bitmap stream</param>
 		public void Save2Image(Stream fileStream)
 		{
-			// Uses the settings of the last paint; before the first paint the QRCode keeps its own
-			// defaults, not the property values.
+			// A paint on a scratch bitmap copies the current property values into the QRCode first.
+			using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) OnPaint(new PaintEventArgs(g, Rectangle.Empty));
 			this.qrCode.drawBarcode2Stream(fileStream);
 		}
 
@@ -156,7 +149,8 @@ namespace ObtaNex.Barcode.Win
 		/// <param name="filename">output filename</param>
 		public void Save2Image(String filename)
 		{
-			// Same as the stream overload: values set since the last paint are not applied.
+			// Same as the stream overload: the current property values are copied first.
+			using (Bitmap b = new Bitmap(1, 1)) using (Graphics g = Graphics.FromImage(b)) OnPaint(new PaintEventArgs(g, Rectangle.Empty));
 			qrCode.drawBarcode2ImageFile(filename);
 		}
 		#region Properties
@@ -167,8 +161,8 @@ namespace ObtaNex.Barcode.Win
 		public String Code
 		{
 			get { return this.code; }
-			// No check; the value is read only when the control next paints.
-			set { this.code = value; }
+			// No check; the value is read when the control next paints.
+			set { this.code = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -178,7 +172,7 @@ namespace ObtaNex.Barcode.Win
 		public bool ProcessTilde
 		{
 			get { return this.processTilde; }
-			set { this.processTilde = value; }
+			set { this.processTilde = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -188,7 +182,7 @@ namespace ObtaNex.Barcode.Win
 		public QRCodeDataMode DataMode
 		{
 			get { return this.dataMode; }
-			set { this.dataMode = value; }
+			set { this.dataMode = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -198,7 +192,7 @@ namespace ObtaNex.Barcode.Win
 		public QRCodeECL ECL
 		{
 			get { return this.ecl; }
-			set { this.ecl = value; }
+			set { this.ecl = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -209,7 +203,7 @@ namespace ObtaNex.Barcode.Win
 		public int ECI
 		{
 			get { return this.eci; }
-			set { this.eci = value; }
+			set { this.eci = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -219,7 +213,7 @@ namespace ObtaNex.Barcode.Win
 		public FNC1 FNC1Mode
 		{
 			get { return this.fnc1Mode; }
-			set { this.fnc1Mode = value; }
+			set { this.fnc1Mode = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -231,7 +225,7 @@ namespace ObtaNex.Barcode.Win
 			// Stored in structuredAppend and passed as QRCode.StructuredAppend though the property
 			// here is named StructureAppend.
 			get { return this.structuredAppend; }
-			set { this.structuredAppend = value; }
+			set { this.structuredAppend = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -243,7 +237,7 @@ namespace ObtaNex.Barcode.Win
 		{
 			get { return this.symbolCount; }
 			// Not checked against SymbolIndex; both go to the encoder unchanged at paint time.
-			set { this.symbolCount = value; }
+			set { this.symbolCount = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -253,7 +247,7 @@ namespace ObtaNex.Barcode.Win
 		public int SymbolIndex
 		{
 			get { return this.symbolIndex; }
-			set { this.symbolIndex = value; }
+			set { this.symbolIndex = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -264,7 +258,7 @@ namespace ObtaNex.Barcode.Win
 		{
 			get { return this.parity; }
 			// Kept as an int; the eight-bit range is not enforced here.
-			set { this.parity = value; }
+			set { this.parity = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -274,7 +268,7 @@ namespace ObtaNex.Barcode.Win
 		public QRCodeVersion Version
 		{
 			get { return this.version; }
-			set { this.version = value; }
+			set { this.version = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -284,7 +278,7 @@ namespace ObtaNex.Barcode.Win
 		public ImageFormat Format
 		{
 			get { return this.format; }
-			set { this.format = value; }
+			set { this.format = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -296,7 +290,7 @@ namespace ObtaNex.Barcode.Win
 		{
 			get { return this.barcodeUnit; }
 			// Applies to module size, margins and the width and height set below.
-			set { this.barcodeUnit = value; }
+			set { this.barcodeUnit = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -306,7 +300,7 @@ namespace ObtaNex.Barcode.Win
 		public float ModuleSize
 		{
 			get { return this.moduleSize; }
-			set { this.moduleSize = value; }
+			set { this.moduleSize = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -316,7 +310,7 @@ namespace ObtaNex.Barcode.Win
 		public float LeftMargin
 		{
 			get { return this.leftMargin; }
-			set { this.leftMargin = value; }
+			set { this.leftMargin = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -326,7 +320,7 @@ namespace ObtaNex.Barcode.Win
 		public float RightMargin
 		{
 			get { return this.rightMargin; }
-			set { this.rightMargin = value; }
+			set { this.rightMargin = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -336,7 +330,7 @@ namespace ObtaNex.Barcode.Win
 		public float TopMargin
 		{
 			get { return this.topMargin; }
-			set { this.topMargin = value; }
+			set { this.topMargin = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -346,7 +340,7 @@ namespace ObtaNex.Barcode.Win
 		public float BottomMargin
 		{
 			get { return this.bottomMargin; }
-			set { this.bottomMargin = value; }
+			set { this.bottomMargin = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -357,7 +351,7 @@ namespace ObtaNex.Barcode.Win
 		{
 			get { return this.resolution; }
 			// Dots per inch used to turn non-pixel units into pixels.
-			set { this.resolution = value; }
+			set { this.resolution = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -367,7 +361,7 @@ namespace ObtaNex.Barcode.Win
 		public Rotate Rotate
 		{
 			get { return this.rotate; }
-			set { this.rotate = value; }
+			set { this.rotate = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -377,7 +371,7 @@ namespace ObtaNex.Barcode.Win
 		public float BarcodeWidth
 		{
 			get { return this.barcodeWidth; }
-			set { this.barcodeWidth = value; }
+			set { this.barcodeWidth = value; Invalidate(); }
 		}
 
 		/// <summary>
@@ -387,7 +381,7 @@ namespace ObtaNex.Barcode.Win
 		public float BarcodeHeight
 		{
 			get { return this.barcodeHeight; }
-			set { this.barcodeHeight = value; }
+			set { this.barcodeHeight = value; Invalidate(); }
 		} // BarcodeHeight
 		#endregion
 
