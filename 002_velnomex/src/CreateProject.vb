@@ -31,13 +31,13 @@ Public Class CreateProject
         NUD_height.Value = 54
         cmb_card_type.Items.Add("Single Sided")
         cmb_card_type.Items.Add("Double Sided")
-        txt_datafile_path.Text = "C:/Users/Jalravo/Desktop/Stud_DATA.xlsx"
+        txt_datafile_path.Text = ""
         ' Validation reads excel_file_path, not the text box, so every path change must update
         ' both.
         excel_file_path = txt_datafile_path.Text
-        txt_output_path.Text = "C:/Users/Jalravo/Desktop"
+        txt_output_path.Text = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         output_loc = txt_output_path.Text
-        txt_prj_nm.Text = "tst1"
+        txt_prj_nm.Text = ""
 
         ' A positive ICARD_ID means edit mode. The defaults set above stay in place when no saved
         ' row matches.
@@ -113,7 +113,7 @@ Public Class CreateProject
             cmb_card_type.Focus()
         ElseIf txt_output_path.Text = "" Then
             MsgBox("Please Select Output Location Path", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Warning")
-            cmb_card_type.Focus()
+            txt_output_path.Focus()
         Else
 
             ' A new card (ICARD_ID 0) takes its id from the store; a positive ICARD_ID rewrites that row.

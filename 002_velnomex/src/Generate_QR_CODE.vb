@@ -16,7 +16,7 @@ Public Class Generate_QR_CODE
             ' selected field name only when its box is ticked.
             If DataGridView2.SelectedRows(0).Cells(0).Value = True Then
                 Dim strSQL As String
-                Dim conn As OleDbConnection = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+                Dim conn As OleDbConnection = New OleDbConnection(DataConnection(excel_file_path))
                 strSQL = "select * from " & table_name
                 Dim da As New System.Data.OleDb.OleDbDataAdapter(strSQL, conn)
                 Dim ds As New DataSet()
@@ -43,7 +43,10 @@ Public Class Generate_QR_CODE
         bw.Rotate = Rotate.Rotate270
         bw.Format = ImageFormat.Png
         bw.drawBarcode2ImageFile(Application.StartupPath & "/QR.png")
-        PB_Barcode.Image = Image.FromFile(Application.StartupPath & "/QR.png")
+        If Err.Number <> 0 Then PB_Barcode.Image = Nothing : MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Warning") : Exit Sub
+        Dim img As Image = Image.FromFile(Application.StartupPath & "/QR.png")
+        PB_Barcode.Image = New Bitmap(img)
+        img.Dispose()
 
     End Sub
 
@@ -63,7 +66,7 @@ Public Class Generate_QR_CODE
     Private Sub GET_FIELDS(tbl_nm As String)
 
         Dim strSQL As String
-        Dim conn As OleDbConnection = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim conn As OleDbConnection = New OleDbConnection(DataConnection(excel_file_path))
         strSQL = "select * from " & tbl_nm
         Dim da As New System.Data.OleDb.OleDbDataAdapter(strSQL, conn)
         Dim ds As New DataSet()
@@ -71,6 +74,9 @@ Public Class Generate_QR_CODE
         Dim table As DataTable = ds.Tables(0)
         Dim CheckCol As New DataGridViewCheckBoxColumn
 
+        ' A file read again, or another file, lists its fields afresh.
+        DataGridView2.Columns.Clear()
+        cmb_fields.Items.Clear()
         DataGridView2.Columns.Add(CheckCol)
         CheckCol.HeaderText = "Select"
         CheckCol.Name = "chk1"
@@ -104,28 +110,28 @@ Public Class Generate_QR_CODE
 
             objExcel = New Excel.Application
             Dim info As New FileInfo(excel_file_path)
-            objWorkbook = objExcel.Workbooks.Open(excel_file_path)
-            sheet_nm = objWorkbook.Worksheets(1).Name
-            sheet_nm = sheet_nm + "$"
-            ' The ACE provider names a whole worksheet by its name plus "$" in brackets, e.g.
-            ' "[Sheet1$]"; only the first worksheet is read.
-            table_name = "[" & sheet_nm & "]"
-            ' Excel is opened only to learn the sheet name and is closed and released before OLE
-            ' DB opens the same file.
-            objWorkbook.Close()
-            objExcel.Quit()
-            releaseObject(objExcel)
+            Try
+                objWorkbook = objExcel.Workbooks.Open(excel_file_path)
+                sheet_nm = objWorkbook.Worksheets(1).Name
+                sheet_nm = sheet_nm + If(info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), "", "$")
+                ' The ACE provider names a whole worksheet by its name plus "$" in brackets, e.g.
+                ' "[Sheet1$]", and a .csv file by its name alone; only the first worksheet is read.
+                table_name = "[" & sheet_nm & "]"
+                ' Excel is opened only to learn the sheet name and is closed and released before OLE
+                ' DB opens the same file, also when the file fails to open.
+                objWorkbook.Close()
+            Finally
+                objExcel.Quit()
+                releaseObject(objExcel)
+            End Try
             releaseObject(objWorkbook)
 
             path = info.FullName
-            Dim objConntionn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & path & ";Extended Properties=Excel 12.0;")
+            Dim objConntionn As New System.Data.OleDb.OleDbConnection(DataConnection(path))
             Dim objdaptr As New System.Data.OleDb.OleDbDataAdapter("Select * From [" & sheet_nm & "]", objConntionn)
             Dim objdst As New DataSet()
             objdaptr.Fill(objdst, "[" & sheet_nm & "]")
-            ' An empty sheet leaves the grid bound to whatever it showed before.
-            If objdst.Tables(0).Rows.Count > 0 Then
-                DataGridView1.DataSource = objdst.Tables(0)
-            End If
+            DataGridView1.DataSource = objdst.Tables(0)
         End If
 
     End Sub
@@ -158,7 +164,7 @@ Public Class Generate_QR_CODE
 
     Private Sub GENEREATE_CODE(code As String)
 
-        ' Errors here are not reported to the user.
+        ' A QR.png that can't be written is reported, and the picture is cleared rather than showing the old file.
         On Error Resume Next
 
         Dim bw As QRCode = New QRCode()
@@ -167,6 +173,7 @@ Public Class Generate_QR_CODE
         bw.Rotate = Rotate.Rotate270
         bw.Format = ImageFormat.Png
         bw.drawBarcode2ImageFile(Application.StartupPath & "/QR.png")
+        If Err.Number <> 0 Then PB_Barcode.Image = Nothing : MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Warning") : Exit Sub
         ' Image.FromFile keeps QR.png locked until disposed, so the image is copied into a new
         ' Bitmap and released, letting the next call overwrite the file.
         Dim img As Image = Image.FromFile(Application.StartupPath & "/QR.png")

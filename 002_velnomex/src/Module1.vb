@@ -19,4 +19,13 @@ Module Module1
     Public Function InCardOrder(cards As IO.FileInfo()) As IO.FileInfo()
         Return cards.OrderBy(Function(card) Val(Mid(card.Name, 3))).ToArray()
     End Function
+
+    ''' <summary>
+    ''' The connection string for a data file: the Excel driver on a workbook, whose sheets are the tables
+    ''' "[Sheet$]", or the text driver on a .csv file's folder, where the file is the table named without ".csv".
+    ''' </summary>
+    Public Function DataConnection(file As String) As String
+        If file.EndsWith(".csv", StringComparison.OrdinalIgnoreCase) Then Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & IO.Path.GetDirectoryName(file) & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"";"
+        Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & file & ";Extended Properties=Excel 12.0;"
+    End Function
 End Module

@@ -32,7 +32,7 @@ Public Class show_data
         End If
     End Sub
     Private Sub GET_FIELDS(ByVal tbl_nm As String)
-        Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim myConn = New OleDbConnection(DataConnection(excel_file_path))
         Dim str As String = "select * from " & tbl_nm
         Dim myCommand = New OleDbDataAdapter(str, myConn)
         Dim dtsome = New DataSet
@@ -54,20 +54,23 @@ Public Class show_data
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
             Dim myExcel = New FileInfo(excel_file_path)
-            book1 = refApp.Workbooks.Open(excel_file_path)
-            myText = book1.Worksheets(1).Name
-            ' The OleDb Excel provider names a worksheet table as the sheet name plus "$", and the
-            ' brackets allow spaces in it.
-            myText = myText & "$"
-            table_name = "[" & myText & "]"
-            ' Excel is closed, quit and released here; it is only used to read the first sheet's
-            ' name before OleDb reads the file.
-            book1.Close()
-            refApp.Quit()
-            releaseObject(refApp)
+            Try
+                book1 = refApp.Workbooks.Open(excel_file_path)
+                myText = book1.Worksheets(1).Name
+                ' The OleDb Excel provider names a worksheet table as the sheet name plus "$", and the
+                ' brackets allow spaces in it; a .csv file's table is its name alone.
+                myText = myText & If(excel_file_path.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), "", "$")
+                table_name = "[" & myText & "]"
+                ' Excel is closed, quit and released here, also when the file fails to open; it is
+                ' only used to read the first sheet's name before OleDb reads the file.
+                book1.Close()
+            Finally
+                refApp.Quit()
+                releaseObject(refApp)
+            End Try
             releaseObject(book1)
             Dim Dbstring = myExcel.FullName
-            Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Dbstring & ";Extended Properties=Excel 12.0;")
+            Dim myConn = New OleDbConnection(DataConnection(Dbstring))
 
             Dim myCommand = New OleDbDataAdapter("Select * From [" & myText & "]", myConn)
             Dim dtsome = New DataSet
@@ -86,19 +89,22 @@ Public Class show_data
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
             Dim myExcel = New FileInfo(excel_file_path)
-            book1 = refApp.Workbooks.Open(excel_file_path)
-            myText = book1.Worksheets(1).Name
-            myText = myText & "$"
-            table_name = "[" & myText & "]"
-            book1.Close()
-            refApp.Quit()
-            releaseObject(refApp)
+            Try
+                book1 = refApp.Workbooks.Open(excel_file_path)
+                myText = book1.Worksheets(1).Name
+                myText = myText & If(excel_file_path.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), "", "$")
+                table_name = "[" & myText & "]"
+                book1.Close()
+            Finally
+                refApp.Quit()
+                releaseObject(refApp)
+            End Try
             releaseObject(book1)
             Dim Dbstring = myExcel.FullName
             ' The column name cannot be a parameter, so it is bracketed and joined into the SQL
             ' text.
             field_nm = "[" & field_nm & "] like "
-            Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Dbstring & ";Extended Properties=Excel 12.0;")
+            Dim myConn = New OleDbConnection(DataConnection(Dbstring))
             Dim str = "Select * From [" & myText & "]" & "Where " & field_nm & " ?"
             Dim myCommand = New OleDbDataAdapter(str, myConn)
             ' OleDb binds "?" by position, so the parameter name is not matched. The "%" on both
@@ -140,8 +146,9 @@ Public Class show_data
     End Sub
 
     Private Sub txt_search_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_search.TextChanged
-        ' Runs on every keystroke, and each run starts Excel once to read the sheet name.
-        Search_DB_DATA(cmb_fields.Text)
+        ' Runs on every keystroke once a field is chosen, and each run starts Excel once to read the
+        ' sheet name.
+        If cmb_fields.Text <> "" Then Search_DB_DATA(cmb_fields.Text)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -150,7 +157,7 @@ Public Class show_data
         On Error Resume Next
         imagelayout.rec_no = DataGridView1.CurrentRow.Index
 
-        Dim myConn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim myConn = New OleDbConnection(DataConnection(excel_file_path))
         Dim str As String = "select * from " & table_name
         Dim myCommand = New OleDbDataAdapter(str, myConn)
         Dim dtsome = New DataSet
@@ -170,7 +177,10 @@ Public Class show_data
                 If mycon.GetType.ToString.Contains("PictureBox") Then
                     Dim pict As PictureBox = TryCast(mycon, PictureBox)
                     If pict IsNot Nothing Then
+                        Dim old As Image = pict.Image
                         pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                        ' Only a replaced image is released, with the file it holds open.
+                        If old IsNot Nothing AndAlso pict.Image IsNot old Then old.Dispose()
                     End If
                 End If
             End If
@@ -183,7 +193,10 @@ Public Class show_data
                 If mycon.GetType.ToString.Contains("PictureBox") Then
                     Dim pict As PictureBox = TryCast(mycon, PictureBox)
                     If pict IsNot Nothing Then
+                        Dim old As Image = pict.Image
                         pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                        ' Only a replaced image is released, with the file it holds open.
+                        If old IsNot Nothing AndAlso pict.Image IsNot old Then old.Dispose()
                     End If
                 End If
             End If

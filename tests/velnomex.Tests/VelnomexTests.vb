@@ -12,6 +12,8 @@ Public Class VelnomexTests
     Private Shared ReadOnly Store As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "store", "master_card_Main.csv")
     Private Shared ReadOnly Lines As String() = {"Name,Dept,Photo", "Alice Smith,Sales,a.png", "Bob Jones,IT,b.png", "Cara Lee,HR,c.png"}
     Private ReadOnly Forms As velnomex.My.MyProject.MyForms = velnomex.My.MyProject.Forms
+    Private ReadOnly Said As New List(Of String)
+    Private ReadOnly Tmr As New Timer With {.Interval = 100}
 
     Shared Sub New()
         Directory.CreateDirectory(Dir)
@@ -35,11 +37,24 @@ Public Class VelnomexTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Tmr.Dispose()
         For Each frm In Application.OpenForms.Cast(Of Form)().ToArray()
             frm.Dispose()
         Next
         excel_file_path = ""
         ICARD_ID = 0
+        File.Delete(Path.Combine(Application.StartupPath, "QR.png"))
+    End Sub
+
+    ' Closes each message box (OK) or file dialog (Cancel) that opens, keeping the message; Mono shows both as nested Form classes.
+    Private Sub Dismiss()
+        AddHandler Tmr.Tick, Sub()
+                                 For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().IsNested).ToArray()
+                                     Said.Add(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box))
+                                     box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK" OrElse b.Text = "Cancel").PerformClick()
+                                 Next
+                             End Sub
+        Tmr.Start()
     End Sub
 
     <Theory>
@@ -51,6 +66,14 @@ Public Class VelnomexTests
         Dim cp = Forms.CreateProject
         Assert.False(Forms.Form1.Enabled)
         Assert.Equal("New ID Card Settings|300|86|54", cp.Text & "|" & cp.NUD_resolution.Value & "|" & cp.NUD_width.Value & "|" & cp.NUD_height.Value)
+        ' No name or data file is filled in for the user, and the output folder is the user's own desktop.
+        Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), cp.txt_output_path.Text)
+        Dismiss()
+        cp.btn_create_project.PerformClick()
+        cp.txt_prj_nm.Text = "p1"
+        cp.btn_create_project.PerformClick()
+        Assert.Equal({"Please Enter Project Name", "Please Select Data File"}, Said)
+        Assert.False(Forms.imagelayout.Visible)
         cp.txt_datafile_path.Text = Path.Combine(Dir, file)
         excel_file_path = cp.txt_datafile_path.Text
         cp.txt_output_path.Text = Dir
@@ -72,6 +95,9 @@ Public Class VelnomexTests
             Dim cp = Forms.CreateProject
             Assert.Equal("Edit ID Card Settings|250|90|60|Double Sided|proj7", cp.Text & "|" & cp.NUD_resolution.Value & "|" & cp.NUD_width.Value & "|" & cp.NUD_height.Value & "|" & cp.cmb_card_type.Text & "|" & cp.txt_prj_nm.Text)
             Assert.Equal(Dir, output_loc)
+            ' Escape closes the settings and gives Form1 back.
+            cp.GetType().GetMethod("CreateProject_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cp, {cp, New KeyEventArgs(Keys.Escape)})
+            Assert.True(Forms.Form1.Enabled)
         Finally
             IO.File.WriteAllText(Store, header)
         End Try
@@ -121,12 +147,33 @@ Public Class VelnomexTests
         Assert.Equal(3, CType(g.DataGridView1.DataSource, DataTable).Rows.Count)
         Assert.IsType(Of DataGridViewCheckBoxColumn)(g.DataGridView2.Columns(0))
         Assert.Equal({"Select All", "Name", "Dept", "Photo"}, Enumerable.Range(0, 4).Select(Function(i) g.DataGridView2.Rows(i).Cells(1).Value))
+        ' Upload, then Cancel, reads the same file again: the fields are listed once.
+        Dismiss()
+        g.Button3.PerformClick()
+        Assert.Equal("2 4", g.DataGridView2.ColumnCount & " " & g.DataGridView2.RowCount)
+        Assert.Equal({"Name", "Dept", "Photo"}, g.cmb_fields.Items.Cast(Of String)())
+        ' While another program holds QR.png, the code of the next field can't be written: no code is shown, and the user is told.
+        Dim grid = g.DataGridView2
+        grid.Rows(1).Cells(0).Value = True
+        grid.Rows(2).Cells(0).Value = True
+        grid.CurrentCell = grid.Rows(1).Cells(1)
+        g.Button2.PerformClick()
+        Assert.NotNull(g.PB_Barcode.Image)
+        Using File.Open(Path.Combine(Application.StartupPath, "QR.png"), FileMode.Open, FileAccess.Read, FileShare.Read)
+            grid.CurrentCell = grid.Rows(2).Cells(1)
+            g.Button2.PerformClick()
+        End Using
+        Assert.Null(g.PB_Barcode.Image)
+        Assert.Equal(2, Said.Count)
     End Sub
 
     <Fact>
     Public Sub SearchFindsRowsWhoseFieldContainsTheText()
         excel_file_path = Path.Combine(Dir, "people.xlsx")
         Forms.show_data.Show()
+        ' Text typed before a field is chosen filters nothing.
+        Forms.show_data.txt_search.Text = "A"
+        Assert.Equal("3 Record(s) Found.", Forms.show_data.lbl_tot_records.Text)
         Forms.show_data.cmb_fields.Text = "Dept"
         Forms.show_data.txt_search.Text = "AL"
         Assert.Equal("1 Record(s) Found.", Forms.show_data.lbl_tot_records.Text)
