@@ -286,7 +286,7 @@ Public Class Print_Options
         no_of_col = 1
         no_of_row = 1
         act_wt = min_wt - width
-        act_ht = min_ht - height
+        act_ht = min_ht - 100 - height
 
         ' The first column takes only the card width. Each further column needs the card width
         ' plus a gap, strictly less than the width left. Example: sheet 2490, card 1000, gap 30 mm
@@ -300,8 +300,9 @@ Public Class Print_Options
             End If
         End While
 
-        ' Rows follow the same rule. Example: sheet 3510, card 600, gap 354. The height left is
-        ' 2910, then 1956, 1002 and 48, giving 4 rows.
+        ' Rows follow the same rule below the 100 px top where the first row starts. Example:
+        ' sheet 3510, card 600, gap 354. The height left is 2810, then 1856 and 902, giving 3
+        ' rows, the last ending at 2608; a fourth would end at 3562, past the sheet.
         While act_ht > 0
             If height + h_gap < act_ht Then
                 act_ht = act_ht - (height + h_gap)
@@ -354,6 +355,8 @@ Public Class Print_Options
                     ' becomes 1 after this draw, so the next card moves right.
                     If col_cnt = no_of_row Then
                         main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
+                        gg.Dispose()
+                        main_img.Dispose()
                         main_img = New System.Drawing.Bitmap(min_wt, min_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         ' Every new sheet gets the customer name again, at the same point.
@@ -376,6 +379,10 @@ Public Class Print_Options
         ' The last sheet is always saved. A new sheet is only started when a card arrives, so it
         ' holds at least one card. If the folder has no .jpg files, it carries just the heading.
         main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
+        gg.Dispose()
+        main_img.Dispose()
+        font.Dispose()
+        brush.Dispose()
     End Sub
     ''' <summary>
     ''' This is the same layout as the front, saved with the "B" prefix. A change to one routine
@@ -423,7 +430,7 @@ Public Class Print_Options
         no_of_col = 1
         no_of_row = 1
         act_wt = min_wt - width
-        act_ht = min_ht - height
+        act_ht = min_ht - 100 - height
 
         While act_wt > 0
             If width + w_gap < act_wt Then
@@ -474,6 +481,8 @@ Public Class Print_Options
                     col_cnt = col_cnt + 1
                     If col_cnt = no_of_row Then
                         main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
+                        gg.Dispose()
+                        main_img.Dispose()
                         main_img = New System.Drawing.Bitmap(min_wt, min_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         gg.DrawString(txt_cust_name.Text, font, brush, point)
@@ -491,6 +500,10 @@ Public Class Print_Options
             End If
         Next
         main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
+        gg.Dispose()
+        main_img.Dispose()
+        font.Dispose()
+        brush.Dispose()
     End Sub
 
     Private Sub NUD_custom_width_ValueChanged(sender As System.Object, e As System.EventArgs) Handles NUD_custom_width.ValueChanged

@@ -397,6 +397,7 @@ Partial Class imagelayout
         Me.NUD_font_size.Font = New System.Drawing.Font("Verdana", 11.0!)
         Me.NUD_font_size.Location = New System.Drawing.Point(563, 37)
         Me.NUD_font_size.Maximum = New Decimal(New Integer() {72, 0, 0, 0})
+        Me.NUD_font_size.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.NUD_font_size.Name = "NUD_font_size"
         Me.NUD_font_size.Size = New System.Drawing.Size(41, 25)
         Me.NUD_font_size.TabIndex = 390

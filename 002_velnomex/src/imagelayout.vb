@@ -7,8 +7,8 @@ Imports Microsoft.Office.Interop
 ''' <summary>
 ''' Card layout designer with two faces: panel1 is the front and Panel3 the back, and only one is
 ''' visible at a time. A placed text element is a Panel whose first child is a Label. A placed image
-''' or QR element is a PictureBox. An element's Name holds the spreadsheet column it is bound to,
-''' and every per-record fill looks the value up by that Name.
+''' or QR element is a PictureBox. An element's Name holds the spreadsheet column it is bound to
+''' (a static image's Name its file), and every per-record fill looks the value up by that Name.
 ''' </summary>
 Public Class imagelayout
     ''' <summary>
@@ -329,7 +329,7 @@ Public Class imagelayout
 
     ''' <summary>
     ''' This handler and the font style and size handlers rebuild the same Font from all three
-    ''' footer values, so their logic must stay identical. NUD_font_size spans 0 to 72 and a Font
+    ''' footer values, so their logic must stay identical. NUD_font_size spans 1 to 72, as a Font
     ''' needs a size above 0.
     ''' </summary>
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_font_name.SelectedIndexChanged
@@ -636,9 +636,9 @@ Public Class imagelayout
 
 
                     ' In VB, Name = Nothing is also True for an empty string, and new controls
-                    ' have an empty Name. Any PictureBox never bound through cmb_Fields is redrawn
-                    ' as a QR code here, including QR, static image and unbound dynamic image
-                    ' elements.
+                    ' have an empty Name. Any PictureBox never bound through cmb_Fields and not
+                    ' named by its static image file is redrawn as a QR code here, including QR
+                    ' and unbound dynamic image elements.
                     If (cmb_CODE_Fields.Text = "Select All") And (pic.Name = Nothing) Then
 
                         Dim pictureBox_co As PictureBox = TryCast(ctrl, PictureBox)
@@ -662,7 +662,9 @@ Public Class imagelayout
                         Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
+                            Dim was As Image = pictureBox_co.Image
                             pictureBox_co.Image = Image.FromFile(img_nam)
+                            If pictureBox_co.Image IsNot was Then was.Dispose()
                         End If
 
                     ElseIf pic.Name = Nothing Then
@@ -678,7 +680,9 @@ Public Class imagelayout
                         Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
+                            Dim was As Image = pictureBox_co.Image
                             pictureBox_co.Image = Image.FromFile(img_nam)
+                            If pictureBox_co.Image IsNot was Then was.Dispose()
                         End If
 
                     End If
@@ -700,6 +704,7 @@ Public Class imagelayout
             ' Save without a format gives a new Bitmap the PNG encoding even with a .jpg name.
             ' This "z" file is only an intermediate.
             bmp.Save(path)
+            bmp.Dispose()
 
 
             Dim g As Graphics = Nothing
@@ -722,6 +727,8 @@ Public Class imagelayout
 
 
             g.Dispose()
+            wm_font.Dispose()
+            br2.Dispose()
             ' Front files are numbered from 1, so row idx becomes ID(idx + 1).jpg.
             path = str + "/ID" + (idx + 1).ToString + ".jpg"
             bit.Save(path, Imaging.ImageFormat.Jpeg)
@@ -766,7 +773,9 @@ Public Class imagelayout
                         Dim img_back_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel_back.drawBarcode2ImageFile(img_back_nam)
                         If pictureBox_co_back IsNot Nothing Then
+                            Dim was As Image = pictureBox_co_back.Image
                             pictureBox_co_back.Image = Image.FromFile(img_back_nam)
+                            If pictureBox_co_back.Image IsNot was Then was.Dispose()
                         End If
 
                     ElseIf pictureBox_back.Name = Nothing Then
@@ -782,7 +791,9 @@ Public Class imagelayout
                         Dim img_nam_back As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                         boundLabel_back.drawBarcode2ImageFile(img_nam_back)
                         If pictureBox_co_back IsNot Nothing Then
+                            Dim was As Image = pictureBox_co_back.Image
                             pictureBox_co_back.Image = Image.FromFile(img_nam_back)
+                            If pictureBox_co_back.Image IsNot was Then was.Dispose()
                         End If
 
                     End If
@@ -802,6 +813,7 @@ Public Class imagelayout
             ' to ID3 and the backs are ID2 to ID4. With 1 row the back is ID0.
             Dim path_back As String = str + "/ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + "z.jpg"
             bitmap2.Save(path_back)
+            bitmap2.Dispose()
 
 
             Dim g2 As Graphics = Nothing
@@ -820,6 +832,8 @@ Public Class imagelayout
 
 
             g2.Dispose()
+            font_back.Dispose()
+            br_back.Dispose()
             path_back = str + "/ID" + (idx + xlDs_F.Tables(0).Rows.Count - 1).ToString + ".jpg"
             bit2.Save(path_back, Imaging.ImageFormat.Jpeg)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
@@ -923,7 +937,9 @@ Public Class imagelayout
                             Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                             boundLabel.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
+                                Dim was As Image = pictureBox_co.Image
                                 pictureBox_co.Image = Image.FromFile(img_nam)
+                                If pictureBox_co.Image IsNot was Then was.Dispose()
                             End If
 
                         ElseIf pic.Name = Nothing Then
@@ -940,7 +956,9 @@ Public Class imagelayout
                             System.Console.WriteLine(img_nam)
                             boundLabel.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
+                                Dim was As Image = pictureBox_co.Image
                                 pictureBox_co.Image = Image.FromFile(img_nam)
+                                If pictureBox_co.Image IsNot was Then was.Dispose()
                             End If
 
                         End If
@@ -958,6 +976,7 @@ Public Class imagelayout
             drawChildren(panel1, bmp, Point.Empty)
             Dim path As String = str + "/ID" + (idx + 1).ToString + "z.jpg"
             bmp.Save(path)
+            bmp.Dispose()
 
 
             Dim g As Graphics = Nothing
@@ -976,6 +995,8 @@ Public Class imagelayout
 
 
             g.Dispose()
+            wm_font.Dispose()
+            br2.Dispose()
             path = str + "/ID" + (idx + 1).ToString + ".jpg"
             bit.Save(path, Imaging.ImageFormat.Jpeg)
             Process.lbl_disp_process.Text = "Processed  " & idx + 1 & "  of  " & xlDs_F.Tables(0).Rows.Count
@@ -1276,8 +1297,8 @@ Public Class imagelayout
 
 
     ''' <summary>
-    ''' Static image element. Its Name stays empty, which the generation methods take as a QR
-    ''' element.
+    ''' Static image element. A chosen file names it, so no column fills it and the generation
+    ''' methods, which take an empty Name for a QR element, leave its image.
     ''' </summary>
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
         Dim boundLabel As New PictureBox()
@@ -1303,6 +1324,7 @@ Public Class imagelayout
                                              .Filter = "Jpg files (*.jpg)|*.jpg|png Files (*.png)|*.png|bmp Files (*.bmp)|*bmp"}
         If OFD.ShowDialog(Me) = DialogResult.OK Then
             boundLabel.Image = Image.FromFile(OFD.FileName)
+            boundLabel.Name = OFD.FileName
             boundLabel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         End If
 
@@ -1312,14 +1334,12 @@ Public Class imagelayout
     End Sub
 
     ''' <summary>
-    ''' Maps the chosen text to the ContentAlignment of the same name.
+    ''' Maps the chosen text to the ContentAlignment of the same name. The element's binding Name
+    ''' stays the same.
     ''' </summary>
     Private Sub cmb_text_align_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_text_align.SelectedIndexChanged
         If active_ctrl = True Then
             If active_new_ctrl.GetType.ToString.Contains("Panel") Then
-                ' Changing alignment also renames the element to cmb_Fields.Text, which rebinds it
-                ' to the column shown there. A blank combo unbinds it.
-                active_new_ctrl.Name = cmb_Fields.Text
                 Dim pnl As Panel = TryCast(active_new_ctrl, Panel)
                 Dim lbl As Label = pnl.Controls.Item(0)
                 If cmb_text_align.Text = "TopLeft" Then
@@ -1342,7 +1362,8 @@ Public Class imagelayout
                     lbl.TextAlign = ContentAlignment.BottomRight
                 End If
                 ' The label is sized to the panel less 5 pixels so that alignment has room to act.
-                ' Its AutoSize setting from creation still applies.
+                ' AutoSize from creation is turned off, or it would size the label to its text.
+                lbl.AutoSize = False
                 lbl.Height = pnl.Height - 5
                 lbl.Width = pnl.Width - 5
             End If

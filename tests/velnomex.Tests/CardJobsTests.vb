@@ -48,10 +48,12 @@ Public Class CardJobsTests
         File.Delete(Path.Combine(Application.StartupPath, "QR.png"))
     End Sub
 
-    Private Sub Answer(button As String)
+    ' A file dialog takes the file in its name box first.
+    Private Sub Answer(button As String, Optional file As String = Nothing)
         AddHandler Tmr.Tick, Sub()
                                  For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().IsNested).ToArray()
                                      Said.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(box))
+                                     If file IsNot Nothing Then box.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
                                      box.Controls.OfType(Of Button)().First(Function(b) b.Text.Contains(button)).PerformClick()
                                  Next
                              End Sub
@@ -99,6 +101,11 @@ Public Class CardJobsTests
         Dim lay = Designer("Single Sided")
         Dim txt = Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
         Dim pic = Place(lay, "ToolStripMenuItem2_Click", "Photo", 600, 20)
+        ' A static image chosen from a file; the Name text is realigned while the field combo shows Photo.
+        Answer("Open", Rows(2)(2))
+        Dim still = Place(lay, "ToolStripMenuItem1_Click", Nothing, 760, 20)
+        active_new_ctrl = txt
+        lay.cmb_text_align.SelectedItem = "MiddleLeft"
         Dim qr = Place(lay, "Label8_Click", Nothing, 300, 300)
         lay.cmb_CODE_Fields.SelectedItem = code
         Dim want = Function(r As String()) If(code = "Name", r(0), vbNewLine & String.Join(vbNewLine, r))
@@ -108,13 +115,16 @@ Public Class CardJobsTests
         For i = 0 To 2
             Using card As New Bitmap(Path.Combine(Dir, "p/cards/ID" & i + 1 & ".jpg"))
                 Assert.Equal(want(Rows(i)), Decode(card))
-                Dim c = card.GetPixel(pic.Left + 70, pic.Top + 80)
-                Assert.True(Math.Abs(CInt(c.G) - Tints(i).G) + Math.Abs(CInt(c.B) - Tints(i).B) < 40, c.ToString)
+                For Each t In {(pic, Tints(i)), (still, Tints(2))}
+                    Dim c = card.GetPixel(t.Item1.Left + 70, t.Item1.Top + 80)
+                    Assert.True(Math.Abs(CInt(c.G) - t.Item2.G) + Math.Abs(CInt(c.B) - t.Item2.B) < 40, c.ToString)
+                Next
                 inks.Add(Count(card, txt.Bounds, Function(p) p.GetBrightness() < 0.4))
                 Assert.InRange(Count(card, New Rectangle(80, 250, 400, 25), Function(p) p.R > 180 AndAlso p.G < 150 AndAlso p.B < 150), 300, 10000)
             End Using
         Next
         Assert.True(inks.Min() > 30 AndAlso inks.Distinct().Count() = 3, String.Join(",", inks))
+        Assert.Equal(Rows(2)(0), txt.Controls(0).Text)
     End Sub
 
     <Theory, InlineData("Single Sided", 4, "F1", "F1"), InlineData("Double Sided", 7, "F2 B2", "F1 F2 B1 B2")>
@@ -125,7 +135,7 @@ Public Class CardJobsTests
         lay.Button3.PerformClick()
         Dim po = Forms.Print_Options
         po.cmb_papersize.SelectedIndex = size
-        If size = 7 Then po.NUD_custom_width.Value = 8 : po.NUD_custom_height.Value = 5
+        If size = 7 Then po.NUD_custom_width.Value = 8 : po.NUD_custom_height.Value = 5 : po.NUD_height_gap.Value = 15
         po.NUD_width_gap.Value = 5
         po.txt_cust_name.Text = "ACME"
         Dim lbl = Forms.Process.lbl_disp_process, seen As New List(Of String)
@@ -135,7 +145,8 @@ Public Class CardJobsTests
         Assert.Equal({"Process Finished"}, Said)
         Assert.Equal({"", "Processed  1  of  3", "Processed  2  of  3", "Processed  3  of  3"}, seen.Distinct())
         Assert.Equal(sheets, String.Join(" ", Directory.GetFiles(Path.Combine(Dir, "p"), "*.jpg").Select(Function(n) Path.GetFileNameWithoutExtension(n)).OrderBy(Function(n) n(0) = "B"c).ThenBy(Function(n) n)))
-        ' A4 at 300 DPI holds 2 x 3 cards of 1016 x 638 px with 30 mm gaps; 8 x 5 inches with a 5 mm gap holds 2 x 1.
+        ' A4 at 300 DPI holds 2 x 3 cards of 1016 x 638 px with 30 mm gaps; 8 x 5 inches with 5 and 15 mm gaps holds 2 x 1,
+        ' as a second row would start at y 915 and end past 1500.
         For Each s In lastSheets.Split(" "c)
             Using sheet As New Bitmap(Path.Combine(Dir, "p", s & ".jpg"))
                 Dim filled = Function(x As Integer, y As Integer) sheet.GetPixel(x, y).A = 255

@@ -51,6 +51,10 @@ Public Class ControlHandlerTests
         Assert.Equal(8, Grips().Length)
         lay.NUD_font_size.Value = 20
         Assert.Equal(20.0F, el.Controls(0).Font.Size)
+        ' The down arrow stops at the least size a Font takes.
+        lay.NUD_font_size.Value = 1
+        lay.NUD_font_size.DownButton()
+        Assert.Equal(1.0F, el.Controls(0).Font.Size)
         Run("Button2_Click")
         Assert.Empty(Grips())
     End Sub
