@@ -113,9 +113,9 @@ Public Class Generate_QR_CODE
             Try
                 objWorkbook = objExcel.Workbooks.Open(excel_file_path)
                 sheet_nm = objWorkbook.Worksheets(1).Name
-                sheet_nm = sheet_nm + If(info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), "", "$")
+                sheet_nm = sheet_nm + If(info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
                 ' The ACE provider names a whole worksheet by its name plus "$" in brackets, e.g.
-                ' "[Sheet1$]", and a .csv file by its name alone; only the first worksheet is read.
+                ' "[Sheet1$]", and a .csv file by its file name; only the first worksheet is read.
                 table_name = "[" & sheet_nm & "]"
                 ' Excel is opened only to learn the sheet name and is closed and released before OLE
                 ' DB opens the same file, also when the file fails to open.

@@ -22,7 +22,7 @@ Module Module1
 
     ''' <summary>
     ''' The connection string for a data file: the Excel driver on a workbook, whose sheets are the tables
-    ''' "[Sheet$]", or the text driver on a .csv file's folder, where the file is the table named without ".csv".
+    ''' "[Sheet$]", or the text driver on a .csv file's folder, where the file is the table "[name.csv]".
     ''' </summary>
     Public Function DataConnection(file As String) As String
         If file.EndsWith(".csv", StringComparison.OrdinalIgnoreCase) Then Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & IO.Path.GetDirectoryName(file) & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"";"

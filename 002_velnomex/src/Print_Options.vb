@@ -169,7 +169,9 @@ Public Class Print_Options
                 ElseIf cnt_h Mod 2 = 1 And cnt_h > 0 Then   '*****gives the horizantal width(no of image per column).
                     w = w + x
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                Using card As System.Drawing.Image = System.Drawing.Image.FromFile(path + "/" + f.Name)
+                    gg.DrawImage(card, w, h, width, height) '****(loading,left,top,width,height)
+                End Using
                 cnt_h = cnt_h + 1
             End If
             ' Every file adds half a row, including files that are not .jpg. Two files fill one
@@ -220,7 +222,9 @@ Public Class Print_Options
                 ElseIf cnt_h Mod 2 = 1 And cnt_h > 0 Then   '*****gives the horizantal width(no of image per column).
                     w = w + x
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                Using card As System.Drawing.Image = System.Drawing.Image.FromFile(path + "/" + f.Name)
+                    gg.DrawImage(card, w, h, width, height) '****(loading,left,top,width,height)
+                End Using
                 cnt_h = cnt_h + 1
             End If
             row = row + 0.5                                '***Gives the total number of rows
@@ -372,7 +376,9 @@ Public Class Print_Options
                     ' here in pixels.
                     w = w + img_wt + Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4               '**moves right by one image width plus the gap.
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height) '****(loading,left,top,width,height)
+                Using card As System.Drawing.Image = System.Drawing.Image.FromFile(path + "/" + f.Name)
+                    gg.DrawImage(card, w, h, width, height) '****(loading,left,top,width,height)
+                End Using
                 cnt = cnt + 1
             End If
         Next
@@ -495,7 +501,9 @@ Public Class Print_Options
                 ElseIf cnt Mod no_of_col <> 0 And cnt > 0 Then
                     w = w + img_wt + Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4
                 End If
-                gg.DrawImage(System.Drawing.Image.FromFile(path + "/" + f.Name), w, h, width, height)
+                Using card As System.Drawing.Image = System.Drawing.Image.FromFile(path + "/" + f.Name)
+                    gg.DrawImage(card, w, h, width, height)
+                End Using
                 cnt = cnt + 1
             End If
         Next

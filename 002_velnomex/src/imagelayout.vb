@@ -122,7 +122,7 @@ Public Class imagelayout
 
         ' No HDR setting is given, so the ACE provider's default applies: the first sheet row is
         ' read as headers and column names come from that row.
-        Dim xlConn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim xlConn As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
         Dim xlCmd As String = "select * from " + tbl_nm
         Dim xlDa As New System.Data.OleDb.OleDbDataAdapter(xlCmd, xlConn)
         Dim xlDs As New System.Data.DataSet
@@ -151,9 +151,9 @@ Public Class imagelayout
             Dim file_info As System.IO.FileInfo = New System.IO.FileInfo(excel_file_path)
             Dim xbook = app.Workbooks.Open(excel_file_path)
             ' Only the first worksheet is used. Appending "$" and bracketing turns a sheet named
-            ' Sheet1 into the OLE DB table [Sheet1$].
+            ' Sheet1 into the OLE DB table [Sheet1$]; a .csv file's table is its file name.
             Dim sheet_name As String = xbook.Worksheets(1).Name
-            sheet_name += "$"
+            sheet_name += If(file_info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
             table_name = "[" + sheet_name + "]"
 
             ' The workbook is closed and Excel quit before the OLE DB read, so the interop
@@ -168,7 +168,7 @@ Public Class imagelayout
             Dim MyCommand As System.Data.OleDb.OleDbDataAdapter
             Dim MyData As System.Data.OleDb.OleDbDataReader
 
-            MyConn = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & conStr & ";Extended Properties=Excel 12.0;")
+            MyConn = New System.Data.OleDb.OleDbConnection(DataConnection(conStr))
 
 
             MyCommand = New System.Data.OleDb.OleDbDataAdapter("Select * From " + table_name, MyConn)
@@ -253,7 +253,7 @@ Public Class imagelayout
     ''' </summary>
     Private Sub cmb_Fields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_Fields.SelectedIndexChanged
         If active_ctrl = True Then
-            Dim xlConn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+            Dim xlConn As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
             Dim xlCmd As String = "select * from " + table_name
             Dim textch As TextBox = TryCast(active_new_ctrl, TextBox)
             ' Element kinds are told apart by type name text, not by type. A PictureBox type name
@@ -601,7 +601,7 @@ Public Class imagelayout
         If (Not System.IO.Directory.Exists(str)) Then
             System.IO.Directory.CreateDirectory(str)
         End If
-        Dim xlConn_F As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim xlConn_F As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
         Dim xlCmd_F As String = "select * from " + table_name
         Dim xlDa_F As New System.Data.OleDb.OleDbDataAdapter(xlCmd_F, xlConn_F)
         Dim xlDs_F As New System.Data.DataSet
@@ -896,7 +896,7 @@ Public Class imagelayout
         If (Not System.IO.Directory.Exists(str)) Then
             System.IO.Directory.CreateDirectory(str)
         End If
-        Dim xlConn_F As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+        Dim xlConn_F As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
         Dim xlCmd_F As String = "select * from " + table_name
         Dim xlDa_F As New System.Data.OleDb.OleDbDataAdapter(xlCmd_F, xlConn_F)
         Dim xlDs_F As New System.Data.DataSet
@@ -1093,7 +1093,9 @@ Public Class imagelayout
                     marg_gap = marg_gap + space_width
                 End If
 
-                g.DrawImage(Image.FromFile(path + "/" + file.Name), marg_gap, space_hgt, img_len, this_width)
+                Using card As System.Drawing.Image = Image.FromFile(path + "/" + file.Name)
+                    g.DrawImage(card, marg_gap, space_hgt, img_len, this_width)
+                End Using
 
                 index = index + 1
 
@@ -1174,7 +1176,7 @@ Public Class imagelayout
             rec_no += 1
         Else
             ' The whole sheet is reread on every step and both faces are refilled from row rec_no.
-            Dim xlConn_R As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+            Dim xlConn_R As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
             Dim xlCmd_R As String = "select * from " + table_name
             Dim xlDa_R As New System.Data.OleDb.OleDbDataAdapter(xlCmd_R, xlConn_R)
             Dim xlDs_R As New System.Data.DataSet
@@ -1230,7 +1232,7 @@ Public Class imagelayout
             MsgBox("Last Record")
             rec_no -= 1
         Else
-            Dim xlConn_R As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+            Dim xlConn_R As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
             Dim xlCmd_R As String = "select * from " + table_name
             Dim xlDa_R As New System.Data.OleDb.OleDbDataAdapter(xlCmd_R, xlConn_R)
             Dim xlDs_R As New System.Data.DataSet
@@ -1552,7 +1554,7 @@ Public Class imagelayout
     ''' </summary>
     Private Sub cmb_CODE_Fields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_CODE_Fields.SelectedIndexChanged
         If active_ctrl = True Then
-            Dim xlConn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & excel_file_path & ";Extended Properties=Excel 12.0;")
+            Dim xlConn As New System.Data.OleDb.OleDbConnection(DataConnection(excel_file_path))
             Dim xlCmd As String = "select * from " + table_name
             If cmb_CODE_Fields.Text = "Select All" Then
                 If active_new_ctrl.GetType().ToString.Contains("PictureBox") Then

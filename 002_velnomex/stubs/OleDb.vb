@@ -109,9 +109,9 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
-        ''' <summary>The workbook or csv file itself, or table.csv when the source is a folder.</summary>
+        ''' <summary>The workbook or csv file itself, or table.csv (a table may be named with its .csv) in a folder.</summary>
         Friend Shared Function SheetFile(src As String, sheet As String) As String
-            Return If(IO.Directory.Exists(src), IO.Path.Combine(src, sheet & ".csv"), src)
+            Return If(IO.Directory.Exists(src), IO.Path.Combine(src, If(sheet.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), sheet, sheet & ".csv")), src)
         End Function
 
         Friend Shared Function OpenBook(path As String) As IExcelDataReader
