@@ -21,6 +21,9 @@ Public Class CardJobsTests
     Private ReadOnly Tmr As New Timer With {.Interval = 100}
 
     Shared Sub New()
+        ' Mono's file dialog reopens the last folder kept in ~/.mono/mwf_config and hangs when that folder has since been deleted
+        ' (an earlier clone's bin); its saved state is dropped here.
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")?.GetMethod("RemoveClass").Invoke(Nothing, {"FileDialog"})
         Directory.CreateDirectory(Dir)
         File.WriteAllLines(Path.Combine(Dir, "people.csv"), {"Name,Dept,Photo"}.Concat(Rows.Select(Function(r) String.Join(",", r))))
         For i = 0 To 2
