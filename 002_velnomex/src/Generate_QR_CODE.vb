@@ -113,7 +113,7 @@ Public Class Generate_QR_CODE
             Try
                 objWorkbook = objExcel.Workbooks.Open(excel_file_path)
                 sheet_nm = objWorkbook.Worksheets(1).Name
-                sheet_nm = sheet_nm + If(info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
+                sheet_nm = sheet_nm + SheetSuffix(excel_file_path)
                 ' The ACE provider names a whole worksheet by its name plus "$" in brackets, e.g.
                 ' "[Sheet1$]", and a .csv file by its file name; only the first worksheet is read.
                 table_name = "[" & sheet_nm & "]"

@@ -25,7 +25,12 @@ Module Module1
     ''' "[Sheet$]", or the text driver on a .csv file's folder, where the file is the table "[name.csv]".
     ''' </summary>
     Public Function DataConnection(file As String) As String
-        If file.EndsWith(".csv", StringComparison.OrdinalIgnoreCase) Then Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & IO.Path.GetDirectoryName(file) & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"";"
+        If SheetSuffix(file) = ".csv" Then Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & IO.Path.GetDirectoryName(file) & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"";"
         Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & file & ";Extended Properties=Excel 12.0;"
+    End Function
+
+    ''' <summary>What follows the first sheet's name in its OLE DB table: "$" for a workbook, ".csv" for a .csv file.</summary>
+    Public Function SheetSuffix(file As String) As String
+        Return If(file.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
     End Function
 End Module

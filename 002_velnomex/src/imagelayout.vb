@@ -153,7 +153,7 @@ Public Class imagelayout
             ' Only the first worksheet is used. Appending "$" and bracketing turns a sheet named
             ' Sheet1 into the OLE DB table [Sheet1$]; a .csv file's table is its file name.
             Dim sheet_name As String = xbook.Worksheets(1).Name
-            sheet_name += If(file_info.Extension.Equals(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
+            sheet_name += SheetSuffix(excel_file_path)
             table_name = "[" + sheet_name + "]"
 
             ' The workbook is closed and Excel quit before the OLE DB read, so the interop

@@ -59,7 +59,7 @@ Public Class show_data
                 myText = book1.Worksheets(1).Name
                 ' The OleDb Excel provider names a worksheet table as the sheet name plus "$", and the
                 ' brackets allow spaces in it; a .csv file's table is its file name.
-                myText = myText & If(excel_file_path.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
+                myText = myText & SheetSuffix(excel_file_path)
                 table_name = "[" & myText & "]"
                 ' Excel is closed, quit and released here, also when the file fails to open; it is
                 ' only used to read the first sheet's name before OleDb reads the file.
@@ -92,7 +92,7 @@ Public Class show_data
             Try
                 book1 = refApp.Workbooks.Open(excel_file_path)
                 myText = book1.Worksheets(1).Name
-                myText = myText & If(excel_file_path.EndsWith(".csv", StringComparison.OrdinalIgnoreCase), ".csv", "$")
+                myText = myText & SheetSuffix(excel_file_path)
                 table_name = "[" & myText & "]"
                 book1.Close()
             Finally
