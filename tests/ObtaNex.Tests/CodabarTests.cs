@@ -38,7 +38,7 @@ namespace ObtaNex.Tests
         public void TranslateSkipsACharacterOutsideTheSet()
         {
             Codabar.CodabarEncoder encoder = new Codabar.CodabarEncoder();
-            ag.BarElement[] plain = encoder.translate(new int[] { '1', '2' }), skipped = encoder.translate(new int[] { '1', 'X', '2' });
+            Elements.BarElement[] plain = encoder.translate(new int[] { '1', '2' }), skipped = encoder.translate(new int[] { '1', 'X', '2' });
             for (int i = 0; i < plain.Length; i++) Assert.Equal(plain[i].getModuleWidth(), skipped[i].getModuleWidth());
         }
     }

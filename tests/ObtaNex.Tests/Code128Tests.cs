@@ -1,5 +1,5 @@
 using System.Drawing;
-using D;
+using Filtering;
 using ObtaNex.Barcode;
 using Xunit;
 using ZXing;

@@ -1,6 +1,6 @@
 using System.Drawing;
-using A;
-using ag;
+using Rendering;
+using Elements;
 using BarcodeDefinitions;
 using ObtaNex.Barcode;
 using Xunit;

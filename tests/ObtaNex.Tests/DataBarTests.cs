@@ -49,7 +49,7 @@ namespace ObtaNex.Tests
         {
             // 2001234567890: left pair 441084, outside character 276 = group 2, odd value 11 in
             // 10 modules (1 3 1 5), even value 5 in 6 modules (1 3 1 1).
-            int[] widths = BarcodeSymbologies.A.getSymbolElementWidths("02001234567890".Select(c => (int)c).ToArray());
+            int[] widths = DataBar.DataBarWidths.getSymbolElementWidths("02001234567890".Select(c => (int)c).ToArray());
             Assert.Equal(new[] {1, 1, 3, 3, 1, 1, 5, 1}, widths.Take(8));
         }
 

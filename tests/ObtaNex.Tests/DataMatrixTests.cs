@@ -30,9 +30,9 @@ namespace ObtaNex.Tests
         static string Codewords(string data, int mode = 0, int fnc1 = 0)
         {
             DataMatrixEncoding.DataMatrixEncoder encoder = new DataMatrixEncoding.DataMatrixEncoder();
-            encoder.configure(new A.BarcodeRenderer { dataMode = mode, fnc1Mode = fnc1 });
+            encoder.configure(new Rendering.BarcodeRenderer { dataMode = mode, fnc1Mode = fnc1 });
             SymbolInfo symbol;
-            return encoder.toCodewords(new D.CodewordFilter(data, true, null, false).getMsgValSeq(), out symbol);
+            return encoder.toCodewords(new Filtering.CodewordFilter(data, true, null, false).getMsgValSeq(), out symbol);
         }
 
         static Result Draw(DataMatrix d)

@@ -69,7 +69,7 @@ namespace ObtaNex.Tests
         [InlineData("12345X70")]
         public void Ean8TranslateSkipsANonDigit(string values)
         {
-            Assert.Equal(67, new Codewords.EightDigitEncoder().translate(System.Array.ConvertAll(values.ToCharArray(), c => (int)c)).Length);
+            Assert.Equal(67, new EanUpc.Ean8Encoder().translate(System.Array.ConvertAll(values.ToCharArray(), c => (int)c)).Length);
         }
     }
 }

@@ -43,7 +43,7 @@ namespace ObtaNex.Tests
         static string Bits(string data, int mode, int version)
         {
             Segments.SegmentEncoder encoder = new Segments.SegmentEncoder { sysMode = mode, version = version };
-            encoder.processMessage(new D.CodewordFilter(data, false, null, false));
+            encoder.processMessage(new Filtering.CodewordFilter(data, false, null, false));
             return string.Join(" ", encoder.getValues().Select(c => c.ToString("X2")));
         }
 

@@ -1,7 +1,7 @@
 using System;
 using System.Drawing;
 using System.Linq;
-using D;
+using Filtering;
 using ObtaNex.Barcode;
 using OptionalChecksum;
 using Xunit;
@@ -17,7 +17,7 @@ namespace ObtaNex.Tests
                 return Read.Row(b, 0);
         }
 
-        static string Text(aa.EncodingDefaults e, string code, bool showCheck)
+        static string Text(Encoders.EncodingDefaults e, string code, bool showCheck)
         {
             e.hq = showCheck;
             return e.convertToHRI(new CodewordFilter(code, false, null, false).getMsgValSeq(), true)[0].textStr;
@@ -60,8 +60,8 @@ namespace ObtaNex.Tests
         [Fact]
         public void CheckDigitRulesAndText()
         {
-            Assert.Equal("610", Text(new HriConverter(), "6", true));
-            Assert.Equal("6106", Text(new OptionalChecksumEncoder(), "6", true));
+            Assert.Equal("610", Text(new Msi11Encoder(), "6", true));
+            Assert.Equal("6106", Text(new Msi1110Encoder(), "6", true));
             Assert.Equal("1234560", Text(new Msi1010Encoder(), "1234560", false));
             Assert.Equal("123456097", Text(new Msi1010Encoder(), "1234560", true));
             Assert.Equal("12.345 678.901 6", Text(new IdentcodeEncoder(), "12345678901", true));

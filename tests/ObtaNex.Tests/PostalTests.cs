@@ -1,7 +1,7 @@
 using System.Drawing;
 using System.Linq;
-using A;
-using ag;
+using Rendering;
+using Elements;
 using BarcodeDefinitions;
 using ObtaNex.Barcode;
 using Xunit;

@@ -1,6 +1,6 @@
-using aa;
-using ag;
-using D;
+using Encoders;
+using Elements;
+using Filtering;
 namespace Codabar
 {
 	/// <summary>
@@ -159,7 +159,7 @@ namespace Codabar
 			array[0] = new TextPlacement();
 			// The human-readable text leaves out anything validate rejects, including start and
 			// stop letters.
-			array[0].textStr = f.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
+			array[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
 			array[0].distanceY = this.hr;
 			return array;
 		}

@@ -1,7 +1,7 @@
 using System.Collections.Generic;
-using aa;
-using ag;
-using D;
+using Encoders;
+using Elements;
+using Filtering;
 namespace Code128Encoding
 {
 	/// <summary>
@@ -29,7 +29,7 @@ namespace Code128Encoding
 			if (cw == null) return null;
 			int sum = cw[0];
 			for (int i = 1; i < cw.Length; i++) sum += i * cw[i];
-			return f.CodewordConverter.appendChecksum(cw, sum % 103);
+			return Conversion.CodewordConverter.appendChecksum(cw, sum % 103);
 		}
 		/// <summary>Codewords of one fixed set: start 103 (A), 104 (B) or 105 (C, digit pairs).</summary>
 		protected static int[] encodeInSet(int start, int[] values)

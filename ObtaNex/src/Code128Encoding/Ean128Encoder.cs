@@ -1,4 +1,4 @@
-using D;
+using Filtering;
 namespace Code128Encoding
 {
 	/// <summary>

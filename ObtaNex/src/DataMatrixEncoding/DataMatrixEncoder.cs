@@ -1,10 +1,10 @@
 using System;
 using System.Reflection;
 using System.Text;
-using aa;
-using ag;
+using Encoders;
+using Elements;
 using BarcodeDefinitions;
-using D;
+using Filtering;
 using ZXing;
 using ZXing.Datamatrix.Encoder;
 
@@ -30,7 +30,7 @@ namespace DataMatrixEncoding
 			this.hd = BarcodeConstants.DATAMATRIX;
 		}
 
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			dataMode = r.dataMode;
 			formatMode = r.formatMode;

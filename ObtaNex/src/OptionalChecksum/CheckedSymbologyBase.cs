@@ -1,7 +1,7 @@
 using System.Collections.Generic;
-using aa;
-using ag;
-using f;
+using Encoders;
+using Elements;
+using Conversion;
 namespace OptionalChecksum
 {
 	/// <summary>
@@ -12,7 +12,7 @@ namespace OptionalChecksum
 	internal class CheckedSymbologyBase : EncodingDefaults
 	{
 		protected float wide = 2;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			this.wide = r.n;
 		}

@@ -1,6 +1,6 @@
 using System.Text;
-using ag;
-using D;
+using Elements;
+using Filtering;
 namespace OptionalChecksum
 {
 	/// <summary>
@@ -16,9 +16,9 @@ namespace OptionalChecksum
 		public IdentcodeEncoder()
 		{
 			this.hd = 20;
-			this.ht = aa.EncodingDefaults.hc;
+			this.ht = Encoders.EncodingDefaults.hc;
 		}
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			base.configure(r);
 			this.itf.configure(r);
@@ -40,7 +40,7 @@ namespace OptionalChecksum
 		{
 			int sum = 0;
 			for (int i = 0; i < v.Length; i++) sum += (v[i] - '0') * (i % 2 == 0 ? 4 : 9);
-			return f.CodewordConverter.appendChecksum(v, '0' + (10 - sum % 10) % 10);
+			return Conversion.CodewordConverter.appendChecksum(v, '0' + (10 - sum % 10) % 10);
 		}
 		public override BarElement[] translate(int[] codewordSeq)
 		{

@@ -6,7 +6,7 @@ namespace OptionalChecksum
 		public Msi1010Encoder()
 		{
 			this.hd = 34;
-			this.ht = aa.EncodingDefaults.hc;
+			this.ht = Encoders.EncodingDefaults.hc;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{

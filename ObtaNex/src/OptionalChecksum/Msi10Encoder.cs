@@ -6,7 +6,7 @@ namespace OptionalChecksum
 		public Msi10Encoder()
 		{
 			this.hd = 32;
-			this.ht = aa.EncodingDefaults.hc;
+			this.ht = Encoders.EncodingDefaults.hc;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{

@@ -6,7 +6,7 @@ namespace OptionalChecksum
 		public MsiEncoder()
 		{
 			this.hd = 31;
-			this.ht = aa.EncodingDefaults.hc;
+			this.ht = Encoders.EncodingDefaults.hc;
 		}
 	}
 }

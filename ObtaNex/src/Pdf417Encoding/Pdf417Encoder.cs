@@ -1,10 +1,10 @@
 using System;
 using System.Reflection;
 using System.Text;
-using aa;
-using ag;
+using Encoders;
+using Elements;
 using BarcodeDefinitions;
-using D;
+using Filtering;
 using ZXing.PDF417;
 
 namespace Pdf417Encoding
@@ -28,7 +28,7 @@ namespace Pdf417Encoding
 			this.hd = BarcodeConstants.PDF417;
 		}
 
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			dataMode = r.dataMode;
 			ecl = r.ecl;

@@ -1,6 +1,6 @@
-using aa;
-using ag;
-using D;
+using Encoders;
+using Elements;
+using Filtering;
 namespace Postal
 {
 	/// <summary>
@@ -13,7 +13,7 @@ namespace Postal
 	{
 		protected float ratio = 0.4f;
 		protected bool fourState;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			this.ratio = r.shortTallRatio;
 		}

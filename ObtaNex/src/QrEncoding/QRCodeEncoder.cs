@@ -1,9 +1,9 @@
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
-using aa;
-using ag;
-using D;
+using Encoders;
+using Elements;
+using Filtering;
 using Segments;
 using BarcodeDefinitions;
 using ZXing.Common;
@@ -24,7 +24,7 @@ namespace QrEncoding
 		private bool structuredAppend, utf8;
 		private ErrorCorrectionLevel ecl;
 		private QrVersion symbolVersion;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			mode = r.dataMode;
 			version = r.version;
@@ -54,7 +54,7 @@ namespace QrEncoding
 			if (fnc1 == 2)
 			{
 				// The application indicator leads the data: two digits, or a letter as its code + 100.
-				if (v.Length > 1 && KanjiEncoder.isEncodable(v[0]) && KanjiEncoder.isEncodable(v[1])) application = (v[0] - '0') * 10 + v[1] - '0';
+				if (v.Length > 1 && NumericSegmentEncoder.isEncodable(v[0]) && NumericSegmentEncoder.isEncodable(v[1])) application = (v[0] - '0') * 10 + v[1] - '0';
 				else if (v.Length > 0 && v[0] < 128 && char.IsLetter((char)v[0])) application = v[0] + 100;
 				else return null;
 				v = v.Skip(application < 100 ? 2 : 1).ToArray();
@@ -121,8 +121,8 @@ namespace QrEncoding
 			switch (m)
 			{
 				case 1: return AlphanumericSegmentEncoder.isAlphanumericCodeword(c) ? (fnc1 != 0 && c == '%' ? 66 : 33) : -1;
-				case 3: return KanjiEncoder.isEncodable(c) ? 20 : -1;
-				case 4: return ByteEncoder.isEncodable(c) ? 78 : -1;
+				case 3: return NumericSegmentEncoder.isEncodable(c) ? 20 : -1;
+				case 4: return KanjiSegmentEncoder.isEncodable(c) ? 78 : -1;
 			}
 			return !utf8 || c < 0x80 || CodewordFilter.isFunctionCharacter(c) ? 48 : c < 0x800 || char.IsSurrogate((char)c) ? 96 : 144;
 		}
@@ -192,12 +192,12 @@ namespace QrEncoding
 			else if (m == 3)
 			{
 				b.assign(length, countBits);
-				KanjiEncoder.encode(v, start, length, b);
+				NumericSegmentEncoder.encode(v, start, length, b);
 			}
 			else if (m == 4)
 			{
 				b.assign(length, countBits);
-				ByteEncoder.encode(v, start, length, b);
+				KanjiSegmentEncoder.encode(v, start, length, b);
 			}
 			else
 			{

@@ -1,6 +1,6 @@
-using ag;
-using D;
-using aa;
+using Elements;
+using Filtering;
+using Encoders;
 namespace Segments
 {
 	internal class ByteSegmentEncoder

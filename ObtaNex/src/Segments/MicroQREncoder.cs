@@ -1,6 +1,6 @@
-using aa;
-using ag;
-using D;
+using Encoders;
+using Elements;
+using Filtering;
 using ZXing.Common.ReedSolomon;
 using ZXing.QrCode.Internal;
 namespace Segments
@@ -18,7 +18,7 @@ namespace Segments
 		/// <summary>The Micro QR masks 00 to 11 are QR masks 1, 4, 6 and 7.</summary>
 		private static int[] masks = { 1, 4, 6, 7 };
 		private int mode, version;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			mode = r.dataMode;
 			version = r.version;
@@ -38,17 +38,17 @@ namespace Segments
 			{
 				case 1: return AlphanumericSegmentEncoder.isAlphanumericCodeword(v);
 				case 2: return ByteSegmentEncoder.isByteCodeword(v);
-				case 3: return KanjiEncoder.isEncodable(v);
-				case 4: return ByteEncoder.isEncodable(v);
+				case 3: return NumericSegmentEncoder.isEncodable(v);
+				case 4: return KanjiSegmentEncoder.isEncodable(v);
 			}
-			return ByteSegmentEncoder.isByteCodeword(v) || ByteEncoder.isEncodable(v);
+			return ByteSegmentEncoder.isByteCodeword(v) || KanjiSegmentEncoder.isEncodable(v);
 		}
 		public override int[] convertCodeword(CodewordFilter userInput)
 		{
 			int[] v = userInput.getValidMsgValSeq(true);
 			int m = mode;
 			// Auto takes numeric for digits only (and M1, which has nothing else); M2 holds numeric and alphanumeric only.
-			if (m == 0 && (version == 0 || System.Array.TrueForAll(v, KanjiEncoder.isEncodable))) m = 3;
+			if (m == 0 && (version == 0 || System.Array.TrueForAll(v, NumericSegmentEncoder.isEncodable))) m = 3;
 			int need = m == 0 && version <= 2 ? 1 : m;
 			if ((version == 0 && need != 3) || (version <= 2 && (need == 2 || need == 4))) return null;
 			foreach (int c in v)

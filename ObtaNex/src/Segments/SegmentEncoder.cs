@@ -28,7 +28,7 @@ namespace Segments
         private BitBuffer msgCWObj;
         private int[] msgValues;
         private int flag;
-        private D.ControlFunctionManager ctrlFuncMgr;
+        private Filtering.ControlFunctionManager ctrlFuncMgr;
 
         /// <summary>
         /// Constructor.
@@ -81,7 +81,7 @@ namespace Segments
 
         // The message processing.
         // 
-        public void processMessage(D.CodewordFilter userInput)
+        public void processMessage(Filtering.CodewordFilter userInput)
         {
             // The auto path takes the first non-zero count returned by the mode scanners as its
             // starting segment.
@@ -98,7 +98,7 @@ namespace Segments
 
         // Semi-automatic computation.
         // 
-        private void processMessage(int[] msgValues, int start, int length, int sysMode, D.CodewordFilter userInput)
+        private void processMessage(int[] msgValues, int start, int length, int sysMode, Filtering.CodewordFilter userInput)
         {
             int f = sysMode;
             switch (f)
@@ -123,7 +123,7 @@ namespace Segments
 
         // Automatic computation.
         // 
-        private void processMessage(int[] msgValues, int start, int length, D.CodewordFilter userInput)
+        private void processMessage(int[] msgValues, int start, int length, Filtering.CodewordFilter userInput)
         {
             int remainingBytes = 0;
             // The auto path always starts in mode 1 and switches modes whenever a scan returns.
@@ -195,14 +195,14 @@ namespace Segments
         {
             this.msgCWObj.assign(0, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(IFLAG_8BITBYTE));
-            KanjiEncoder.encode(msgValues, start, length, this.msgCWObj);
+            NumericSegmentEncoder.encode(msgValues, start, length, this.msgCWObj);
         }
 
         private void encodeSegment4(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(3, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(4));
-            ByteEncoder.encode(msgValues, start, length, this.msgCWObj);
+            KanjiSegmentEncoder.encode(msgValues, start, length, this.msgCWObj);
         }
 
         /// <summary>
@@ -226,7 +226,7 @@ namespace Segments
                 }
                 // It leaves mode 1 for mode 3 only if more than 13 values in a row fit mode 3,
                 // because a short run does not pay for the extra header.
-                if (KanjiEncoder.isEncodable(msgValues[pos]))
+                if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
                     int szForExch = this.processMessage3(msgValues, pos, length);
                     if (szForExch > 13)
@@ -254,7 +254,7 @@ namespace Segments
                     this.flag = 4;
                     break;
                 }
-                if (KanjiEncoder.isEncodable(msgValues[pos]))
+                if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
                     int szForExch = this.processMessage3(msgValues, pos, length);
                     if (szForExch > 6)
@@ -286,7 +286,7 @@ namespace Segments
             int pos = start;
             while (pos < length)
             {
-                if (!KanjiEncoder.isEncodable(msgValues[pos]))
+                if (!NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {
@@ -315,7 +315,7 @@ namespace Segments
             int pos = start;
             while (pos < length)
             {
-                if (!ByteEncoder.isEncodable(msgValues[pos]))
+                if (!KanjiSegmentEncoder.isEncodable(msgValues[pos]))
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {

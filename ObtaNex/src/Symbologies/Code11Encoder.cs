@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using ag;
+using Elements;
 namespace Symbologies
 {
 	/// <summary>Code 11: digits and '-', five elements per character.</summary>

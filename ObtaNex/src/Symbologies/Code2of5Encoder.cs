@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using ag;
+using Elements;
 namespace Symbologies
 {
 	/// <summary>Code 2 of 5 (Industrial 2 of 5): digits only, their five elements are all bars.</summary>
@@ -13,7 +13,7 @@ namespace Symbologies
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
-			return f.CodewordConverter.appendMod10(codewordSeq);
+			return Conversion.CodewordConverter.appendMod10(codewordSeq);
 		}
 		/// <summary>Start is wide, wide, narrow bar and stop wide, narrow, wide bar, narrow spaces between.</summary>
 		protected override void addBars(List<BarElement> bars, int[] codewordSeq)

@@ -1,7 +1,7 @@
 using System.Collections.Generic;
-using ag;
-using D;
-using f;
+using Elements;
+using Filtering;
+using Conversion;
 namespace Symbologies
 {
 	/// <summary>Code 39: nine elements per character, three of them wide, with a mod 43 check character.</summary>
@@ -18,7 +18,7 @@ namespace Symbologies
 			0x0A2, 0x08A, 0x02A, 0x094
 		};
 		private bool startStopInText;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			base.configure(r);
 			this.startStopInText = r.showStartStopInText;

@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using ag;
+using Elements;
 namespace Symbologies
 {
 	/// <summary>Code 93: nine modules per character, with the check characters C and K.</summary>

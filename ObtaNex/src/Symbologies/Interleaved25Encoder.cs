@@ -1,6 +1,6 @@
 using System.Collections.Generic;
-using ag;
-using D;
+using Elements;
+using Filtering;
 namespace Symbologies
 {
 	/// <summary>Interleaved 2 of 5: pairs of digits, the first in the bars and the second in the spaces.</summary>

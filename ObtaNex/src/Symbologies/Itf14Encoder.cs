@@ -1,6 +1,6 @@
-using ag;
-using D;
-using f;
+using Elements;
+using Filtering;
+using Conversion;
 namespace Symbologies
 {
 	/// <summary>ITF-14: 13 digits and their GTIN check digit, which is always there.</summary>

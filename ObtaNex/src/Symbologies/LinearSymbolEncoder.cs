@@ -1,7 +1,7 @@
 using System.Collections.Generic;
-using aa;
-using ag;
-using f;
+using Encoders;
+using Elements;
+using Conversion;
 namespace Symbologies
 {
 	/// <summary>
@@ -14,7 +14,7 @@ namespace Symbologies
 		protected float wide = 2;
 		/// <summary>AddChecksum is on.</summary>
 		protected bool check;
-		internal override void configure(A.BarcodeRenderer r)
+		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			this.wide = r.n;
 			this.check = r.addCheckSum;

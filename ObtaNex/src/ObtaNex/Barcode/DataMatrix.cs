@@ -1,4 +1,4 @@
-using A;
+using Rendering;
 using System.Drawing.Imaging;
 using System.IO;
 

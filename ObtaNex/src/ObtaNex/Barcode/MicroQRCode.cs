@@ -28,7 +28,7 @@ namespace ObtaNex.Barcode
         /// Replaced on each ApplySettings call; the pixel-size getters read whichever renderer drew
         /// last.
         /// </summary>
-        private A.BarcodeRenderer mqrCode;
+        private Rendering.BarcodeRenderer mqrCode;
 
         #endregion
 
@@ -57,7 +57,7 @@ namespace ObtaNex.Barcode
 
             // Created here so the pixel-size getters have an object to call before any draw has
             // happened.
-            mqrCode = new A.BarcodeRenderer();
+            mqrCode = new Rendering.BarcodeRenderer();
         }
 
 
@@ -69,7 +69,7 @@ namespace ObtaNex.Barcode
         /// </summary>
         internal void ApplySettings()
         {
-            mqrCode = new A.BarcodeRenderer();
+            mqrCode = new Rendering.BarcodeRenderer();
             // Type 105 selects this symbology in the renderer; the number is passed through as it
             // stands.
             mqrCode.setType(105);

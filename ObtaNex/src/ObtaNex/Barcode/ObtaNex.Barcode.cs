@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
-using A;
+using Rendering;
 
 namespace ObtaNex.Barcode
 {

@@ -3,7 +3,7 @@ using System.Drawing;
 using System.IO;
 using System.Drawing.Imaging;
 
-using A;
+using Rendering;
 using BarcodeDefinitions;
 
 namespace ObtaNex.Barcode

@@ -1,0 +1,199 @@
+using System;
+
+using BarcodeDefinitions;
+using Filtering;
+
+namespace DataBar
+{
+	/// <summary>
+	/// This class is used to handle RSS Limited barcode encoding
+	/// </summary>
+	sealed class RssLimitedEncoder : Encoders.EncodingDefaults
+	{
+		/// <summary>
+		/// Input must hold exactly 13 digits after function characters are removed.
+		/// </summary>
+		private static int dataLength = 13;
+		private static int secondGuardWidth = 1;
+		private static int firstGuardWidth = 1;
+
+		/// <summary>
+		/// Guards are two one-module elements at each end.
+		/// </summary>
+		private static int[] startGuard = new int[] {firstGuardWidth, secondGuardWidth};
+		private static int[] endGuard = new int[] {firstGuardWidth, secondGuardWidth};
+
+		private bool compositeSymbol;
+
+		/// <summary>
+		/// Class constructor
+		/// </summary>
+		public RssLimitedEncoder()
+		{
+			// Sets the type code to RSS Limited from the shared constants.
+			hd = BarcodeConstants.RSSLIMITED; //RSS Limited type
+
+			hl = false;
+			ht = Encoders.EncodingDefaults.ha;
+			hu = Encoders.EncodingDefaults.hb;
+			hv = Encoders.EncodingDefaults.ha;
+			hw = Encoders.EncodingDefaults.hb;
+			hx = 0;
+			hy = 0;
+
+			compositeSymbol = false;
+		}
+
+		//RSS Limited character set
+		/// <summary>
+		/// Check if data is using correct character set including digits
+		/// </summary>
+		/// <param name="aCharVal">data checked</param>
+		/// <returns>true if data is using correct character set</returns>
+		protected override bool validate(int aCharVal)
+		{
+			return aCharVal >= 48 && aCharVal <= 57;
+		}
+
+		/// <summary>
+		/// Check if the data is in correct character set
+		/// </summary>
+		/// <param name="srcValSeq">data to be examined</param>
+		/// <returns>true if data is appropriate</returns>
+		public override int[] validate(int[] srcValSeq)
+		{
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq);
+			int[] validVal = null;
+			if (srcValSeq.Length == dataLength)
+			{
+				// The first digit must be '0' or '1'; any other input makes validate return null.
+				if (srcValSeq[0] == 48 || srcValSeq[0] == 49)
+				{
+					validVal = new int[dataLength];
+					Array.Copy(srcValSeq, 0, validVal, 0, dataLength);
+				}
+			}
+			return validVal;
+		}
+
+		/// <summary>
+		/// Convert user input data character value to codeword values
+		/// </summary>
+		/// <param name="userInput">user input messages</param>
+		/// <returns>codeword value sequence</returns>
+		public override int[] convertCodeword(CodewordFilter userInput)
+		{
+			// Digits are used as codewords directly, with no conversion.
+			return userInput.getValidMsgValSeq(true);
+		}
+
+		/// <summary>
+		/// For this type of barcode, no check sum is appended
+		/// </summary>
+		/// <param name="codewordSeq">codeword value sequence</param>
+		/// <returns>check sum appended codeword value sequence</returns>
+		public override int[] appendCheckSum(int[] codewordSeq)
+		{
+			return codewordSeq;
+		}
+
+		/// <summary>
+		/// Encode codeword value sequence into barcode bar element representation
+		/// </summary>
+		/// <param name="codewordSeq">codeword value sequence </param>
+		/// <returns>barcode bar element representation</returns>
+		public override Elements.BarElement[] translate(int[] codewordSeq)
+		{
+			// The element count is fixed at 46; start guard, encoded widths and end guard must add
+			// up to it.
+			Elements.BarElement[] barSeq = new Elements.BarElement[getBarCount()];
+			int i;
+			for (i = 0; i < barSeq.Length; i++)
+			{
+				barSeq[i] = new Elements.BarElement();
+			}
+			int pos = 0;
+			pos = fillBars(barSeq, pos, startGuard, false);
+			// The composite flag changes the element widths produced, so it must be set before
+			// translate.
+			int[] encoded = DataBarLimitedWidths.getSymbolElementWidths(codewordSeq, compositeSymbol);
+			pos = fillBars(barSeq, pos, encoded, false);
+			fillBars(barSeq, pos, endGuard, true);
+			return barSeq;
+		}
+
+		/// <summary>
+		/// This method is for 2-D barcode type
+		/// </summary>
+		/// <param name="codewordSeq">codeword value sequence</param>
+		/// <returns>2-D barcode bar element representation</returns>
+		public override Elements.BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
+		{
+			Elements.BarElement[] retVal = translate(codewordSeq);
+			if (retVal == null) return null;
+			// A one-row matrix lets this linear symbol go through the 2D path.
+			Elements.BarElement[][] bar2DSeq = new Elements.BarElement[1][];
+			bar2DSeq[0] = retVal;
+			return bar2DSeq;
+		}
+
+		private int getBarCount()
+		{
+			return 46;
+		}
+
+		private int fillBars(Elements.BarElement[] bs, int p, int[] codes, bool end)
+		{
+			int np = p;
+			for (int i = 0; i < codes.Length; i++)
+			{
+				// Even positions are bars (type 1) and odd positions spaces (type 0), so every
+				// segment must keep the count running on from the one before.
+				if (np%2 == 1)
+				{
+					bs[np].setType(0);
+				}
+				else
+				{
+					bs[np].setType(1);
+				}
+				bs[np].setModuleWidth(codes[i]);
+				bs[np].setInterval(false);
+				np++;
+			}
+			return np;
+		}
+
+		/// <summary>
+		/// This method generate barcode HRI representation
+		/// </summary>
+		/// <param name="msgSeqVal">codeword sequence</param>
+		/// <param name="hasChecksum">whether check sum should be calculated</param>
+		/// <returns>HRI structure array</returns>
+		public override Elements.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
+		{
+			Elements.TextPlacement[] hriDesc = new Elements.TextPlacement[1];
+			hriDesc[0] = new Elements.TextPlacement();
+
+			if (hasChecksum && hq)
+			{
+				msgSeqVal = appendCheckSum(msgSeqVal);
+			}
+			// The readable text shows the input digits; appendCheckSum returns them unchanged.
+			hriDesc[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
+			hriDesc[0].distanceY = hr;
+
+			return hriDesc;
+		} //eof method
+
+		public bool getCompositeSymbol()
+		{
+			return compositeSymbol;
+		}
+
+		public void setCompositeSymbol(bool compositeSymbol)
+		{
+			this.compositeSymbol = compositeSymbol;
+		}
+	} //eof class
+} //eof namespace

@@ -1,0 +1,41 @@
+using System;
+using Elements;
+using Filtering;
+namespace EanUpc
+{
+	/// <summary>
+	/// Variant taking the seven main digits, a separator and a five-digit add-on, 13 values in
+	/// total.
+	/// </summary>
+	internal class Ean8AddOn5Encoder : Ean8Encoder
+	{
+		private static int mainLength = 7;
+		private static int addOnLength = 5;
+		public Ean8AddOn5Encoder()
+		{
+			this.hd = 9;
+			this.hp = true;
+		}
+		public sealed override int[] validate(int[] srcValSeq)
+		{
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, 2752514);
+			int[] array = null;
+			// The separator value must sit right after the seven main digits, otherwise null is
+			// returned.
+			if (srcValSeq.Length == Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength && srcValSeq[Ean8AddOn5Encoder.mainLength] == 2752514)
+			{
+				array = new int[Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength];
+				Array.Copy(srcValSeq, 0, array, 0, array.Length);
+			}
+			return array;
+		}
+		/// <summary>
+		/// An overload with an index, not an override; it builds bars from the whole sequence as
+		/// text.
+		/// </summary>
+		public BarElement[] translate(int[] codewordSeq, int index)
+		{
+			return this.jc(Conversion.CodewordConverter.convertToString(codewordSeq));
+		}
+	}
+}

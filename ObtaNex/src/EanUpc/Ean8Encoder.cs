@@ -1,0 +1,140 @@
+using System;
+using Elements;
+using Filtering;
+using Encoders;
+namespace EanUpc
+{
+	/// <summary>
+	/// Eight-digit retail encoder: seven data digits plus one computed check digit.
+	/// </summary>
+	internal class Ean8Encoder : EanUpcBaseEncoder
+	{
+		private static int dataLength = 7;
+		public Ean8Encoder()
+		{
+			this.hd = 7;
+			this.hh = 0.932653f;
+			this.ht = EncodingDefaults.hc;
+			this.hu = EncodingDefaults.hc;
+			this.hv = EncodingDefaults.hb;
+			this.hw = EncodingDefaults.hb;
+			this.hx = 2;
+			this.hy = 0;
+		}
+		/// <summary>
+		/// Returns null unless exactly seven values remain once function characters are removed.
+		/// </summary>
+		public override int[] validate(int[] srcValSeq)
+		{
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq);
+			int[] array = null;
+			if (srcValSeq.Length == Ean8Encoder.dataLength)
+			{
+				array = new int[Ean8Encoder.dataLength];
+				Array.Copy(srcValSeq, 0, array, 0, Ean8Encoder.dataLength);
+			}
+			return array;
+		}
+		/// <summary>
+		/// Weights alternate 3 and 1 starting from the rightmost digit. Example: 1234567 gives
+		/// 7*3+6+5*3+4+3*3+2+1*3 = 60, so the check digit is 0.
+		/// </summary>
+		public sealed override int[] appendCheckSum(int[] codewordSeq)
+		{
+			int num = codewordSeq.Length;
+			int num2 = 0;
+			for (int i = 0; i < num; i++)
+			{
+				int num3 = codewordSeq[num - 1 - i];
+				// Values other than ASCII digits count as zero in the sum.
+				int num4 = (i % 2 == 0) ? 3 : 1;
+				if (num3 >= 48 && num3 <= 57)
+				{
+					num2 += (num3 - 48) * num4;
+				}
+			}
+			// The outer modulo maps a remainder of 0 to check digit 0 instead of 10.
+			num2 = (10 - num2 % 10) % 10;
+			int[] array = new int[codewordSeq.Length + 1];
+			array[codewordSeq.Length] = num2 + 48;
+			Array.Copy(codewordSeq, 0, array, 0, codewordSeq.Length);
+			return array;
+		}
+		public sealed override BarElement[] translate(int[] codewordSeq)
+		{
+			BarElement[] array = new BarElement[this.getBarCount(codewordSeq)];
+			for (int i = 0; i < array.Length; i++)
+			{
+				array[i] = new BarElement();
+			}
+			int num = 0;
+			int num2 = 0;
+			// Layout is guard, four left digits, centre guard, four right digits, end guard; right
+			// digits use the ix table.
+			num = this.jb(array, num, EanUpcBaseEncoder.ip, false, true);
+			num2 = num;
+			for (int j = 0; j < 4; j++)
+			{
+				int num3 = codewordSeq[j] - 48;
+				if (num3 >= 0 && num3 <= 9)
+				{
+					num = this.jb(array, num, EanUpcBaseEncoder.iv[num3], false, false);
+				}
+			}
+			// Applies the height value set in the constructor to the four left digits just
+			// written, with the range starting at num2.
+			this.jb(array, num2, num, 3, this.hh);
+			num = this.jb(array, num, EanUpcBaseEncoder.iq, false, false);
+			num2 = num;
+			for (int k = 4; k < 8; k++)
+			{
+				int num4 = codewordSeq[k] - 48;
+				if (num4 >= 0 && num4 <= 9)
+				{
+					num = this.jb(array, num, EanUpcBaseEncoder.ix[num4], false, true);
+				}
+			}
+			this.jb(array, num2, num, 3, this.hh);
+			this.jb(array, num, EanUpcBaseEncoder.ip, true, true);
+			return array;
+		}
+		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
+		{
+			BarElement[] array = this.withSupplement(codewordSeq);
+			if (array == null)
+			{
+				return null;
+			}
+			BarElement[][] array2 = new BarElement[1][];
+			array2[0] = array;
+			return array2;
+		}
+		private int getBarCount(int[] codewords)
+		{
+			int num = EanUpcBaseEncoder.ip.Length + EanUpcBaseEncoder.iq.Length + EanUpcBaseEncoder.ip.Length;
+			// Guards plus eight digits of im elements each, counting the check digit.
+			return num + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.im;
+		}
+		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
+		{
+			// The check digit is always added to the text here, whatever hasChecksum says.
+			int[] msgSeqVal2 = this.appendCheckSum(this.mainPart(msgSeqVal));
+			string text = Conversion.CodewordConverter.convertToString(msgSeqVal2);
+			TextPlacement[] array = new TextPlacement[2];
+			array[0] = new TextPlacement();
+			array[0].textStr = text.Substring(0, 4);
+			array[0].startBarId = EanUpcBaseEncoder.ip.Length;
+			// Each text half spans the bars of its four digits, with the guards left out.
+			array[0].stopBarId = array[0].startBarId + 4 * EanUpcBaseEncoder.im;
+			array[0].distanceX = 0;
+			array[0].distanceY = this.hr;
+			array[1] = new TextPlacement();
+			array[1].textStr = text.Substring(4, 4);
+			array[1].startBarId = EanUpcBaseEncoder.ip.Length + 4 * EanUpcBaseEncoder.im + EanUpcBaseEncoder.iq.Length;
+			array[1].stopBarId = array[1].startBarId + 4 * EanUpcBaseEncoder.im;
+			array[1].distanceX = 0;
+			array[1].distanceY = this.hr;
+			return this.withSupplementText(array);
+		}
+	}
+}

@@ -1,0 +1,46 @@
+using Elements;
+using Filtering;
+using Conversion;
+namespace EanUpc
+{
+	/// <summary>
+	/// Accepts only a sequence of exactly nine values after filtering, in which the seventh value
+	/// is the separator code 2752513.
+	/// </summary>
+	internal class UpcEAddOn2Encoder : UpcEBaseEncoder
+	{
+		private static int dataLength = 6;
+
+		private static int suffixLength = 2;
+
+		public UpcEAddOn2Encoder()
+		{
+			hd = 44;
+			hp = true;
+		}
+
+		public sealed override int[] validate(int[] srcValSeq)
+		{
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, 2752513);
+			int[] array = null;
+			// The expected length is dataLength plus one separator plus suffixLength, that is 6 +
+			// 1 + 2 = 9. Any other length, or a different value at index 6, makes this method
+			// return null.
+			if (srcValSeq.Length == dataLength + 1 + suffixLength && srcValSeq[dataLength] == 2752513)
+			{
+				array = new int[dataLength + 1 + suffixLength];
+				System.Array.Copy(srcValSeq, 0, array, 0, array.Length);
+			}
+			return array;
+		}
+
+		/// <summary>
+		/// The index argument is not used; only the codeword sequence decides the elements that are
+		/// produced.
+		/// </summary>
+		public BarElement[] translate(int[] codewordSeq, int index)
+		{
+			return jb(CodewordConverter.convertToString(codewordSeq));
+		}
+	}
+}
