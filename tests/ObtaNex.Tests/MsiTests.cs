@@ -19,7 +19,7 @@ namespace ObtaNex.Tests
 
         static string Text(Encoders.EncodingDefaults e, string code, bool showCheck)
         {
-            e.hq = showCheck;
+            e.showCheckSumChar = showCheck;
             return e.convertToHRI(new CodewordFilter(code, false, null, false).getMsgValSeq(), true)[0].textStr;
         }
 

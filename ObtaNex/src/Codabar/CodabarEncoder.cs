@@ -1,6 +1,7 @@
 using Encoders;
 using Elements;
 using Filtering;
+using BarcodeDefinitions;
 namespace Codabar
 {
 	/// <summary>
@@ -54,13 +55,13 @@ namespace Codabar
 		private char stopCharacter = 'A';
 		public CodabarEncoder()
 		{
-			this.hd = 0;
-			this.ht = EncodingDefaults.ha;
-			this.hu = EncodingDefaults.hb;
-			this.hv = EncodingDefaults.hb;
-			this.hw = EncodingDefaults.hb;
+			this.barcodeType = BarcodeConstants.CODABAR;
+			this.dataEncoding = EncodingDefaults.ha;
+			this.textEncoding = EncodingDefaults.hb;
+			this.checkEncoding = EncodingDefaults.hb;
+			this.supplementEncoding = EncodingDefaults.hb;
 			this.hx = 2;
-			this.hy = 0;
+			this.numberSystem = 0;
 		}
 		/// <summary>
 		/// Accepts only digits and the six symbols - $ : / . +; the letters A to D are excluded so
@@ -160,7 +161,7 @@ namespace Codabar
 			// The human-readable text leaves out anything validate rejects, including start and
 			// stop letters.
 			array[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
-			array[0].distanceY = this.hr;
+			array[0].distanceY = this.textMargin;
 			return array;
 		}
 		/// <summary>

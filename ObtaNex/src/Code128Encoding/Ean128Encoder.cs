@@ -1,4 +1,5 @@
 using Filtering;
+using BarcodeDefinitions;
 namespace Code128Encoding
 {
 	/// <summary>
@@ -7,7 +8,7 @@ namespace Code128Encoding
 	/// </summary>
 	internal class Ean128Encoder : Code128Bars
 	{
-		public Ean128Encoder() { this.hd = 26; }
+		public Ean128Encoder() { this.barcodeType = BarcodeConstants.EAN128; }
 		public override int[] validate(int[] srcValSeq)
 		{
 			return CodewordFilter.toGS1ValSeq(srcValSeq, CodewordFilter.FNC1) == null ? null : srcValSeq;

@@ -61,12 +61,12 @@ namespace Composite
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			linear = CreateLinearEncoder(LinearType);
-			linear.hq = hq;
-			linear.hr = hr;
+			linear.showCheckSumChar = showCheckSumChar;
+			linear.textMargin = textMargin;
 			// A stacked DataBar Expanded carries a 2D component over at least four segments a row.
 			if (LinearType == TYPE_RSSEXPANDEDSTACKED) r.segmentWidth = Math.Max(4, r.segmentWidth);
 			linear.configure(r);
-			linear.hl = true;
+			linear.linkage = true;
 			if (linear is DataBar.RssLimitedEncoder) ((DataBar.RssLimitedEncoder)linear).setCompositeSymbol(true);
 			if (LinearType == TYPE_EAN128) r.addCheckSum = true;
 			module = r.toPixel(r.barWidth) / r.toPixel(r.barHeight);

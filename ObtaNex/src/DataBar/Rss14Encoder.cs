@@ -26,14 +26,14 @@ namespace DataBar
 		public Rss14Encoder()
 		{
 			// Sets the type code to RSS-14 from the shared constants.
-			hd = BarcodeConstants.RSS14; //RSS-14 type
-			hl = false;
-			ht = Encoders.EncodingDefaults.ha;
-			hu = Encoders.EncodingDefaults.hb;
-			hv = Encoders.EncodingDefaults.ha;
-			hw = Encoders.EncodingDefaults.hb;
+			barcodeType = BarcodeConstants.RSS14; //RSS-14 type
+			linkage = false;
+			dataEncoding = Encoders.EncodingDefaults.ha;
+			textEncoding = Encoders.EncodingDefaults.hb;
+			checkEncoding = Encoders.EncodingDefaults.ha;
+			supplementEncoding = Encoders.EncodingDefaults.hb;
 			hx = 0;
-			hy = 0;
+			numberSystem = 0;
 		}
 	
 		//RSS-14 character set
@@ -168,13 +168,13 @@ namespace DataBar
 			Elements.TextPlacement[] hriDesc = new Elements.TextPlacement[1];
 			hriDesc[0] = new Elements.TextPlacement();
 
-			if (hasChecksum && hq)
+			if (hasChecksum && showCheckSumChar)
 			{
 				msgSeqVal = appendCheckSum(msgSeqVal);
 			}
 			// The readable text is built from the 14 input values.
 			hriDesc[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
-			hriDesc[0].distanceY = hr;
+			hriDesc[0].distanceY = textMargin;
 
 			return hriDesc;
 		} //eof method

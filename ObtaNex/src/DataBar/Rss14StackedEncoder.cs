@@ -12,7 +12,7 @@ namespace DataBar
 
 		public Rss14StackedEncoder()
 		{
-			hd = BarcodeConstants.RSS14STACKED;
+			barcodeType = BarcodeConstants.RSS14STACKED;
 		}
 
 		protected override bool validate(int aCharVal)
@@ -46,8 +46,8 @@ namespace DataBar
 
 		public override Elements.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			single.hq = hq;
-			single.hr = hr;
+			single.showCheckSumChar = showCheckSumChar;
+			single.textMargin = textMargin;
 			return single.convertToHRI(msgSeqVal, hasChecksum);
 		}
 	}

@@ -10,7 +10,7 @@ namespace DataBar
 	{
 		public Rss14StackedOmniEncoder()
 		{
-			hd = BarcodeConstants.RSS14STACKEDOMNI;
+			barcodeType = BarcodeConstants.RSS14STACKEDOMNI;
 		}
 
 		protected override Elements.BarElement[][] stack(bool[] top, bool[] bottom, int[] w)

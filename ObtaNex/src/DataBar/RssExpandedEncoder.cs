@@ -22,15 +22,15 @@ namespace DataBar
 		public RssExpandedEncoder()
 		{
 			// Sets the type code to RSS Expanded from the shared constants.
-			hd = BarcodeConstants.RSSEXPANDED; //RSS Expanded type
+			barcodeType = BarcodeConstants.RSSEXPANDED; //RSS Expanded type
 
-			hl = false;
-			ht = Encoders.EncodingDefaults.ha;
-			hu = Encoders.EncodingDefaults.hb;
-			hv = Encoders.EncodingDefaults.ha;
-			hw = Encoders.EncodingDefaults.hb;
+			linkage = false;
+			dataEncoding = Encoders.EncodingDefaults.ha;
+			textEncoding = Encoders.EncodingDefaults.hb;
+			checkEncoding = Encoders.EncodingDefaults.ha;
+			supplementEncoding = Encoders.EncodingDefaults.hb;
 			hx = 0;
-			hy = 0;
+			numberSystem = 0;
 		}
 
 		//ASCII character set
@@ -153,13 +153,13 @@ namespace DataBar
 			Elements.TextPlacement[] hriDesc = new Elements.TextPlacement[1];
 			hriDesc[0] = new Elements.TextPlacement();
 
-			if (hasChecksum && hq)
+			if (hasChecksum && showCheckSumChar)
 			{
 				msgSeqVal = appendCheckSum(msgSeqVal);
 			}
 			// The readable text uses the message values, not the packed codewords.
 			hriDesc[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
-			hriDesc[0].distanceY = hr;
+			hriDesc[0].distanceY = textMargin;
 
 			return hriDesc;
 		} //eof method

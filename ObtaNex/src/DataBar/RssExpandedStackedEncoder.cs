@@ -17,7 +17,7 @@ namespace DataBar
 
 		public RssExpandedStackedEncoder()
 		{
-			hd = BarcodeConstants.RSSEXPANDEDSTACKED;
+			barcodeType = BarcodeConstants.RSSEXPANDEDSTACKED;
 		}
 
 		internal override void configure(global::Rendering.BarcodeRenderer r)
@@ -103,8 +103,8 @@ namespace DataBar
 
 		public override Elements.TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			single.hq = hq;
-			single.hr = hr;
+			single.showCheckSumChar = showCheckSumChar;
+			single.textMargin = textMargin;
 			return single.convertToHRI(msgSeqVal, hasChecksum);
 		}
 	}

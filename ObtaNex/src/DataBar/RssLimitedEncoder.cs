@@ -31,15 +31,15 @@ namespace DataBar
 		public RssLimitedEncoder()
 		{
 			// Sets the type code to RSS Limited from the shared constants.
-			hd = BarcodeConstants.RSSLIMITED; //RSS Limited type
+			barcodeType = BarcodeConstants.RSSLIMITED; //RSS Limited type
 
-			hl = false;
-			ht = Encoders.EncodingDefaults.ha;
-			hu = Encoders.EncodingDefaults.hb;
-			hv = Encoders.EncodingDefaults.ha;
-			hw = Encoders.EncodingDefaults.hb;
+			linkage = false;
+			dataEncoding = Encoders.EncodingDefaults.ha;
+			textEncoding = Encoders.EncodingDefaults.hb;
+			checkEncoding = Encoders.EncodingDefaults.ha;
+			supplementEncoding = Encoders.EncodingDefaults.hb;
 			hx = 0;
-			hy = 0;
+			numberSystem = 0;
 
 			compositeSymbol = false;
 		}
@@ -175,13 +175,13 @@ namespace DataBar
 			Elements.TextPlacement[] hriDesc = new Elements.TextPlacement[1];
 			hriDesc[0] = new Elements.TextPlacement();
 
-			if (hasChecksum && hq)
+			if (hasChecksum && showCheckSumChar)
 			{
 				msgSeqVal = appendCheckSum(msgSeqVal);
 			}
 			// The readable text shows the input digits; appendCheckSum returns them unchanged.
 			hriDesc[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
-			hriDesc[0].distanceY = hr;
+			hriDesc[0].distanceY = textMargin;
 
 			return hriDesc;
 		} //eof method

@@ -27,7 +27,7 @@ namespace DataMatrixEncoding
 
 		public DataMatrixEncoder()
 		{
-			this.hd = BarcodeConstants.DATAMATRIX;
+			this.barcodeType = BarcodeConstants.DATAMATRIX;
 		}
 
 		internal override void configure(Rendering.BarcodeRenderer r)

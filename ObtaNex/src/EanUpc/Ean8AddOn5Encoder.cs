@@ -1,6 +1,7 @@
 using System;
 using Elements;
 using Filtering;
+using BarcodeDefinitions;
 namespace EanUpc
 {
 	/// <summary>
@@ -13,8 +14,8 @@ namespace EanUpc
 		private static int addOnLength = 5;
 		public Ean8AddOn5Encoder()
 		{
-			this.hd = 9;
-			this.hp = true;
+			this.barcodeType = BarcodeConstants.EAN8_5;
+			this.hasSupplement = true;
 		}
 		public sealed override int[] validate(int[] srcValSeq)
 		{
@@ -35,7 +36,7 @@ namespace EanUpc
 		/// </summary>
 		public BarElement[] translate(int[] codewordSeq, int index)
 		{
-			return this.jc(Conversion.CodewordConverter.convertToString(codewordSeq));
+			return this.addOn5(Conversion.CodewordConverter.convertToString(codewordSeq));
 		}
 	}
 }

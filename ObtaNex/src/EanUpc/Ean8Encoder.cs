@@ -2,6 +2,7 @@ using System;
 using Elements;
 using Filtering;
 using Encoders;
+using BarcodeDefinitions;
 namespace EanUpc
 {
 	/// <summary>
@@ -12,14 +13,14 @@ namespace EanUpc
 		private static int dataLength = 7;
 		public Ean8Encoder()
 		{
-			this.hd = 7;
-			this.hh = 0.932653f;
-			this.ht = EncodingDefaults.hc;
-			this.hu = EncodingDefaults.hc;
-			this.hv = EncodingDefaults.hb;
-			this.hw = EncodingDefaults.hb;
+			this.barcodeType = BarcodeConstants.EAN8;
+			this.dataBarHeight = 0.932653f;
+			this.dataEncoding = EncodingDefaults.hc;
+			this.textEncoding = EncodingDefaults.hc;
+			this.checkEncoding = EncodingDefaults.hb;
+			this.supplementEncoding = EncodingDefaults.hb;
 			this.hx = 2;
-			this.hy = 0;
+			this.numberSystem = 0;
 		}
 		/// <summary>
 		/// Returns null unless exactly seven values remain once function characters are removed.
@@ -70,32 +71,32 @@ namespace EanUpc
 			int num = 0;
 			int num2 = 0;
 			// Layout is guard, four left digits, centre guard, four right digits, end guard; right
-			// digits use the ix table.
-			num = this.jb(array, num, EanUpcBaseEncoder.ip, false, true);
+			// digits use the evenCodes table.
+			num = this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, false, true);
 			num2 = num;
 			for (int j = 0; j < 4; j++)
 			{
 				int num3 = codewordSeq[j] - 48;
 				if (num3 >= 0 && num3 <= 9)
 				{
-					num = this.jb(array, num, EanUpcBaseEncoder.iv[num3], false, false);
+					num = this.putPattern(array, num, EanUpcBaseEncoder.oddCodes[num3], false, false);
 				}
 			}
 			// Applies the height value set in the constructor to the four left digits just
 			// written, with the range starting at num2.
-			this.jb(array, num2, num, 3, this.hh);
-			num = this.jb(array, num, EanUpcBaseEncoder.iq, false, false);
+			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
+			num = this.putPattern(array, num, EanUpcBaseEncoder.centreGuard, false, false);
 			num2 = num;
 			for (int k = 4; k < 8; k++)
 			{
 				int num4 = codewordSeq[k] - 48;
 				if (num4 >= 0 && num4 <= 9)
 				{
-					num = this.jb(array, num, EanUpcBaseEncoder.ix[num4], false, true);
+					num = this.putPattern(array, num, EanUpcBaseEncoder.evenCodes[num4], false, true);
 				}
 			}
-			this.jb(array, num2, num, 3, this.hh);
-			this.jb(array, num, EanUpcBaseEncoder.ip, true, true);
+			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
+			this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, true, true);
 			return array;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
@@ -111,9 +112,9 @@ namespace EanUpc
 		}
 		private int getBarCount(int[] codewords)
 		{
-			int num = EanUpcBaseEncoder.ip.Length + EanUpcBaseEncoder.iq.Length + EanUpcBaseEncoder.ip.Length;
-			// Guards plus eight digits of im elements each, counting the check digit.
-			return num + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.im;
+			int num = EanUpcBaseEncoder.sideGuard.Length + EanUpcBaseEncoder.centreGuard.Length + EanUpcBaseEncoder.sideGuard.Length;
+			// Guards plus eight digits of digitModules elements each, counting the check digit.
+			return num + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.digitModules;
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
@@ -123,17 +124,17 @@ namespace EanUpc
 			TextPlacement[] array = new TextPlacement[2];
 			array[0] = new TextPlacement();
 			array[0].textStr = text.Substring(0, 4);
-			array[0].startBarId = EanUpcBaseEncoder.ip.Length;
+			array[0].startBarId = EanUpcBaseEncoder.sideGuard.Length;
 			// Each text half spans the bars of its four digits, with the guards left out.
-			array[0].stopBarId = array[0].startBarId + 4 * EanUpcBaseEncoder.im;
+			array[0].stopBarId = array[0].startBarId + 4 * EanUpcBaseEncoder.digitModules;
 			array[0].distanceX = 0;
-			array[0].distanceY = this.hr;
+			array[0].distanceY = this.textMargin;
 			array[1] = new TextPlacement();
 			array[1].textStr = text.Substring(4, 4);
-			array[1].startBarId = EanUpcBaseEncoder.ip.Length + 4 * EanUpcBaseEncoder.im + EanUpcBaseEncoder.iq.Length;
-			array[1].stopBarId = array[1].startBarId + 4 * EanUpcBaseEncoder.im;
+			array[1].startBarId = EanUpcBaseEncoder.sideGuard.Length + 4 * EanUpcBaseEncoder.digitModules + EanUpcBaseEncoder.centreGuard.Length;
+			array[1].stopBarId = array[1].startBarId + 4 * EanUpcBaseEncoder.digitModules;
 			array[1].distanceX = 0;
-			array[1].distanceY = this.hr;
+			array[1].distanceY = this.textMargin;
 			return this.withSupplementText(array);
 		}
 	}

@@ -2,6 +2,7 @@ using System;
 using Elements;
 using Filtering;
 using Conversion;
+using BarcodeDefinitions;
 namespace EanUpc
 {
 	/// <summary>
@@ -11,10 +12,10 @@ namespace EanUpc
 	internal class EanUpcBaseEncoder : Encoders.EncodingDefaults
 	{
 		/// <summary>Modules (1 = bar) of the side and centre guards.</summary>
-		internal static int[] ip = {1, 0, 1}, iq = {0, 1, 0, 1, 0};
-		/// <summary>iv: the L (odd) digit codes; ix: the G (even) codes, which read backwards are the R codes.</summary>
-		internal static int[][] iv = new int[10][], ix = new int[10][];
-		internal static int im = 7;
+		internal static int[] sideGuard = {1, 0, 1}, centreGuard = {0, 1, 0, 1, 0};
+		/// <summary>oddCodes: the L (odd) digit codes; evenCodes: the G (even) codes, which read backwards are the R codes.</summary>
+		internal static int[][] oddCodes = new int[10][], evenCodes = new int[10][];
+		internal static int digitModules = 7;
 		/// <summary>Even-parity digits (bit 5 = first) of UPC-E number system 0 by check digit.</summary>
 		protected static int[] upceParity = {56, 52, 50, 49, 44, 38, 35, 42, 41, 37};
 		/// <summary>Data length, add-on length (0, 2 or 5) and the prefix that validate puts in front.</summary>
@@ -28,23 +29,23 @@ namespace EanUpc
 			int[] l = {0x0D, 0x19, 0x13, 0x3D, 0x23, 0x31, 0x2F, 0x3B, 0x37, 0x0B};
 			for (int d = 0; d < 10; d++)
 			{
-				iv[d] = new int[im];
-				ix[d] = new int[im];
-				for (int k = 0; k < im; k++)
+				oddCodes[d] = new int[digitModules];
+				evenCodes[d] = new int[digitModules];
+				for (int k = 0; k < digitModules; k++)
 				{
-					iv[d][k] = l[d] >> (im - 1 - k) & 1;
-					ix[d][im - 1 - k] = 1 - iv[d][k];
+					oddCodes[d][k] = l[d] >> (digitModules - 1 - k) & 1;
+					evenCodes[d][digitModules - 1 - k] = 1 - oddCodes[d][k];
 				}
 			}
 		}
 		protected EanUpcBaseEncoder() { }
 		protected EanUpcBaseEncoder(int type, int length, int sup, string prefix)
 		{
-			this.hd = type;
-			this.hh = 0.932653f;
+			this.barcodeType = type;
+			this.dataBarHeight = 0.932653f;
 			this.dataLength = length;
 			this.supLength = sup;
-			this.hp = sup > 0;
+			this.hasSupplement = sup > 0;
 			this.prefix = prefix;
 		}
 		protected override bool validate(int aCharVal)
@@ -53,10 +54,10 @@ namespace EanUpc
 		}
 		public override int[] validate(int[] srcValSeq)
 		{
-			return this.jv(srcValSeq);
+			return this.withPrefix(srcValSeq);
 		}
 		/// <summary>The prefix and dataLength values, then the separator and supLength digits when supLength is set; else null.</summary>
-		protected int[] jv(int[] srcValSeq)
+		protected int[] withPrefix(int[] srcValSeq)
 		{
 			int sep = this.supLength == 2 ? CodewordFilter.SUPPLEMENT_2 : CodewordFilter.SUPPLEMENT_5;
 			int[] v = CodewordFilter.filterFunctionCharacter(srcValSeq, this.supLength > 0 ? sep : -1);
@@ -113,7 +114,7 @@ namespace EanUpc
 			{
 				return main;
 			}
-			BarElement[] sup = this.supplement.Length == 2 ? this.jb(this.supplement) : this.jc(this.supplement);
+			BarElement[] sup = this.supplement.Length == 2 ? this.addOn2(this.supplement) : this.addOn5(this.supplement);
 			BarElement[] array = elements(main.Length + 1 + sup.Length);
 			main.CopyTo(array, 0);
 			array[main.Length].setType(1);
@@ -142,7 +143,7 @@ namespace EanUpc
 			t.startBarId = start;
 			t.stopBarId = stop;
 			t.distanceX = dx;
-			t.distanceY = this.hr;
+			t.distanceY = this.textMargin;
 			return t;
 		}
 		protected static BarElement[] elements(int count)
@@ -155,7 +156,7 @@ namespace EanUpc
 			return array;
 		}
 		/// <summary>Writes the modules of pattern from offset, read backwards when right is set; returns the next offset.</summary>
-		protected int jb(BarElement[] bars, int offset, int[] pattern, bool last, bool right)
+		protected int putPattern(BarElement[] bars, int offset, int[] pattern, bool last, bool right)
 		{
 			for (int k = 0; k < pattern.Length; k++)
 			{
@@ -164,7 +165,7 @@ namespace EanUpc
 			return offset + pattern.Length;
 		}
 		/// <summary>Sets the height (what = 3) or the top (what = 4) of the elements from to to.</summary>
-		protected void jb(BarElement[] bars, int from, int to, int what, float value)
+		protected void setHeightOrTop(BarElement[] bars, int from, int to, int what, float value)
 		{
 			for (int k = from; k < to; k++)
 			{
@@ -179,13 +180,13 @@ namespace EanUpc
 			}
 		}
 		/// <summary>The 2-digit add-on of the last two digits of s; parity by their value mod 4.</summary>
-		protected BarElement[] jb(string s)
+		protected BarElement[] addOn2(string s)
 		{
 			s = s.Substring(s.Length - 2);
 			return this.addOn(s, int.Parse(s) % 4);
 		}
 		/// <summary>The 5-digit add-on of the last five digits of s; parity by its 3-9 weighted check.</summary>
-		protected BarElement[] jc(string s)
+		protected BarElement[] addOn5(string s)
 		{
 			s = s.Substring(s.Length - 5);
 			int sum = 0;
@@ -200,17 +201,17 @@ namespace EanUpc
 		{
 			int n = s.Length;
 			BarElement[] bars = elements(9 * n + 2);
-			int k = this.jb(bars, 0, new int[] {1, 0, 1, 1}, false, false);
+			int k = this.putPattern(bars, 0, new int[] {1, 0, 1, 1}, false, false);
 			for (int i = 0; i < n; i++)
 			{
 				if (i > 0)
 				{
-					k = this.jb(bars, k, new int[] {0, 1}, false, false);
+					k = this.putPattern(bars, k, new int[] {0, 1}, false, false);
 				}
-				k = this.jb(bars, k, (mask >> (n - 1 - i) & 1) == 1 ? ix[s[i] - 48] : iv[s[i] - 48], false, false);
+				k = this.putPattern(bars, k, (mask >> (n - 1 - i) & 1) == 1 ? evenCodes[s[i] - 48] : oddCodes[s[i] - 48], false, false);
 			}
-			this.jb(bars, 0, k, 3, this.supHeight);
-			this.jb(bars, 0, k, 4, 1 - this.supHeight);
+			this.setHeightOrTop(bars, 0, k, 3, this.supHeight);
+			this.setHeightOrTop(bars, 0, k, 4, 1 - this.supHeight);
 			return bars;
 		}
 	}
@@ -219,14 +220,14 @@ namespace EanUpc
 	{
 		public Ean8AddOn2Encoder()
 		{
-			this.hd = 8;
-			this.hp = true;
+			this.barcodeType = BarcodeConstants.EAN8_2;
+			this.hasSupplement = true;
 			this.dataLength = 7;
 			this.supLength = 2;
 		}
 		public override int[] validate(int[] srcValSeq)
 		{
-			return this.jv(srcValSeq);
+			return this.withPrefix(srcValSeq);
 		}
 	}
 }

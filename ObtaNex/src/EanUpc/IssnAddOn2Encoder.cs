@@ -1,4 +1,5 @@
 using System;
+using BarcodeDefinitions;
 
 namespace EanUpc {
 	internal class IssnAddOn2Encoder : Ean13BaseEncoder {
@@ -6,8 +7,8 @@ namespace EanUpc {
 		private static int tailLength = 2;
 		
 		public IssnAddOn2Encoder() {
-			hd = 16;
-			hp = true;
+			barcodeType = BarcodeConstants.ISSN_2;
+			hasSupplement = true;
 		}
 
 		/// <summary>
@@ -48,7 +49,7 @@ namespace EanUpc {
 		/// <param name="index"></param>
 		/// <returns></returns>
 		public Elements.BarElement[] translate(int[] codewordSeq, int index) {
-			return jb(Conversion.CodewordConverter.convertToString(codewordSeq));
+			return addOn2(Conversion.CodewordConverter.convertToString(codewordSeq));
 		}
 	}
 }

@@ -1,6 +1,7 @@
 using Elements;
 using Filtering;
 using Conversion;
+using BarcodeDefinitions;
 namespace EanUpc
 {
 	/// <summary>
@@ -15,8 +16,8 @@ namespace EanUpc
 
 		public UpcEAddOn2Encoder()
 		{
-			hd = 44;
-			hp = true;
+			barcodeType = BarcodeConstants.UPCE_2;
+			hasSupplement = true;
 		}
 
 		public sealed override int[] validate(int[] srcValSeq)
@@ -40,7 +41,7 @@ namespace EanUpc
 		/// </summary>
 		public BarElement[] translate(int[] codewordSeq, int index)
 		{
-			return jb(CodewordConverter.convertToString(codewordSeq));
+			return addOn2(CodewordConverter.convertToString(codewordSeq));
 		}
 	}
 }

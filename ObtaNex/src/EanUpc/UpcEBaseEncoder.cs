@@ -1,10 +1,11 @@
 using Elements;
 using Filtering;
 using Conversion;
+using BarcodeDefinitions;
 namespace EanUpc
 {
 	/// <summary>
-	/// UPC-E: six digits after the number system (UpceNumber, 0 or 1, kept in hy); the check digit
+	/// UPC-E: six digits after the number system (UpceNumber, 0 or 1, kept in numberSystem); the check digit
 	/// is that of the UPC-A number they stand for and sets the parity of the six digits.
 	/// </summary>
 	internal class UpcEBaseEncoder : EanUpcBaseEncoder
@@ -15,17 +16,17 @@ namespace EanUpc
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
 			base.configure(r);
-			this.hy = r.upceNumberSystem;
+			this.numberSystem = r.upceNumberSystem;
 		}
 		/// <summary>The number system, then the six digits; null for a number system other than 0 or 1.</summary>
 		public override int[] convertCodeword(CodewordFilter userInput)
 		{
-			return this.hy == 0 || this.hy == 1 ? this.withNumberSystem(base.convertCodeword(userInput)) : null;
+			return this.numberSystem == 0 || this.numberSystem == 1 ? this.withNumberSystem(base.convertCodeword(userInput)) : null;
 		}
 		private int[] withNumberSystem(int[] digits)
 		{
 			int[] array = new int[digits.Length + 1];
-			array[0] = 48 + this.hy;
+			array[0] = 48 + this.numberSystem;
 			digits.CopyTo(array, 1);
 			return array;
 		}
@@ -41,14 +42,14 @@ namespace EanUpc
 		{
 			BarElement[] bars = elements(51);
 			int mask = upceParity[codewordSeq[7] - 48] ^ (codewordSeq[0] == 49 ? 63 : 0);
-			int k = this.jb(bars, 0, ip, false, true);
+			int k = this.putPattern(bars, 0, sideGuard, false, true);
 			for (int i = 1; i < 7; i++)
 			{
 				int d = codewordSeq[i] - 48;
-				k = this.jb(bars, k, (mask >> (6 - i) & 1) == 1 ? ix[d] : iv[d], false, false);
+				k = this.putPattern(bars, k, (mask >> (6 - i) & 1) == 1 ? evenCodes[d] : oddCodes[d], false, false);
 			}
-			this.jb(bars, k, endGuard, true, false);
-			this.jb(bars, 3, 45, 3, this.hh);
+			this.putPattern(bars, k, endGuard, true, false);
+			this.setHeightOrTop(bars, 3, 45, 3, this.dataBarHeight);
 			return bars;
 		}
 		/// <summary>The number system left of the guards, the six digits under them, the check digit at the right.</summary>
@@ -60,5 +61,5 @@ namespace EanUpc
 	}
 
 	internal class UpcEEncoder : UpcEBaseEncoder { }
-	internal class UpcEAddOn5Encoder : UpcEBaseEncoder { public UpcEAddOn5Encoder() : base(45, 5) { } }
+	internal class UpcEAddOn5Encoder : UpcEBaseEncoder { public UpcEAddOn5Encoder() : base(BarcodeConstants.UPCE_5, 5) { } }
 }

@@ -10,25 +10,25 @@ namespace Encoders
 	/// </summary>
 	internal abstract class EncodingDefaults
 	{
-		/// <summary>Kinds of encoding kept in ht to hw.</summary>
+		/// <summary>Kinds of encoding kept in dataEncoding to supplementEncoding.</summary>
 		public static int ha = 0;
 		public static int hb = 1;
 		public static int hc = 2;
 		/// <summary>Symbology type (BarcodeConstants).</summary>
-		public int hd;
+		public int barcodeType;
 		/// <summary>Linkage flag of the linear part of a composite symbol.</summary>
-		public bool hl;
+		public bool linkage;
 		/// <summary>Height of the data bars against the guard bars.</summary>
-		public float hh = 1f;
+		public float dataBarHeight = 1f;
 		/// <summary>The data carries a supplement after its separator.</summary>
-		public bool hp;
+		public bool hasSupplement;
 		/// <summary>The text shows the check characters.</summary>
-		public bool hq = true;
+		public bool showCheckSumChar = true;
 		/// <summary>Distance from the bars to the text.</summary>
-		public float hr;
-		/// <summary>Encodings of the data, text, check and supplement characters, and two
-		/// encoder-specific numbers.</summary>
-		public int ht, hu, hv, hw, hx, hy;
+		public float textMargin;
+		/// <summary>Encodings of the data, text, check and supplement characters, an
+		/// encoder-specific number, and the UPC-E number system.</summary>
+		public int dataEncoding, textEncoding, checkEncoding, supplementEncoding, hx, numberSystem;
 
 		protected virtual bool validate(int aCharVal)
 		{
@@ -66,7 +66,7 @@ namespace Encoders
 			TextPlacement[] array = new TextPlacement[1];
 			array[0] = new TextPlacement();
 			array[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
-			array[0].distanceY = this.hr;
+			array[0].distanceY = this.textMargin;
 			return array;
 		}
 

@@ -7,21 +7,21 @@ namespace OptionalChecksum
 	/// <summary>
 	/// Base of the MSI, Identcode and Leitcode encoders: digits only, the MSI check digits, and
 	/// the MSI bars (start, four bits per digit, stop; a 1 is a wide bar and a narrow space, a 0
-	/// the reverse; wide = BarRatio modules). The text gets the check digits when hq is set.
+	/// the reverse; wide = BarRatio modules). The text gets the check digits when showCheckSumChar is set.
 	/// </summary>
 	internal class CheckedSymbologyBase : EncodingDefaults
 	{
 		protected float wide = 2;
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
-			this.wide = r.n;
+			this.wide = r.barRatio;
 		}
 		protected override bool validate(int aCharVal)
 		{
 			return aCharVal >= '0' && aCharVal <= '9';
 		}
 		/// <summary>Appends the mod 11 check digit (weights 2 to 7 from the right); 10 is written "10".</summary>
-		protected int[] jw(int[] v)
+		protected int[] appendMod11(int[] v)
 		{
 			int sum = 0;
 			for (int i = 0; i < v.Length; i++) sum += (v[v.Length - 1 - i] - '0') * (i % 6 + 2);
@@ -29,7 +29,7 @@ namespace OptionalChecksum
 			return c == 10 ? CodewordConverter.appendChecksum(CodewordConverter.appendChecksum(v, '1'), '0') : CodewordConverter.appendChecksum(v, '0' + c);
 		}
 		/// <summary>Appends the mod 10 (Luhn) check digit: every other digit doubled from the right.</summary>
-		protected int[] jv(int[] v)
+		protected int[] appendLuhn(int[] v)
 		{
 			int sum = 0;
 			for (int i = 0; i < v.Length; i++)
@@ -53,7 +53,7 @@ namespace OptionalChecksum
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			return base.convertToHRI(this.hq ? this.appendCheckSum(msgSeqVal) : msgSeqVal, hasChecksum);
+			return base.convertToHRI(this.showCheckSumChar ? this.appendCheckSum(msgSeqVal) : msgSeqVal, hasChecksum);
 		}
 		/// <summary>Adds elements of these widths, alternating bar and space.</summary>
 		protected static void add(List<BarElement> bars, params float[] widths)

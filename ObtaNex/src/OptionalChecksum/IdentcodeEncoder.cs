@@ -1,6 +1,7 @@
 using System.Text;
 using Elements;
 using Filtering;
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>
@@ -15,8 +16,8 @@ namespace OptionalChecksum
 		protected string grouping = "##.### ###.### #";
 		public IdentcodeEncoder()
 		{
-			this.hd = 20;
-			this.ht = Encoders.EncodingDefaults.hc;
+			this.barcodeType = BarcodeConstants.IDENTCODE;
+			this.dataEncoding = Encoders.EncodingDefaults.hc;
 		}
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
@@ -30,13 +31,13 @@ namespace OptionalChecksum
 		}
 		public override int[] convertCodeword(CodewordFilter userInput)
 		{
-			return jx(userInput.getValidMsgValSeq(true));
+			return withCheckDigit(userInput.getValidMsgValSeq(true));
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
 			return codewordSeq;
 		}
-		private static int[] jx(int[] v)
+		private static int[] withCheckDigit(int[] v)
 		{
 			int sum = 0;
 			for (int i = 0; i < v.Length; i++) sum += (v[i] - '0') * (i % 2 == 0 ? 4 : 9);
@@ -48,12 +49,12 @@ namespace OptionalChecksum
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			int[] digits = jx(msgSeqVal);
+			int[] digits = withCheckDigit(msgSeqVal);
 			StringBuilder sb = new StringBuilder();
 			int n = 0;
 			foreach (char g in this.grouping) sb.Append(g == '#' ? (char)digits[n++] : g);
 			TextPlacement[] text = base.convertToHRI(msgSeqVal, hasChecksum);
-			text[0].textStr = this.hq ? sb.ToString() : sb.ToString(0, sb.Length - 2);
+			text[0].textStr = this.showCheckSumChar ? sb.ToString() : sb.ToString(0, sb.Length - 2);
 			return text;
 		}
 	}

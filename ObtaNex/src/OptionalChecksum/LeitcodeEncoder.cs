@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>Deutsche Post Leitcode: Identcode's rules with 13 digits.</summary>
@@ -5,7 +6,7 @@ namespace OptionalChecksum
 	{
 		public LeitcodeEncoder()
 		{
-			this.hd = 21;
+			this.barcodeType = BarcodeConstants.LEITCODE;
 			this.length = 13;
 			this.grouping = "#####.###.###.## #";
 		}

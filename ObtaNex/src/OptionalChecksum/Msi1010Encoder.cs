@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>MSI with two mod 10 check digits.</summary>
@@ -5,12 +6,12 @@ namespace OptionalChecksum
 	{
 		public Msi1010Encoder()
 		{
-			this.hd = 34;
-			this.ht = Encoders.EncodingDefaults.hc;
+			this.barcodeType = BarcodeConstants.MSI1010;
+			this.dataEncoding = Encoders.EncodingDefaults.hc;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
-			return this.jv(this.jv(codewordSeq));
+			return this.appendLuhn(this.appendLuhn(codewordSeq));
 		}
 	}
 }

@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>MSI with one mod 10 check digit.</summary>
@@ -5,12 +6,12 @@ namespace OptionalChecksum
 	{
 		public Msi10Encoder()
 		{
-			this.hd = 32;
-			this.ht = Encoders.EncodingDefaults.hc;
+			this.barcodeType = BarcodeConstants.MSI10;
+			this.dataEncoding = Encoders.EncodingDefaults.hc;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
-			return this.jv(codewordSeq);
+			return this.appendLuhn(codewordSeq);
 		}
 	}
 }

@@ -1,6 +1,7 @@
 using Elements;
 using Conversion;
 using Encoders;
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>
@@ -10,26 +11,26 @@ namespace OptionalChecksum
 	{
 		public Msi1110Encoder()
 		{
-			this.hd = 35;
-			this.ht = EncodingDefaults.hc;
+			this.barcodeType = BarcodeConstants.MSI1110;
+			this.dataEncoding = EncodingDefaults.hc;
 		}
 		public sealed override int[] appendCheckSum(int[] codewordSeq)
 		{
-			int[] numVal = this.jw(codewordSeq);
-			return this.jv(numVal);
+			int[] numVal = this.appendMod11(codewordSeq);
+			return this.appendLuhn(numVal);
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
 			// The human-readable text gets the check character only when that flag is on; the
 			// hasChecksum argument is ignored.
-			if (this.hq)
+			if (this.showCheckSumChar)
 			{
 				msgSeqVal = this.appendCheckSum(msgSeqVal);
 			}
 			TextPlacement[] array = new TextPlacement[1];
 			array[0] = new TextPlacement();
 			array[0].textStr = CodewordConverter.convertToString(msgSeqVal);
-			array[0].distanceY = this.hr;
+			array[0].distanceY = this.textMargin;
 			return array;
 		}
 	}

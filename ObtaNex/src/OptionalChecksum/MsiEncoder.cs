@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 namespace OptionalChecksum
 {
 	/// <summary>MSI without check digit.</summary>
@@ -5,8 +6,8 @@ namespace OptionalChecksum
 	{
 		public MsiEncoder()
 		{
-			this.hd = 31;
-			this.ht = Encoders.EncodingDefaults.hc;
+			this.barcodeType = BarcodeConstants.MSI;
+			this.dataEncoding = Encoders.EncodingDefaults.hc;
 		}
 	}
 }

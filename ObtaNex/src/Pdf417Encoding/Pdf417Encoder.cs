@@ -25,7 +25,7 @@ namespace Pdf417Encoding
 
 		public Pdf417Encoder()
 		{
-			this.hd = BarcodeConstants.PDF417;
+			this.barcodeType = BarcodeConstants.PDF417;
 		}
 
 		internal override void configure(Rendering.BarcodeRenderer r)

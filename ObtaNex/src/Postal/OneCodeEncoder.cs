@@ -1,4 +1,5 @@
 using System.Text.RegularExpressions;
+using BarcodeDefinitions;
 namespace Postal
 {
 	/// <summary>
@@ -13,7 +14,7 @@ namespace Postal
 		private static int[] table5 = nOf13(5, 1287), table2 = nOf13(2, 78);
 		public OneCodeEncoder()
 		{
-			this.hd = 36;
+			this.barcodeType = BarcodeConstants.ONECODE;
 			this.fourState = true;
 		}
 		public override int[] validate(int[] srcValSeq)

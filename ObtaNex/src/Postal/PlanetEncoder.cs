@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 namespace Postal
 {
 	/// <summary>PLANET: 11 or 13 digits and the check digit, POSTNET with tall and short bars swapped.</summary>
@@ -5,7 +6,7 @@ namespace Postal
 	{
 		public PlanetEncoder()
 		{
-			this.hd = 37;
+			this.barcodeType = BarcodeConstants.PLANET;
 			this.lengths = new int[] { 11, 13 };
 			this.one = 2;
 			this.zero = 3;

@@ -41,7 +41,7 @@ namespace Postal
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			return base.convertToHRI(hasChecksum && this.hq ? this.appendCheckSum(msgSeqVal) : msgSeqVal, hasChecksum);
+			return base.convertToHRI(hasChecksum && this.showCheckSumChar ? this.appendCheckSum(msgSeqVal) : msgSeqVal, hasChecksum);
 		}
 		/// <summary>The data without function characters when its length is one of lengths, else null.</summary>
 		protected static int[] ofLength(int[] srcValSeq, params int[] lengths)

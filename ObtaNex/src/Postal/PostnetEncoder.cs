@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using Conversion;
+using BarcodeDefinitions;
 namespace Postal
 {
 	/// <summary>
@@ -15,7 +16,7 @@ namespace Postal
 		protected int one = 3, zero = 2;
 		public PostnetEncoder()
 		{
-			this.hd = 38;
+			this.barcodeType = BarcodeConstants.POSTNET;
 		}
 		public override int[] validate(int[] srcValSeq)
 		{

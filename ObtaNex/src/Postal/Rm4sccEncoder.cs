@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using Conversion;
+using BarcodeDefinitions;
 namespace Postal
 {
 	/// <summary>
@@ -13,7 +14,7 @@ namespace Postal
 		private static int[] halves = { 3, 5, 6, 9, 10, 12 };
 		public Rm4sccEncoder()
 		{
-			this.hd = 39;
+			this.barcodeType = BarcodeConstants.RM4SCC;
 			this.fourState = true;
 		}
 		protected override bool validate(int aCharVal)

@@ -32,7 +32,7 @@ namespace Rendering
 		internal string sData = "";
 		internal float supHeight = 0.8f, supSpace = 15;
 		internal int upceNumberSystem;
-		internal float i = 1, n = 2;
+		internal float interCharGap = 1, barRatio = 2;
 		internal int bearerBar;
 		internal float bearerBarHori, bearerBarVert;
 		internal bool processTilde;
@@ -72,8 +72,8 @@ namespace Rendering
 		public void setSupHeight(float v) { supHeight = v; }
 		public void setSupSpace(float v) { supSpace = v; }
 		public void setUpceNumberSystem(int v) { upceNumberSystem = v; }
-		public void setI(float v) { i = v; }
-		public void setN(float v) { n = v; }
+		public void setInterCharGap(float v) { interCharGap = v; }
+		public void setBarRatio(float v) { barRatio = v; }
 		public void setShowStartStopInText(bool v) { showStartStopInText = v; }
 		public void setBearerBar(int v) { bearerBar = v; }
 		public void setBearerBarHori(float v) { bearerBarHori = v; }
@@ -177,10 +177,10 @@ namespace Rendering
 			EncodingDefaults encoder = createEncoder();
 			encoder = Composite.CompositeEncoder.select(this, encoder);
 			if (encoder == null) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_PARAMETERS);
-			encoder.hq = showCheckSumChar;
-			encoder.hr = toPixel(textMargin);
+			encoder.showCheckSumChar = showCheckSumChar;
+			encoder.textMargin = toPixel(textMargin);
 			encoder.configure(this);
-			CodewordFilter input = new CodewordFilter(data, processTilde, encoder.hp ? sData : null, compositeSymbol);
+			CodewordFilter input = new CodewordFilter(data, processTilde, encoder.hasSupplement ? sData : null, compositeSymbol);
 			int[] valid = encoder.validate(input.getMsgValSeq());
 			if (valid == null || !encoder.validateCharacters(valid)) throw new BarcodeException(BarcodeException.ERR_MSG_INVALID_DATA_MESSAGE);
 			input.setValidMsgValSeq(valid);
@@ -216,7 +216,7 @@ namespace Rendering
 		{
 			TextPlacement[] text;
 			BarElement[][] rows = encode(out text);
-			float mw = toPixel(barWidth), bh = toPixel(barHeight), gap = i * mw;
+			float mw = toPixel(barWidth), bh = toPixel(barHeight), gap = interCharGap * mw;
 			List<Item> items = new List<Item>();
 			float y = 0, symbolWidth = 0;
 			List<float> lastEdges = new List<float>();

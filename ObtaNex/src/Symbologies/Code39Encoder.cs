@@ -52,7 +52,7 @@ namespace Symbologies
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
 			string s = CodewordConverter.convertToString(msgSeqVal);
-			if (hasChecksum && this.hq)
+			if (hasChecksum && this.showCheckSumChar)
 			{
 				int[] c = this.appendCheckSum(this.toCode39(msgSeqVal));
 				s += (char)c[c.Length - 1];

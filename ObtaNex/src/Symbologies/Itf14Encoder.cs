@@ -21,7 +21,7 @@ namespace Symbologies
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			return this.text(CodewordConverter.convertToString(this.hq ? CodewordConverter.appendMod10(msgSeqVal) : msgSeqVal));
+			return this.text(CodewordConverter.convertToString(this.showCheckSumChar ? CodewordConverter.appendMod10(msgSeqVal) : msgSeqVal));
 		}
 	}
 }

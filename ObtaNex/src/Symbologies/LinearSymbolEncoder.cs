@@ -16,7 +16,7 @@ namespace Symbologies
 		protected bool check;
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
-			this.wide = r.n;
+			this.wide = r.barRatio;
 			this.check = r.addCheckSum;
 		}
 		protected abstract void addBars(List<BarElement> bars, int[] codewordSeq);
@@ -43,14 +43,14 @@ namespace Symbologies
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			return this.text(CodewordConverter.convertToString(hasChecksum && this.hq ? this.appendCheckSum(msgSeqVal) : msgSeqVal));
+			return this.text(CodewordConverter.convertToString(hasChecksum && this.showCheckSumChar ? this.appendCheckSum(msgSeqVal) : msgSeqVal));
 		}
 		protected TextPlacement[] text(string s)
 		{
 			TextPlacement[] array = new TextPlacement[1];
 			array[0] = new TextPlacement();
 			array[0].textStr = s;
-			array[0].distanceY = this.hr;
+			array[0].distanceY = this.textMargin;
 			return array;
 		}
 		/// <summary>

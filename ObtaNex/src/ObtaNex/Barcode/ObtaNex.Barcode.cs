@@ -35,11 +35,8 @@ namespace ObtaNex.Barcode
         private String supplementCode;
         private float supplementHeight;
         private float supplementSpace;
-        private float i;
-        /// <summary>
-        /// Passed to the renderer as its N value and exposed through BarRatio.
-        /// </summary>
-        private float n;
+        private float elementScale;
+        private float barRatio;
         private bool displayStartStopChar;
         private BearerBarStyle bearerBarStyle;
         private float bearerBarWidth;
@@ -271,8 +268,8 @@ namespace ObtaNex.Barcode
             supplementCode = DefaultSupplementCode;
             supplementHeight = DefaultSupplementHeight;
             supplementSpace = DefaultSupplementSpace;
-            i = DefaultI;
-            n = DefaultBarRatio;
+            elementScale = DefaultI;
+            barRatio = DefaultBarRatio;
             displayStartStopChar = DefaultDisplayStartStopChar;
             bearerBarStyle = DefaultBearerBarStyle;
             bearerBarWidth = DefaultBearerBarWidth;
@@ -320,8 +317,8 @@ namespace ObtaNex.Barcode
             this.barcodeComposer.setSupHeight(this.supplementHeight);
             this.barcodeComposer.setSupSpace(this.supplementSpace);
             this.barcodeComposer.setUpceNumberSystem(this.upceNumber);
-            this.barcodeComposer.setI(this.i);
-            this.barcodeComposer.setN(this.n);
+            this.barcodeComposer.setInterCharGap(this.elementScale);
+            this.barcodeComposer.setBarRatio(this.barRatio);
             this.barcodeComposer.setShowStartStopInText(this.displayStartStopChar);
             // Bearer bars apply only to ITF14; every other symbology gets style 0 and no bearer
             // sizes, whatever BearerBarStyle holds.
@@ -796,13 +793,11 @@ namespace ObtaNex.Barcode
         {
             set
             {
-                // This property name differs from the field name i, and the value reaches the
-                // renderer as I.
-                i = value;
+                elementScale = value;
             }
             get
             {
-                return i;
+                return elementScale;
             }
         }
 
@@ -814,12 +809,11 @@ namespace ObtaNex.Barcode
         {
             set
             {
-                // The value is stored in field n and reaches the renderer as N.
-                n = value;
+                barRatio = value;
             }
             get
             {
-                return n;
+                return barRatio;
             }
         }
 
