@@ -4,14 +4,14 @@ namespace ObtaNex.Barcode
 {
     internal static class BarcodeUtils
     {
-        internal static int ace(BarcodeUnit unit) => unit switch
+        internal static int toUom(BarcodeUnit unit) => unit switch
         {
             BarcodeUnit.CM => BarcodeConstants.UOM_CM,
             BarcodeUnit.INCH => BarcodeConstants.UOM_INCH,
             _ => BarcodeConstants.UOM_PIXEL,
         };
 
-        internal static int ace(Rotate rotate) => rotate switch
+        internal static int toAngle(Rotate rotate) => rotate switch
         {
             Rotate.Rotate90 => BarcodeConstants.ANGLE_90,
             Rotate.Rotate180 => BarcodeConstants.ANGLE_180,

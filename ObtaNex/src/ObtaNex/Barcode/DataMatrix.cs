@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 using Rendering;
 using System.Drawing.Imaging;
 using System.IO;
@@ -144,7 +145,7 @@ namespace ObtaNex.Barcode
         internal void prepareRenderer()
         {
             this.renderer = new BarcodeRenderer();
-            this.renderer.setType(102);
+            this.renderer.setType(BarcodeConstants.DATAMATRIX);
             this.renderer.setData(this.code);
             this.renderer.setProcessTilde(this.processTilde);
             this.renderer.setDataMode((int)this.dataMode);
@@ -178,7 +179,7 @@ namespace ObtaNex.Barcode
             this.renderer.setSymbolCount(this.symbolCount);
             this.renderer.setSymbolIndex(this.symbolIndex);
             this.renderer.setFileID(this.fileId);
-            this.renderer.setUOM(BarcodeUtils.ace(this.barcodeUnit));
+            this.renderer.setUOM(BarcodeUtils.toUom(this.barcodeUnit));
             // The same module size is used for width and height, so modules are always square.
             this.renderer.setBarWidth(this.moduleSize);
             this.renderer.setBarHeight(this.moduleSize);
@@ -187,7 +188,7 @@ namespace ObtaNex.Barcode
             this.renderer.setTopMargin(this.topMargin);
             this.renderer.setBottomMargin(this.bottomMargin);
             this.renderer.setResolution(this.resolution);
-            this.renderer.setRotate(BarcodeUtils.ace(this.rotate));
+            this.renderer.setRotate(BarcodeUtils.toAngle(this.rotate));
             this.renderer.setBarcodeWidth(this.barcodeWidth);
             this.renderer.setBarcodeHeight(this.barcodeHeight);
         }

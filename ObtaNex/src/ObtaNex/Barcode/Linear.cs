@@ -298,7 +298,7 @@ namespace ObtaNex.Barcode
             // Bar alignment is fixed at 1 for every symbology and cannot be set through a public
             // property.
             this.barcodeComposer.setBarAlignment(1);
-            this.barcodeComposer.setUOM(BarcodeUtils.ace(this.barcodeUnit));
+            this.barcodeComposer.setUOM(BarcodeUtils.toUom(this.barcodeUnit));
             this.barcodeComposer.setBarWidth(this.barWidth);
             this.barcodeComposer.setBarHeight(this.barHeight);
             this.barcodeComposer.setLeftMargin(this.leftMargin);
@@ -306,7 +306,7 @@ namespace ObtaNex.Barcode
             this.barcodeComposer.setTopMargin(this.topMargin);
             this.barcodeComposer.setBottomMargin(this.bottomMargin);
             this.barcodeComposer.setResolution(this.resolution);
-            this.barcodeComposer.setRotate(BarcodeUtils.ace(this.rotate));
+            this.barcodeComposer.setRotate(BarcodeUtils.toAngle(this.rotate));
             this.barcodeComposer.setBarcodeWidth(this.barcodeWidth);
             this.barcodeComposer.setBarcodeHeight(this.barcodeHeight);
             this.barcodeComposer.setShowText(this.displayText);

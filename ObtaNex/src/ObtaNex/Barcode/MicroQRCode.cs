@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;
@@ -70,14 +71,12 @@ namespace ObtaNex.Barcode
         internal void ApplySettings()
         {
             mqrCode = new Rendering.BarcodeRenderer();
-            // Type 105 selects this symbology in the renderer; the number is passed through as it
-            // stands.
-            mqrCode.setType(105);
+            mqrCode.setType(BarcodeConstants.MICROQRCODE);
             mqrCode.setData(data);
             mqrCode.setProcessTilde(processTilde);
             mqrCode.setDataMode((int)dataMode);
             mqrCode.setVersion((int)version);
-            mqrCode.setUOM(BarcodeUtils.ace(uom));
+            mqrCode.setUOM(BarcodeUtils.toUom(uom));
             // Modules are square, so the same size goes to both bar width and bar height.
             mqrCode.setBarWidth(moduleSize);
             mqrCode.setBarHeight(moduleSize);
@@ -86,7 +85,7 @@ namespace ObtaNex.Barcode
             mqrCode.setTopMargin(topMargin);
             mqrCode.setBottomMargin(bottomMargin);
             mqrCode.setResolution(resolution);
-            mqrCode.setRotate(BarcodeUtils.ace(rotate));
+            mqrCode.setRotate(BarcodeUtils.toAngle(rotate));
             mqrCode.setBarcodeWidth(barcodeWidth);
             mqrCode.setBarcodeHeight(barcodeHeight);
         }

@@ -112,7 +112,7 @@ namespace ObtaNex.Barcode
         internal void BuildModel()
         {
             renderer = new BarcodeRenderer();
-            renderer.setType(101);
+            renderer.setType(BarcodeConstants.PDF417);
             renderer.setData(code);
             renderer.setProcessTilde(processTilde);
             renderer.setDataMode((int)dataMode);
@@ -133,7 +133,7 @@ namespace ObtaNex.Barcode
             renderer.setMacroSegmentCount(macroSegmentCount);
             renderer.setMacroFileIndex(macroFileIndex);
             // Unit and rotation are passed through BarcodeUtils.ace, not as their enum values.
-            renderer.setUOM(BarcodeUtils.ace(barcodeUnit));
+            renderer.setUOM(BarcodeUtils.toUom(barcodeUnit));
             renderer.setBarWidth(barWidth); 
             // Bar height is derived, not stored. With the defaults, 3 / 0.3333333 gives about 9,
             // three times the width. A BarRatio of 0 gives positive infinity rather than an
@@ -144,7 +144,7 @@ namespace ObtaNex.Barcode
             renderer.setTopMargin(topMargin);
             renderer.setBottomMargin(bottomMargin);
             renderer.setResolution(resolution);
-            renderer.setRotate(BarcodeUtils.ace(rotate));           
+            renderer.setRotate(BarcodeUtils.toAngle(rotate));           
             renderer.setBarcodeWidth(barcodeWidth);
             renderer.setBarcodeHeight(barcodeHeight);
         }

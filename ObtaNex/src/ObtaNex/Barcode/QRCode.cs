@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 using Rendering;
 using System.Drawing.Imaging;
 using System.IO;
@@ -59,7 +60,7 @@ namespace ObtaNex.Barcode
         internal void prepareRenderer()
         {
             this.renderer = new BarcodeRenderer();
-            this.renderer.setType(103);
+            this.renderer.setType(BarcodeConstants.QRCODE);
             this.renderer.setData(this.code);
             this.renderer.setProcessTilde(this.processTilde);
             this.renderer.setDataMode((int)this.dataMode);
@@ -71,7 +72,7 @@ namespace ObtaNex.Barcode
             this.renderer.setSymbolIndex(this.symbolIndex);
             this.renderer.setParity(this.parity);
             this.renderer.setVersion((int)this.version);
-            this.renderer.setUOM(BarcodeUtils.ace(this.barcodeUnit));
+            this.renderer.setUOM(BarcodeUtils.toUom(this.barcodeUnit));
             // Modules are square: the same size goes to bar width and bar height.
             this.renderer.setBarWidth(this.moduleSize);
             this.renderer.setBarHeight(this.moduleSize);
@@ -80,7 +81,7 @@ namespace ObtaNex.Barcode
             this.renderer.setTopMargin(this.topMargin);
             this.renderer.setBottomMargin(this.bottomMargin);
             this.renderer.setResolution(this.resolution);
-            this.renderer.setRotate(BarcodeUtils.ace(this.rotate));
+            this.renderer.setRotate(BarcodeUtils.toAngle(this.rotate));
             this.renderer.setBarcodeWidth(this.barcodeWidth);
             this.renderer.setBarcodeHeight(this.barcodeHeight);
         }
