@@ -89,7 +89,7 @@ Public Class CreateProject
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim file As New OpenFileDialog
         file.InitialDirectory = "C:/"                  'Set initial directory of dialog box
         file.Filter = "All Files (*.*)|*.*|Excel files (*.xlsx)|*.xlsx|CSV Files (*.csv)|*.csv|XLS Files (*.xls)|*xls"   'Filter only for this kinds of files
@@ -101,7 +101,7 @@ Public Class CreateProject
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_create_project.Click
+    Private Sub btn_create_project_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_create_project.Click
         ' Checks run in order and only the first missing field is reported.
         If txt_prj_nm.Text = "" Then
             MsgBox("Please Enter Project Name", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Warning")

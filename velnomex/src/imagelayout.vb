@@ -332,7 +332,7 @@ Public Class imagelayout
     ''' footer values, so their logic must stay identical. NUD_font_size spans 1 to 72, as a Font
     ''' needs a size above 0.
     ''' </summary>
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_font_name.SelectedIndexChanged
+    Private Sub cmb_font_name_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_font_name.SelectedIndexChanged
         If active_ctrl = True Then
             If active_new_ctrl.GetType.ToString.Contains("Panel") Then
                 Dim pnl As Panel = TryCast(active_new_ctrl, Panel)
