@@ -22,7 +22,7 @@ Public Class Generate_QR_CODE
                 Dim ds As New DataSet()
                 da.Fill(ds)
                 Dim table As DataTable = ds.Tables(0)
-                GENEREATE_CODE(DataGridView2.SelectedRows(0).Cells(1).Value)
+                GENERATE_CODE(DataGridView2.SelectedRows(0).Cells(1).Value)
 
 
             Else
@@ -162,7 +162,7 @@ Public Class Generate_QR_CODE
         End If
     End Sub
 
-    Private Sub GENEREATE_CODE(code As String)
+    Private Sub GENERATE_CODE(code As String)
 
         ' A QR.png that can't be written is reported, and the picture is cleared rather than showing the old file.
         On Error Resume Next
