@@ -643,7 +643,7 @@ Public Class imagelayout
 
                         Dim pictureBox_co As PictureBox = TryCast(ctrl, PictureBox)
 
-                        Dim boundLabel As New ObtaNex.Barcode.QRCode
+                        Dim qr As New ObtaNex.Barcode.QRCode
                         Dim complt_code As String = ""
                         ' Starts at 1 to skip "Select All". Each value is preceded by a line
                         ' break, so columns with values x and y give vbNewLine & "x" & vbNewLine &
@@ -653,14 +653,14 @@ Public Class imagelayout
                             complt_code += vbNewLine + xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Items.Item(i).ToString).ToString
 
                         Next
-                        boundLabel.Code = complt_code
-                        boundLabel.Resolution = 104
-                        boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                        boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                        qr.Code = complt_code
+                        qr.Resolution = 104
+                        qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                        qr.Format = System.Drawing.Imaging.ImageFormat.Png
                         ' The qrs folder under the startup path must already exist. This method
                         ' creates only the cards folders.
                         Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                        boundLabel.drawBarcode2ImageFile(img_nam)
+                        qr.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
                             Dim was As Image = pictureBox_co.Image
                             pictureBox_co.Image = Image.FromFile(img_nam)
@@ -670,15 +670,15 @@ Public Class imagelayout
                     ElseIf pic.Name = Nothing Then
                         Dim pictureBox_co As PictureBox = TryCast(ctrl, PictureBox)
 
-                        Dim boundLabel As New ObtaNex.Barcode.QRCode
+                        Dim qr As New ObtaNex.Barcode.QRCode
                         Dim complt_code As String = xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Text).ToString
                         System.Console.WriteLine(idx & " : " & complt_code)
-                        boundLabel.Code = complt_code
-                        boundLabel.Resolution = 104
-                        boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                        boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                        qr.Code = complt_code
+                        qr.Resolution = 104
+                        qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                        qr.Format = System.Drawing.Imaging.ImageFormat.Png
                         Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                        boundLabel.drawBarcode2ImageFile(img_nam)
+                        qr.drawBarcode2ImageFile(img_nam)
                         If pictureBox_co IsNot Nothing Then
                             Dim was As Image = pictureBox_co.Image
                             pictureBox_co.Image = Image.FromFile(img_nam)
@@ -759,19 +759,19 @@ Public Class imagelayout
 
                         Dim pictureBox_co_back As PictureBox = TryCast(ctrl_back, PictureBox)
 
-                        Dim boundLabel_back As New ObtaNex.Barcode.QRCode
+                        Dim qr_back As New ObtaNex.Barcode.QRCode
                         Dim complt_code_back As String = ""
                         For i As Integer = 1 To cmb_CODE_Fields.Items.Count - 1
 
                             complt_code_back += vbNewLine + xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Items.Item(i).ToString).ToString
 
                         Next
-                        boundLabel_back.Code = complt_code_back
-                        boundLabel_back.Resolution = 104
-                        boundLabel_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                        boundLabel_back.Format = System.Drawing.Imaging.ImageFormat.Png
+                        qr_back.Code = complt_code_back
+                        qr_back.Resolution = 104
+                        qr_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                        qr_back.Format = System.Drawing.Imaging.ImageFormat.Png
                         Dim img_back_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                        boundLabel_back.drawBarcode2ImageFile(img_back_nam)
+                        qr_back.drawBarcode2ImageFile(img_back_nam)
                         If pictureBox_co_back IsNot Nothing Then
                             Dim was As Image = pictureBox_co_back.Image
                             pictureBox_co_back.Image = Image.FromFile(img_back_nam)
@@ -781,15 +781,15 @@ Public Class imagelayout
                     ElseIf pictureBox_back.Name = Nothing Then
                         Dim pictureBox_co_back As PictureBox = TryCast(ctrl_back, PictureBox)
 
-                        Dim boundLabel_back As New ObtaNex.Barcode.QRCode
+                        Dim qr_back As New ObtaNex.Barcode.QRCode
                         Dim complt_code_back As String = xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Text).ToString
                         System.Console.WriteLine(idx & " : " & complt_code_back)
-                        boundLabel_back.Code = complt_code_back
-                        boundLabel_back.Resolution = 104
-                        boundLabel_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                        boundLabel_back.Format = System.Drawing.Imaging.ImageFormat.Png
+                        qr_back.Code = complt_code_back
+                        qr_back.Resolution = 104
+                        qr_back.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                        qr_back.Format = System.Drawing.Imaging.ImageFormat.Png
                         Dim img_nam_back As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                        boundLabel_back.drawBarcode2ImageFile(img_nam_back)
+                        qr_back.drawBarcode2ImageFile(img_nam_back)
                         If pictureBox_co_back IsNot Nothing Then
                             Dim was As Image = pictureBox_co_back.Image
                             pictureBox_co_back.Image = Image.FromFile(img_nam_back)
@@ -923,19 +923,19 @@ Public Class imagelayout
 
                             Dim pictureBox_co As PictureBox = TryCast(ctrl, PictureBox)
 
-                            Dim boundLabel As New ObtaNex.Barcode.QRCode
+                            Dim qr As New ObtaNex.Barcode.QRCode
                             Dim complt_code As String = ""
                             For i As Integer = 1 To cmb_CODE_Fields.Items.Count - 1
 
                                 complt_code += vbNewLine + xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Items.Item(i).ToString).ToString
 
                             Next
-                            boundLabel.Code = complt_code
-                            boundLabel.Resolution = 104
-                            boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                            boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                            qr.Code = complt_code
+                            qr.Resolution = 104
+                            qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                            qr.Format = System.Drawing.Imaging.ImageFormat.Png
                             Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                            boundLabel.drawBarcode2ImageFile(img_nam)
+                            qr.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
                                 Dim was As Image = pictureBox_co.Image
                                 pictureBox_co.Image = Image.FromFile(img_nam)
@@ -945,16 +945,16 @@ Public Class imagelayout
                         ElseIf pic.Name = Nothing Then
                             Dim pictureBox_co As PictureBox = TryCast(ctrl, PictureBox)
 
-                            Dim boundLabel As New ObtaNex.Barcode.QRCode
+                            Dim qr As New ObtaNex.Barcode.QRCode
                             Dim complt_code As String = xlDs_F.Tables(0).Rows(idx)(cmb_CODE_Fields.Text).ToString
                             System.Console.WriteLine(idx & " : " & complt_code)
-                            boundLabel.Code = complt_code
-                            boundLabel.Resolution = 104
-                            boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                            boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                            qr.Code = complt_code
+                            qr.Resolution = 104
+                            qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                            qr.Format = System.Drawing.Imaging.ImageFormat.Png
                             Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
                             System.Console.WriteLine(img_nam)
-                            boundLabel.drawBarcode2ImageFile(img_nam)
+                            qr.drawBarcode2ImageFile(img_nam)
                             If pictureBox_co IsNot Nothing Then
                                 Dim was As Image = pictureBox_co.Image
                                 pictureBox_co.Image = Image.FromFile(img_nam)
@@ -1275,25 +1275,25 @@ Public Class imagelayout
     ''' cmb_Fields.
     ''' </summary>
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
-        Dim boundLabel As New PictureBox()
+        Dim pic As New PictureBox()
 
-        boundLabel.Width = 145
-        boundLabel.Height = 170
-        boundLabel.Text = "Disconnected"
-        boundLabel.Location = New Point(10, 15)
-        boundLabel.Cursor = Cursors.No
-        boundLabel.BorderStyle = BorderStyle.None
-        boundLabel.TabStop = False
-        boundLabel.Image = My.Resources.Resources.img_bk
+        pic.Width = 145
+        pic.Height = 170
+        pic.Text = "Disconnected"
+        pic.Location = New Point(10, 15)
+        pic.Cursor = Cursors.No
+        pic.BorderStyle = BorderStyle.None
+        pic.TabStop = False
+        pic.Image = My.Resources.Resources.img_bk
 
-        boundLabel.SizeMode = PictureBoxSizeMode.StretchImage
+        pic.SizeMode = PictureBoxSizeMode.StretchImage
         If panel1.Visible = True Then
-            panel1.Controls.Add(boundLabel)
+            panel1.Controls.Add(pic)
         ElseIf Panel3.Visible = True Then
-            Panel3.Controls.Add(boundLabel)
+            Panel3.Controls.Add(pic)
         End If
 
-        worker.boundControls.Add(New controlHandler.boundControl(Me, boundLabel))
+        worker.boundControls.Add(New controlHandler.boundControl(Me, pic))
         worker.bindControls()
     End Sub
 
@@ -1303,34 +1303,34 @@ Public Class imagelayout
     ''' methods, which take an empty Name for a QR element, leave its image.
     ''' </summary>
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
-        Dim boundLabel As New PictureBox()
+        Dim pic As New PictureBox()
 
-        boundLabel.Width = 145
-        boundLabel.Height = 170
-        boundLabel.Text = "Disconnected"
-        boundLabel.Location = New Point(10, 15)
-        boundLabel.Cursor = Cursors.No
-        boundLabel.BorderStyle = BorderStyle.None
-        boundLabel.TabStop = False
-        boundLabel.Image = My.Resources.Resources.img_bk
+        pic.Width = 145
+        pic.Height = 170
+        pic.Text = "Disconnected"
+        pic.Location = New Point(10, 15)
+        pic.Cursor = Cursors.No
+        pic.BorderStyle = BorderStyle.None
+        pic.TabStop = False
+        pic.Image = My.Resources.Resources.img_bk
 
-        boundLabel.SizeMode = PictureBoxSizeMode.StretchImage
+        pic.SizeMode = PictureBoxSizeMode.StretchImage
         If panel1.Visible = True Then
-            panel1.Controls.Add(boundLabel)
+            panel1.Controls.Add(pic)
         ElseIf Panel3.Visible = True Then
-            Panel3.Controls.Add(boundLabel)
+            Panel3.Controls.Add(pic)
         End If
 
         ' If the dialog is cancelled, the element stays on the face with the img_bk placeholder.
         Dim OFD As New OpenFileDialog With {.InitialDirectory = "C:/",
                                              .Filter = "Jpg files (*.jpg)|*.jpg|png Files (*.png)|*.png|bmp Files (*.bmp)|*bmp"}
         If OFD.ShowDialog(Me) = DialogResult.OK Then
-            boundLabel.Image = Image.FromFile(OFD.FileName)
-            boundLabel.Name = OFD.FileName
-            boundLabel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+            pic.Image = Image.FromFile(OFD.FileName)
+            pic.Name = OFD.FileName
+            pic.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         End If
 
-        worker.boundControls.Add(New controlHandler.boundControl(Me, boundLabel))
+        worker.boundControls.Add(New controlHandler.boundControl(Me, pic))
         worker.bindControls()
 
     End Sub
@@ -1514,22 +1514,22 @@ Public Class imagelayout
     ''' empty Name marks it as QR for the generation methods.
     ''' </summary>
     Private Sub Label8_Click(sender As Object, e As EventArgs) Handles Label8.Click
-        Dim boundLabel As New PictureBox()
+        Dim pic As New PictureBox()
 
-        boundLabel.Width = 120
-        boundLabel.Height = 100
-        boundLabel.Text = "Disconnected"
-        boundLabel.Location = New Point(10, 15)
-        boundLabel.Cursor = Cursors.No
-        boundLabel.BorderStyle = BorderStyle.None
-        boundLabel.TabStop = False
-        boundLabel.Image = My.Resources.Resources.img_bk
+        pic.Width = 120
+        pic.Height = 100
+        pic.Text = "Disconnected"
+        pic.Location = New Point(10, 15)
+        pic.Cursor = Cursors.No
+        pic.BorderStyle = BorderStyle.None
+        pic.TabStop = False
+        pic.Image = My.Resources.Resources.img_bk
 
-        boundLabel.SizeMode = PictureBoxSizeMode.StretchImage
+        pic.SizeMode = PictureBoxSizeMode.StretchImage
         If panel1.Visible = True Then
-            panel1.Controls.Add(boundLabel)
+            panel1.Controls.Add(pic)
         ElseIf Panel3.Visible = True Then
-            Panel3.Controls.Add(boundLabel)
+            Panel3.Controls.Add(pic)
         End If
 
         ' From here on any failure is skipped, so the element is still registered when the sample
@@ -1542,9 +1542,9 @@ Public Class imagelayout
         qr.Format = System.Drawing.Imaging.ImageFormat.Png
         ' Each call overwrites the same QR.png in the startup folder.
         qr.drawBarcode2ImageFile(Application.StartupPath + "/QR.png")
-        boundLabel.Image = Image.FromFile(Application.StartupPath + "/QR.png")
+        pic.Image = Image.FromFile(Application.StartupPath + "/QR.png")
 
-        worker.boundControls.Add(New controlHandler.boundControl(Me, boundLabel))
+        worker.boundControls.Add(New controlHandler.boundControl(Me, pic))
         worker.bindControls()
     End Sub
 
@@ -1565,7 +1565,7 @@ Public Class imagelayout
 
                     Dim pic As PictureBox = TryCast(active_new_ctrl, PictureBox)
 
-                    Dim boundLabel As New ObtaNex.Barcode.QRCode
+                    Dim qr As New ObtaNex.Barcode.QRCode
                     ' complt_code starts as Nothing. VB's string + treats that as empty, so the
                     ' text begins with a line break.
                     Dim complt_code As String
@@ -1576,12 +1576,12 @@ Public Class imagelayout
                         complt_code += vbNewLine + xlDs.Tables(0).Rows(rec_no)(cmb_CODE_Fields.Items.Item(i).ToString).ToString
 
                     Next
-                    boundLabel.Code = complt_code
-                    boundLabel.Resolution = 104
-                    boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                    boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                    qr.Code = complt_code
+                    qr.Resolution = 104
+                    qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                    qr.Format = System.Drawing.Imaging.ImageFormat.Png
                     Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                    boundLabel.drawBarcode2ImageFile(img_nam)
+                    qr.drawBarcode2ImageFile(img_nam)
                     If (Not pic Is Nothing) Then
                         pic.Image = Image.FromFile(img_nam)
                     End If
@@ -1596,15 +1596,15 @@ Public Class imagelayout
 
                     Dim pic As PictureBox = TryCast(active_new_ctrl, PictureBox)
 
-                    Dim boundLabel As New ObtaNex.Barcode.QRCode
+                    Dim qr As New ObtaNex.Barcode.QRCode
                     Dim complt_code As String = xlDs.Tables(0).Rows(rec_no)(cmb_CODE_Fields.Text).ToString
-                    boundLabel.Code = complt_code
-                    boundLabel.Resolution = 104
+                    qr.Code = complt_code
+                    qr.Resolution = 104
 
-                    boundLabel.Rotate = ObtaNex.Barcode.Rotate.Rotate270
-                    boundLabel.Format = System.Drawing.Imaging.ImageFormat.Png
+                    qr.Rotate = ObtaNex.Barcode.Rotate.Rotate270
+                    qr.Format = System.Drawing.Imaging.ImageFormat.Png
                     Dim img_nam As String = Application.StartupPath + "/qrs/" + (DateTime.Now.Ticks).ToString + ".png"
-                    boundLabel.drawBarcode2ImageFile(img_nam)
+                    qr.drawBarcode2ImageFile(img_nam)
                     If (Not pic Is Nothing) Then
                         pic.Image = Image.FromFile(img_nam)
                     End If
