@@ -102,7 +102,7 @@ Public Class CardJobsTests
     <Theory, InlineData("Name"), InlineData("Select All")>
     Public Sub GenerateSingleSideWritesEachRowsCardWithItsTextPhotoQrAndTheMark(code As String)
         Dim lay = Designer("Single Sided")
-        Dim txt = Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
+        Dim txt = Place(lay, "DynamicTextToolStripMenuItem_Click", "Name", 10, 15)
         Dim pic = Place(lay, "ToolStripMenuItem2_Click", "Photo", 600, 20)
         ' A static image chosen from a file; the Name text is realigned while the field combo shows Photo.
         Answer("Open", Rows(2)(2))
@@ -133,8 +133,8 @@ Public Class CardJobsTests
     <Theory, InlineData("Single Sided", 4, "F1", "F1"), InlineData("Double Sided", 7, "F2 B2", "F1 F2 B1 B2")>
     Public Sub PrintOptionsTilesTheCardsOntoSheetsAndReportsProgress(type As String, size As Integer, lastSheets As String, sheets As String)
         Dim lay = Designer(type)
-        Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
-        If type = "Double Sided" Then Run(lay, "btn_back_Click") : Place(lay, "TEST2ToolStripMenuItem_Click", "Dept", 10, 15)
+        Place(lay, "DynamicTextToolStripMenuItem_Click", "Name", 10, 15)
+        If type = "Double Sided" Then Run(lay, "btn_back_Click") : Place(lay, "DynamicTextToolStripMenuItem_Click", "Dept", 10, 15)
         lay.Button3.PerformClick()
         Dim po = Forms.Print_Options
         po.cmb_papersize.SelectedIndex = size
@@ -162,11 +162,11 @@ Public Class CardJobsTests
     <Fact>
     Public Sub DoubleSidedPrintPaintsTheHiddenBackAndTilesEachBackWhereItsFrontStands()
         Dim lay = Designer("Double Sided")
-        Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
+        Place(lay, "DynamicTextToolStripMenuItem_Click", "Name", 10, 15)
         Place(lay, "ToolStripMenuItem2_Click", "Photo", 600, 20)
         Place(lay, "Label8_Click", Nothing, 300, 300)
         Run(lay, "btn_back_Click")
-        Dim txt = Place(lay, "TEST2ToolStripMenuItem_Click", "Dept", 10, 15)
+        Dim txt = Place(lay, "DynamicTextToolStripMenuItem_Click", "Dept", 10, 15)
         Place(lay, "Label8_Click", Nothing, 600, 300)
         lay.cmb_CODE_Fields.SelectedItem = "Name"
         Run(lay, "btn_front_Click")
@@ -215,7 +215,7 @@ Public Class CardJobsTests
     <Fact>
     Public Sub SearchLoadsTheChosenRowIntoTheFacesAndTheRecordStepsStopAtTheLast()
         Dim lay = Designer("Double Sided")
-        Dim txt = Place(lay, "TEST2ToolStripMenuItem_Click", "Name", 10, 15)
+        Dim txt = Place(lay, "DynamicTextToolStripMenuItem_Click", "Name", 10, 15)
         Run(lay, "Label12_Click")
         Forms.show_data.cmb_fields.Text = "Dept"
         Forms.show_data.txt_search.Text = "HR"

@@ -42,7 +42,7 @@ Public Class ControlHandlerTests
 
     <Fact>
     Public Sub DynamicTextIsSelectedByItsLabelMovedAndTakesTheFooterFont()
-        Run("TEST2ToolStripMenuItem_Click")
+        Run("DynamicTextToolStripMenuItem_Click")
         Dim el = lay.panel1.Controls.OfType(Of Panel)().Single()
         Drag(el.Controls(0), 2, 2, 300, 150)
         Assert.True(active_ctrl)

@@ -66,8 +66,8 @@ Partial Class imagelayout
         Me.txt_static_text = New System.Windows.Forms.TextBox()
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog()
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.TESTToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.TEST2ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.StaticTextToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DynamicTextToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ContextMenuStrip2 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
@@ -595,21 +595,21 @@ Partial Class imagelayout
         'ContextMenuStrip1
         '
         Me.ContextMenuStrip1.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TESTToolStripMenuItem, Me.TEST2ToolStripMenuItem})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StaticTextToolStripMenuItem, Me.DynamicTextToolStripMenuItem})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(132, 48)
         '
-        'TESTToolStripMenuItem
+        'StaticTextToolStripMenuItem
         '
-        Me.TESTToolStripMenuItem.Name = "TESTToolStripMenuItem"
-        Me.TESTToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
-        Me.TESTToolStripMenuItem.Text = "Static"
+        Me.StaticTextToolStripMenuItem.Name = "StaticTextToolStripMenuItem"
+        Me.StaticTextToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
+        Me.StaticTextToolStripMenuItem.Text = "Static"
         '
-        'TEST2ToolStripMenuItem
+        'DynamicTextToolStripMenuItem
         '
-        Me.TEST2ToolStripMenuItem.Name = "TEST2ToolStripMenuItem"
-        Me.TEST2ToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
-        Me.TEST2ToolStripMenuItem.Text = "Dynamic"
+        Me.DynamicTextToolStripMenuItem.Name = "DynamicTextToolStripMenuItem"
+        Me.DynamicTextToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
+        Me.DynamicTextToolStripMenuItem.Text = "Dynamic"
         '
         'ContextMenuStrip2
         '
@@ -693,8 +693,8 @@ Partial Class imagelayout
     Friend WithEvents NUD_font_size As System.Windows.Forms.NumericUpDown
     Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents TESTToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents TEST2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StaticTextToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DynamicTextToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents txt_static_text As System.Windows.Forms.TextBox
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents Button4 As System.Windows.Forms.Button

@@ -463,14 +463,14 @@ Public Class imagelayout
     ''' Button4 is shown and btn_edit_OK stays hidden, so OK creates a new element instead of
     ''' editing one.
     ''' </summary>
-    Private Sub TESTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TESTToolStripMenuItem.Click
+    Private Sub StaticTextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles StaticTextToolStripMenuItem.Click
         Panel2.Visible = True
         Button4.Visible = True
         txt_static_text.Visible = True
         txt_static_text.Focus()
     End Sub
 
-    Private Sub TEST2ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TEST2ToolStripMenuItem.Click
+    Private Sub DynamicTextToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DynamicTextToolStripMenuItem.Click
         ' "Disconnected" is placeholder text until a column is chosen in cmb_Fields.
         Dim boundLabel As New Label()
         Dim pnl As New Panel()
