@@ -21,7 +21,6 @@ Public Class Generate_QR_CODE
                 Dim da As New System.Data.OleDb.OleDbDataAdapter(strSQL, conn)
                 Dim ds As New DataSet()
                 da.Fill(ds)
-                Dim table As DataTable = ds.Tables(0)
                 GENERATE_CODE(DataGridView2.SelectedRows(0).Cells(1).Value)
 
 

@@ -166,7 +166,6 @@ Public Class imagelayout
             Dim conStr As String = file_info.FullName
             Dim MyConn As System.Data.OleDb.OleDbConnection
             Dim MyCommand As System.Data.OleDb.OleDbDataAdapter
-            Dim MyData As System.Data.OleDb.OleDbDataReader
 
             MyConn = New System.Data.OleDb.OleDbConnection(DataConnection(conStr))
 
@@ -262,7 +261,6 @@ Public Class imagelayout
                 Dim xlDa As New System.Data.OleDb.OleDbDataAdapter(xlCmd, xlConn)
                 Dim xlDs As New System.Data.DataSet
                 xlDa.Fill(xlDs)
-                Dim xlDt As DataTable = xlDs.Tables(0)
                 ' The Name is changed before the load is tried, so the element stays bound even
                 ' when its image fails to load.
                 active_new_ctrl.Name = cmb_Fields.Text
@@ -285,7 +283,6 @@ Public Class imagelayout
                 Dim xlDa As New System.Data.OleDb.OleDbDataAdapter(xlCmd, xlConn)
                 Dim xlDs As New System.Data.DataSet
                 xlDa.Fill(xlDs)
-                Dim xlDt As DataTable = xlDs.Tables(0)
                 active_new_ctrl.Name = cmb_Fields.Text
                 Dim p As Panel = TryCast(active_new_ctrl, Panel)
                 ' Assumes the panel's first child is its Label, as every text element created in
@@ -606,7 +603,6 @@ Public Class imagelayout
         Dim xlDa_F As New System.Data.OleDb.OleDbDataAdapter(xlCmd_F, xlConn_F)
         Dim xlDs_F As New System.Data.DataSet
         xlDa_F.Fill(xlDs_F)
-        Dim xlDt_F As DataTable = xlDs_F.Tables(0)
         Dim idx As Integer
         ' An empty sheet runs no iterations and writes no images.
         For idx = 0 To xlDs_F.Tables(0).Rows.Count - 1
@@ -901,7 +897,6 @@ Public Class imagelayout
         Dim xlDa_F As New System.Data.OleDb.OleDbDataAdapter(xlCmd_F, xlConn_F)
         Dim xlDs_F As New System.Data.DataSet
         xlDa_F.Fill(xlDs_F)
-        Dim xlDt_F As DataTable = xlDs_F.Tables(0)
         Dim idx As Integer
         For idx = 0 To xlDs_F.Tables(0).Rows.Count - 1
 
@@ -1181,7 +1176,6 @@ Public Class imagelayout
             Dim xlDa_R As New System.Data.OleDb.OleDbDataAdapter(xlCmd_R, xlConn_R)
             Dim xlDs_R As New System.Data.DataSet
             xlDa_R.Fill(xlDs_R)
-            Dim xlDt_R As DataTable = xlDs_R.Tables(0)
 
             For Each ctrl As Control In panel1.Controls
                 If ctrl.GetType().ToString().Contains("Panel") Then
@@ -1237,7 +1231,6 @@ Public Class imagelayout
             Dim xlDa_R As New System.Data.OleDb.OleDbDataAdapter(xlCmd_R, xlConn_R)
             Dim xlDs_R As New System.Data.DataSet
             xlDa_R.Fill(xlDs_R)
-            Dim xlDt_R As DataTable = xlDs_R.Tables(0)
 
             For Each ctrl As Control In panel1.Controls
                 If ctrl.GetType().ToString().Contains("Panel") Then
@@ -1561,7 +1554,6 @@ Public Class imagelayout
                     Dim xlDa As New System.Data.OleDb.OleDbDataAdapter(xlCmd, xlConn)
                     Dim xlDs As New System.Data.DataSet
                     xlDa.Fill(xlDs)
-                    Dim xlDt As DataTable = xlDs.Tables(0)
 
                     Dim pic As PictureBox = TryCast(active_new_ctrl, PictureBox)
 
@@ -1592,7 +1584,6 @@ Public Class imagelayout
                     Dim xlDa As New System.Data.OleDb.OleDbDataAdapter(xlCmd, xlConn)
                     Dim xlDs As New System.Data.DataSet
                     xlDa.Fill(xlDs)
-                    Dim xlDt As DataTable = xlDs.Tables(0)
 
                     Dim pic As PictureBox = TryCast(active_new_ctrl, PictureBox)
 
