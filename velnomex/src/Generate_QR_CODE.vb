@@ -126,10 +126,10 @@ Public Class Generate_QR_CODE
             releaseObject(objWorkbook)
 
             path = info.FullName
-            Dim objConntionn As New System.Data.OleDb.OleDbConnection(DataConnection(path))
-            Dim objdaptr As New System.Data.OleDb.OleDbDataAdapter("Select * From [" & sheet_nm & "]", objConntionn)
+            Dim objConnection As New System.Data.OleDb.OleDbConnection(DataConnection(path))
+            Dim objAdapter As New System.Data.OleDb.OleDbDataAdapter("Select * From [" & sheet_nm & "]", objConnection)
             Dim objdst As New DataSet()
-            objdaptr.Fill(objdst, "[" & sheet_nm & "]")
+            objAdapter.Fill(objdst, "[" & sheet_nm & "]")
             DataGridView1.DataSource = objdst.Tables(0)
         End If
 

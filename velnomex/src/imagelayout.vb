@@ -163,17 +163,17 @@ Public Class imagelayout
             ReleaseObject(app)
             ReleaseObject(xbook)
 
-            Dim conStr As String = file_info.FullName
+            Dim file_path As String = file_info.FullName
             Dim MyConn As System.Data.OleDb.OleDbConnection
-            Dim MyCommand As System.Data.OleDb.OleDbDataAdapter
+            Dim MyAdapter As System.Data.OleDb.OleDbDataAdapter
 
-            MyConn = New System.Data.OleDb.OleDbConnection(DataConnection(conStr))
+            MyConn = New System.Data.OleDb.OleDbConnection(DataConnection(file_path))
 
 
-            MyCommand = New System.Data.OleDb.OleDbDataAdapter("Select * From " + table_name, MyConn)
+            MyAdapter = New System.Data.OleDb.OleDbDataAdapter("Select * From " + table_name, MyConn)
             Dim DtSet As DataSet
             DtSet = New DataSet
-            MyCommand.Fill(DtSet, table_name)
+            MyAdapter.Fill(DtSet, table_name)
 
             ' An empty sheet gives 0, and then any forward step shows "Last Record" at once.
             tot_recs = DtSet.Tables(0).Rows.Count

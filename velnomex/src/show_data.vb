@@ -34,10 +34,10 @@ Public Class show_data
     Private Sub GET_FIELDS(ByVal tbl_nm As String)
         Dim myConn = New OleDbConnection(DataConnection(excel_file_path))
         Dim str As String = "select * from " & tbl_nm
-        Dim myCommand = New OleDbDataAdapter(str, myConn)
-        Dim dtsome = New DataSet
-        myCommand.Fill(dtsome)
-        Dim dt As DataTable = dtsome.Tables(0)
+        Dim myAdapter = New OleDbDataAdapter(str, myConn)
+        Dim ds = New DataSet
+        myAdapter.Fill(ds)
+        Dim dt As DataTable = ds.Tables(0)
         ' A VB array bound is the upper index, so this holds Count + 1 slots and the last stays
         ' empty.
         Dim myArray(dt.Columns.Count) As String
@@ -50,17 +50,17 @@ Public Class show_data
     End Sub
     Private Sub LOAD_DB_DATA()
         If excel_file_path <> "" Then
-            Dim myText As String
+            Dim sheet_nm As String
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
             Dim myExcel = New FileInfo(excel_file_path)
             Try
                 book1 = refApp.Workbooks.Open(excel_file_path)
-                myText = book1.Worksheets(1).Name
+                sheet_nm = book1.Worksheets(1).Name
                 ' The OleDb Excel provider names a worksheet table as the sheet name plus "$", and the
                 ' brackets allow spaces in it; a .csv file's table is its file name.
-                myText = myText & SheetSuffix(excel_file_path)
-                table_name = "[" & myText & "]"
+                sheet_nm = sheet_nm & SheetSuffix(excel_file_path)
+                table_name = "[" & sheet_nm & "]"
                 ' Excel is closed, quit and released here, also when the file fails to open; it is
                 ' only used to read the first sheet's name before OleDb reads the file.
                 book1.Close()
@@ -69,52 +69,52 @@ Public Class show_data
                 releaseObject(refApp)
             End Try
             releaseObject(book1)
-            Dim Dbstring = myExcel.FullName
-            Dim myConn = New OleDbConnection(DataConnection(Dbstring))
+            Dim file_path = myExcel.FullName
+            Dim myConn = New OleDbConnection(DataConnection(file_path))
 
-            Dim myCommand = New OleDbDataAdapter("Select * From [" & myText & "]", myConn)
-            Dim dtsome = New DataSet
-            myCommand.Fill(dtsome, "[" & myText & "]")
+            Dim myAdapter = New OleDbDataAdapter("Select * From [" & sheet_nm & "]", myConn)
+            Dim ds = New DataSet
+            myAdapter.Fill(ds, "[" & sheet_nm & "]")
             ' On zero rows the grid keeps its previous data source and only the count label
             ' changes.
-            lbl_tot_records.Text = dtsome.Tables(0).Rows.Count & " Record(s) Found."
-            If dtsome.Tables(0).Rows.Count > 0 Then
-                DataGridView1.DataSource = dtsome.Tables(0)
+            lbl_tot_records.Text = ds.Tables(0).Rows.Count & " Record(s) Found."
+            If ds.Tables(0).Rows.Count > 0 Then
+                DataGridView1.DataSource = ds.Tables(0)
             End If
         End If
     End Sub
     Private Sub Search_DB_DATA(ByVal field_nm As String)
         If excel_file_path <> "" Then
-            Dim myText As String
+            Dim sheet_nm As String
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
             Dim myExcel = New FileInfo(excel_file_path)
             Try
                 book1 = refApp.Workbooks.Open(excel_file_path)
-                myText = book1.Worksheets(1).Name
-                myText = myText & SheetSuffix(excel_file_path)
-                table_name = "[" & myText & "]"
+                sheet_nm = book1.Worksheets(1).Name
+                sheet_nm = sheet_nm & SheetSuffix(excel_file_path)
+                table_name = "[" & sheet_nm & "]"
                 book1.Close()
             Finally
                 refApp.Quit()
                 releaseObject(refApp)
             End Try
             releaseObject(book1)
-            Dim Dbstring = myExcel.FullName
+            Dim file_path = myExcel.FullName
             ' The column name cannot be a parameter, so it is bracketed and joined into the SQL
             ' text.
             field_nm = "[" & field_nm & "] like "
-            Dim myConn = New OleDbConnection(DataConnection(Dbstring))
-            Dim str = "Select * From [" & myText & "]" & "Where " & field_nm & " ?"
-            Dim myCommand = New OleDbDataAdapter(str, myConn)
+            Dim myConn = New OleDbConnection(DataConnection(file_path))
+            Dim str = "Select * From [" & sheet_nm & "]" & "Where " & field_nm & " ?"
+            Dim myAdapter = New OleDbDataAdapter(str, myConn)
             ' OleDb binds "?" by position, so the parameter name is not matched. The "%" on both
             ' sides matches the text anywhere in the field.
-            myCommand.SelectCommand.Parameters.AddWithValue("@search", "%" & txt_search.Text & "%")
-            Dim dtsome = New DataSet
-            myCommand.Fill(dtsome, "[" & myText & "]")
-            lbl_tot_records.Text = dtsome.Tables(0).Rows.Count & " Record(s) Found."
-            If dtsome.Tables(0).Rows.Count > 0 Then
-                DataGridView1.DataSource = dtsome.Tables(0)
+            myAdapter.SelectCommand.Parameters.AddWithValue("@search", "%" & txt_search.Text & "%")
+            Dim ds = New DataSet
+            myAdapter.Fill(ds, "[" & sheet_nm & "]")
+            lbl_tot_records.Text = ds.Tables(0).Rows.Count & " Record(s) Found."
+            If ds.Tables(0).Rows.Count > 0 Then
+                DataGridView1.DataSource = ds.Tables(0)
             End If
         End If
     End Sub
@@ -159,10 +159,10 @@ Public Class show_data
 
         Dim myConn = New OleDbConnection(DataConnection(excel_file_path))
         Dim str As String = "select * from " & table_name
-        Dim myCommand = New OleDbDataAdapter(str, myConn)
-        Dim dtsome = New DataSet
-        myCommand.Fill(dtsome)
-        Dim dt As DataTable = dtsome.Tables(0)
+        Dim myAdapter = New OleDbDataAdapter(str, myConn)
+        Dim ds = New DataSet
+        myAdapter.Fill(ds)
+        Dim dt As DataTable = ds.Tables(0)
         ' After a search the grid holds only the matches, so the chosen row is found in the whole sheet.
         For Each r As DataRow In dt.Rows
             If r.ItemArray.SequenceEqual(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.ItemArray) Then imagelayout.rec_no = dt.Rows.IndexOf(r) : Exit For
@@ -172,13 +172,13 @@ Public Class show_data
         For Each mycon As Control In imagelayout.Panel1.Controls
             If mycon.GetType.ToString.Contains("Panel") Then
                 Dim pan As Panel = TryCast(mycon, Panel)
-                pan.Controls(0).Text = dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
+                pan.Controls(0).Text = ds.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
             Else
                 If mycon.GetType.ToString.Contains("PictureBox") Then
                     Dim pict As PictureBox = TryCast(mycon, PictureBox)
                     If pict IsNot Nothing Then
                         Dim old As Image = pict.Image
-                        pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                        pict.Image = Image.FromFile(ds.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
                         ' Only a replaced image is released, with the file it holds open.
                         If old IsNot Nothing AndAlso pict.Image IsNot old Then old.Dispose()
                     End If
@@ -188,13 +188,13 @@ Public Class show_data
         For Each mycon As Control In imagelayout.Panel3.Controls
             If mycon.GetType.ToString.Contains("Panel") Then
                 Dim pan As Panel = TryCast(mycon, Panel)
-                pan.Controls(0).Text = dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
+                pan.Controls(0).Text = ds.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString
             Else
                 If mycon.GetType.ToString.Contains("PictureBox") Then
                     Dim pict As PictureBox = TryCast(mycon, PictureBox)
                     If pict IsNot Nothing Then
                         Dim old As Image = pict.Image
-                        pict.Image = Image.FromFile(dtsome.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
+                        pict.Image = Image.FromFile(ds.Tables(0).Rows(imagelayout.rec_no)(mycon.Name).ToString)
                         ' Only a replaced image is released, with the file it holds open.
                         If old IsNot Nothing AndAlso pict.Image IsNot old Then old.Dispose()
                     End If
