@@ -259,7 +259,7 @@ Public Class Print_Options
         Dim height As Long
         Dim h_gap, w_gap As Long
         Dim cnt_img As Long
-        Dim min_ht, min_wt As Integer
+        Dim sheet_ht, sheet_wt As Integer
         Dim img_wt, img_ht As Long
         Dim act_wt, act_ht As Double
         Dim no_of_col, no_of_row As Integer
@@ -268,7 +268,7 @@ Public Class Print_Options
         Dim color As Color
         Dim end_img_cnt As Long
         Dim limit As Long
-        Dim col_cnt As Double
+        Dim row_cnt As Double
 
         '*********************************************
         Dim font As Font
@@ -285,12 +285,12 @@ Public Class Print_Options
         cnt_img = System.IO.Directory.GetFiles(path, "*.jpg").Count               '*****to get number of images in particular folder
         ' The sheet size comes from the hidden millimetre boxes. For A4 at 300 DPI: 8.3 in =
         ' 210.82 mm gives 2490 px, and 11.7 in = 297.18 mm gives 3510 px.
-        min_wt = Val(txt_width_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
-        min_ht = Val(txt_height_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
+        sheet_wt = Val(txt_width_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
+        sheet_ht = Val(txt_height_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
         no_of_col = 1
         no_of_row = 1
-        act_wt = min_wt - width
-        act_ht = min_ht - 100 - height
+        act_wt = sheet_wt - width
+        act_ht = sheet_ht - 100 - height
 
         ' The first column takes only the card width. Each further column needs the card width
         ' plus a gap, strictly less than the width left. Example: sheet 2490, card 1000, gap 30 mm
@@ -320,7 +320,7 @@ Public Class Print_Options
         '*********************************************
 
         '*****declaring new empty image with custom width and height *****
-        main_img = New System.Drawing.Bitmap(min_wt, min_ht)
+        main_img = New System.Drawing.Bitmap(sheet_wt, sheet_ht)
         '*****saving its reference in gg variable*****
         gg = System.Drawing.Graphics.FromImage(main_img)
         '*********************************************
@@ -338,7 +338,7 @@ Public Class Print_Options
         gg.DrawString(txt_cust_name.Text, font, brush, point)
         '*********************************************
 
-        limit = Math.Floor(min_ht / (height))
+        limit = Math.Floor(sheet_ht / (height))
         end_img_cnt = 1
         ' Cards are placed in card-number order (ID1, ID2, ... ID10, by the number after "ID"), as
         ' GetFiles keeps no order, so each back on B1 stands where its front stands on F1.
@@ -353,15 +353,15 @@ Public Class Print_Options
                 If cnt Mod no_of_col = 0 And cnt > 0 Then           '***to skip height after putting 1 column row.
                     h = h + img_ht + Val(NUD_height_gap.Value) * Val(txt_DPI.Text) / 25.4
                     w = 0
-                    col_cnt = col_cnt + 1
+                    row_cnt = row_cnt + 1
                     ' Once no_of_row rows are filled, the sheet is saved, and the card that
                     ' overflowed is drawn at the top left of a fresh sheet. cnt is reset to 0 and
                     ' becomes 1 after this draw, so the next card moves right.
-                    If col_cnt = no_of_row Then
+                    If row_cnt = no_of_row Then
                         main_img.Save(main_img_path + "/" + "F" & end_img_cnt & ".jpg")
                         gg.Dispose()
                         main_img.Dispose()
-                        main_img = New System.Drawing.Bitmap(min_wt, min_ht)
+                        main_img = New System.Drawing.Bitmap(sheet_wt, sheet_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         ' Every new sheet gets the customer name again, at the same point.
                         gg.DrawString(txt_cust_name.Text, font, brush, point)
@@ -369,7 +369,7 @@ Public Class Print_Options
                         h = 100        '***Starting height
                         cnt = 0
                         end_img_cnt = end_img_cnt + 1
-                        col_cnt = 0
+                        row_cnt = 0
                     End If
                 ElseIf cnt Mod no_of_col <> 0 And cnt > 0 Then
                     ' The step to the right is one card width plus the horizontal gap, recomputed
@@ -407,7 +407,7 @@ Public Class Print_Options
         Dim height As Long
         Dim h_gap, w_gap As Long
         Dim cnt_img As Long
-        Dim min_ht, min_wt As Integer
+        Dim sheet_ht, sheet_wt As Integer
         Dim img_wt, img_ht As Long
         Dim act_wt, act_ht As Double
         Dim no_of_col, no_of_row As Integer
@@ -416,7 +416,7 @@ Public Class Print_Options
         Dim color As Color
         Dim end_img_cnt As Long
         Dim limit As Long
-        Dim col_cnt As Double
+        Dim row_cnt As Double
 
         '*********************************************
         Dim font As Font
@@ -431,12 +431,12 @@ Public Class Print_Options
         h_gap = Val(NUD_height_gap.Value) * Val(txt_DPI.Text) / 25.4               '*****convert gap from mm to pixcel*****
         w_gap = Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4               '*****convert gap from mm to pixcel*****
         cnt_img = System.IO.Directory.GetFiles(path, "*.jpg").Count               '*****to get number of images in particular folder
-        min_wt = Val(txt_width_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
-        min_ht = Val(txt_height_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
+        sheet_wt = Val(txt_width_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
+        sheet_ht = Val(txt_height_MM.Text) * Val(txt_DPI.Text) / 25.4               ' *****converting mm to pixels*****
         no_of_col = 1
         no_of_row = 1
-        act_wt = min_wt - width
-        act_ht = min_ht - 100 - height
+        act_wt = sheet_wt - width
+        act_ht = sheet_ht - 100 - height
 
         While act_wt > 0
             If width + w_gap < act_wt Then
@@ -460,7 +460,7 @@ Public Class Print_Options
         '*********************************************
 
         '*****declaring new empty image with custom width and height *****
-        main_img = New System.Drawing.Bitmap(min_wt, min_ht)
+        main_img = New System.Drawing.Bitmap(sheet_wt, sheet_ht)
         '*****saving its reference in gg variable*****
         gg = System.Drawing.Graphics.FromImage(main_img)
         '*********************************************
@@ -476,7 +476,7 @@ Public Class Print_Options
         gg.DrawString(txt_cust_name.Text, font, brush, point)
         '*********************************************
 
-        limit = Math.Floor(min_ht / (height))
+        limit = Math.Floor(sheet_ht / (height))
         end_img_cnt = 1
         For Each f As System.IO.FileInfo In Fileinfo
 
@@ -484,19 +484,19 @@ Public Class Print_Options
                 If cnt Mod no_of_col = 0 And cnt > 0 Then           '***to skip height after putting 1 column row.
                     h = h + img_ht + Val(NUD_height_gap.Value) * Val(txt_DPI.Text) / 25.4
                     w = 0
-                    col_cnt = col_cnt + 1
-                    If col_cnt = no_of_row Then
+                    row_cnt = row_cnt + 1
+                    If row_cnt = no_of_row Then
                         main_img.Save(main_img_path + "/" + "B" & end_img_cnt & ".jpg")
                         gg.Dispose()
                         main_img.Dispose()
-                        main_img = New System.Drawing.Bitmap(min_wt, min_ht)
+                        main_img = New System.Drawing.Bitmap(sheet_wt, sheet_ht)
                         gg = System.Drawing.Graphics.FromImage(main_img)
                         gg.DrawString(txt_cust_name.Text, font, brush, point)
                         w = 0
                         h = 100        '***Starting height
                         cnt = 0
                         end_img_cnt = end_img_cnt + 1
-                        col_cnt = 0
+                        row_cnt = 0
                     End If
                 ElseIf cnt Mod no_of_col <> 0 And cnt > 0 Then
                     w = w + img_wt + Val(NUD_width_gap.Value) * Val(txt_DPI.Text) / 25.4
