@@ -80,7 +80,7 @@ Public Class Generate_QR_CODE
         CheckCol.HeaderText = "Select"
         CheckCol.Name = "chk1"
         DataGridView2.Columns(0).Width = 50
-        DataGridView2.ColumnCount = Val(DataGridView2.ColumnCount) + 1
+        DataGridView2.ColumnCount = DataGridView2.ColumnCount + 1
         DataGridView2.RowCount = 1
         DataGridView2.Rows(0).Cells(1).Value = "Select All"
         DataGridView2.Columns(1).HeaderText = "Fields"
@@ -93,7 +93,7 @@ Public Class Generate_QR_CODE
             header_array(i) = col.ColumnName
             cmb_fields.Items.Add(header_array(i))
 
-            DataGridView2.RowCount = Val(DataGridView2.RowCount) + 1
+            DataGridView2.RowCount = DataGridView2.RowCount + 1
             ' Row 0 holds "Select All", so each field name goes one row below its column index.
             DataGridView2.Rows(i + 1).Cells(1).Value = header_array(i)
             i = i + 1

@@ -162,7 +162,7 @@ Public Class Print_Options
                 end_img_cnt = end_img_cnt + 1
                 row = 0
             End If
-            If f.Name.ToString().Contains(".jpg") Then
+            If f.Name.Contains(".jpg") Then
                 If cnt_h Mod 2 = 0 And cnt_h > 0 Then       '*****gives the vertical height.
                     h = h + y
                     w = 0
@@ -215,7 +215,7 @@ Public Class Print_Options
                 end_img_cnt = end_img_cnt + 1
                 row = 0
             End If
-            If f.Name.ToString().Contains(".jpg") Then
+            If f.Name.Contains(".jpg") Then
                 If cnt_h Mod 2 = 0 And cnt_h > 0 Then       '*****gives the vertical height.
                     h = h + y
                     w = 0
@@ -346,7 +346,7 @@ Public Class Print_Options
 
             ' Any name containing ".jpg" counts as a card. All other files are skipped without
             ' moving the position.
-            If f.Name.ToString().Contains(".jpg") Then
+            If f.Name.Contains(".jpg") Then
                 ' When cnt reaches a multiple of no_of_col, the next card starts a new row. The
                 ' new row is one card height plus the vertical gap lower, and w returns to the
                 ' left edge.
@@ -480,7 +480,7 @@ Public Class Print_Options
         end_img_cnt = 1
         For Each f As System.IO.FileInfo In Fileinfo
 
-            If f.Name.ToString().Contains(".jpg") Then
+            If f.Name.Contains(".jpg") Then
                 If cnt Mod no_of_col = 0 And cnt > 0 Then           '***to skip height after putting 1 column row.
                     h = h + img_ht + Val(NUD_height_gap.Value) * Val(txt_DPI.Text) / 25.4
                     w = 0

@@ -1074,7 +1074,7 @@ Public Class imagelayout
                 ml_img_rows += 1
                 row_count = 0
             End If
-            If file.Name.ToString.Contains(".jpg") Then
+            If file.Name.Contains(".jpg") Then
 
 
                 ' An even index after the first starts a new row 800 lower at x = 0. An odd index
