@@ -53,7 +53,7 @@ Public Class show_data
             Dim sheet_nm As String
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
-            Dim myExcel = New FileInfo(excel_file_path)
+            Dim file_info = New FileInfo(excel_file_path)
             Try
                 book1 = refApp.Workbooks.Open(excel_file_path)
                 sheet_nm = book1.Worksheets(1).Name
@@ -69,7 +69,7 @@ Public Class show_data
                 releaseObject(refApp)
             End Try
             releaseObject(book1)
-            Dim file_path = myExcel.FullName
+            Dim file_path = file_info.FullName
             Dim myConn = New OleDbConnection(DataConnection(file_path))
 
             Dim myAdapter = New OleDbDataAdapter("Select * From [" & sheet_nm & "]", myConn)
@@ -88,7 +88,7 @@ Public Class show_data
             Dim sheet_nm As String
             Dim book1 As Excel.Workbook
             Dim refApp As New Excel.Application
-            Dim myExcel = New FileInfo(excel_file_path)
+            Dim file_info = New FileInfo(excel_file_path)
             Try
                 book1 = refApp.Workbooks.Open(excel_file_path)
                 sheet_nm = book1.Worksheets(1).Name
@@ -100,7 +100,7 @@ Public Class show_data
                 releaseObject(refApp)
             End Try
             releaseObject(book1)
-            Dim file_path = myExcel.FullName
+            Dim file_path = file_info.FullName
             ' The column name cannot be a parameter, so it is bracketed and joined into the SQL
             ' text.
             field_nm = "[" & field_nm & "] like "
