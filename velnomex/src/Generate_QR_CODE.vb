@@ -21,8 +21,7 @@ Public Class Generate_QR_CODE
                 Dim da As New System.Data.OleDb.OleDbDataAdapter(strSQL, conn)
                 Dim ds As New DataSet()
                 da.Fill(ds)
-                Dim table As DataTable = ds.Tables(0)
-                GENEREATE_CODE(DataGridView2.SelectedRows(0).Cells(1).Value)
+                GENERATE_CODE(DataGridView2.SelectedRows(0).Cells(1).Value)
 
 
             Else
@@ -81,7 +80,7 @@ Public Class Generate_QR_CODE
         CheckCol.HeaderText = "Select"
         CheckCol.Name = "chk1"
         DataGridView2.Columns(0).Width = 50
-        DataGridView2.ColumnCount = Val(DataGridView2.ColumnCount) + 1
+        DataGridView2.ColumnCount = DataGridView2.ColumnCount + 1
         DataGridView2.RowCount = 1
         DataGridView2.Rows(0).Cells(1).Value = "Select All"
         DataGridView2.Columns(1).HeaderText = "Fields"
@@ -94,7 +93,7 @@ Public Class Generate_QR_CODE
             header_array(i) = col.ColumnName
             cmb_fields.Items.Add(header_array(i))
 
-            DataGridView2.RowCount = Val(DataGridView2.RowCount) + 1
+            DataGridView2.RowCount = DataGridView2.RowCount + 1
             ' Row 0 holds "Select All", so each field name goes one row below its column index.
             DataGridView2.Rows(i + 1).Cells(1).Value = header_array(i)
             i = i + 1
@@ -127,10 +126,10 @@ Public Class Generate_QR_CODE
             releaseObject(objWorkbook)
 
             path = info.FullName
-            Dim objConntionn As New System.Data.OleDb.OleDbConnection(DataConnection(path))
-            Dim objdaptr As New System.Data.OleDb.OleDbDataAdapter("Select * From [" & sheet_nm & "]", objConntionn)
+            Dim objConnection As New System.Data.OleDb.OleDbConnection(DataConnection(path))
+            Dim objAdapter As New System.Data.OleDb.OleDbDataAdapter("Select * From [" & sheet_nm & "]", objConnection)
             Dim objdst As New DataSet()
-            objdaptr.Fill(objdst, "[" & sheet_nm & "]")
+            objAdapter.Fill(objdst, "[" & sheet_nm & "]")
             DataGridView1.DataSource = objdst.Tables(0)
         End If
 
@@ -162,7 +161,7 @@ Public Class Generate_QR_CODE
         End If
     End Sub
 
-    Private Sub GENEREATE_CODE(code As String)
+    Private Sub GENERATE_CODE(code As String)
 
         ' A QR.png that can't be written is reported, and the picture is cleared rather than showing the old file.
         On Error Resume Next
