@@ -1,3 +1,4 @@
+using BarcodeDefinitions;
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;
@@ -1027,61 +1028,61 @@ namespace ObtaNex.Barcode
         }
 
         /// <summary>
-        /// Maps the public enum to the renderer's numeric type codes. These codes are not in
-        /// declaration order; for example INTERLEAVED25 is 19 and ISBN_2 is 46. Any unlisted value
-        /// falls back to 22, the same code as CODE128.
+        /// Maps the public enum to the renderer's type codes. These codes are not in declaration
+        /// order; for example INTERLEAVED25 is 19 and ISBN_2 is 46. Any unlisted value falls back
+        /// to CODE128.
         /// </summary>
         private static int getSymbology(Symbology symbology) => symbology switch
         {
-            Symbology.CODABAR => 0,
-            Symbology.CODE11 => 1,
-            Symbology.CODE2OF5 => 2,
-            Symbology.INTERLEAVED25 => 19,
-            Symbology.CODE39 => 3,
-            Symbology.CODE39EX => 4,
-            Symbology.CODE93 => 5,
-            Symbology.CODE128 => 22,
-            Symbology.CODE128A => 23,
-            Symbology.CODE128B => 24,
-            Symbology.CODE128C => 25,
-            Symbology.EAN128 => 26,
-            Symbology.EAN8 => 7,
-            Symbology.EAN8_2 => 8,
-            Symbology.EAN8_5 => 9,
-            Symbology.EAN13 => 10,
-            Symbology.EAN13_2 => 11,
-            Symbology.EAN13_5 => 12,
-            Symbology.ISBN => 13,
-            Symbology.ISBN_2 => 46,
-            Symbology.ISBN_5 => 14,
-            Symbology.ISSN => 15,
-            Symbology.ISSN_2 => 16,
-            Symbology.ISSN_5 => 47,
-            Symbology.ITF14 => 18,
-            Symbology.IDENTCODE => 20,
-            Symbology.LEITCODE => 21,
-            Symbology.MSI => 31,
-            Symbology.MSI10 => 32,
-            Symbology.MSI11 => 33,
-            Symbology.MSI1010 => 34,
-            Symbology.MSI1110 => 35,
-            Symbology.ONECODE => 36,
-            Symbology.PLANET => 37,
-            Symbology.POSTNET => 38,
-            Symbology.RM4SCC => 39,
-            Symbology.UPCA => 40,
-            Symbology.UPCA_2 => 41,
-            Symbology.UPCA_5 => 42,
-            Symbology.UPCE => 43,
-            Symbology.UPCE_2 => 44,
-            Symbology.UPCE_5 => 45,
-            Symbology.DATABAR => 48,
-            Symbology.DATABAR_STACKED => 49,
-            Symbology.DATABAR_STACKEDOMNI => 50,
-            Symbology.DATABAR_LIMITED => 51,
-            Symbology.DATABAR_EXPANDED => 52,
-            Symbology.DATABAR_EXPANDEDSTACKED => 53,
-            _ => 22,
+            Symbology.CODABAR => BarcodeConstants.CODABAR,
+            Symbology.CODE11 => BarcodeConstants.CODE11,
+            Symbology.CODE2OF5 => BarcodeConstants.CODE2OF5,
+            Symbology.INTERLEAVED25 => BarcodeConstants.INTERLEAVED25,
+            Symbology.CODE39 => BarcodeConstants.CODE39,
+            Symbology.CODE39EX => BarcodeConstants.CODE39EX,
+            Symbology.CODE93 => BarcodeConstants.CODE93,
+            Symbology.CODE128 => BarcodeConstants.CODE128,
+            Symbology.CODE128A => BarcodeConstants.CODE128A,
+            Symbology.CODE128B => BarcodeConstants.CODE128B,
+            Symbology.CODE128C => BarcodeConstants.CODE128C,
+            Symbology.EAN128 => BarcodeConstants.EAN128,
+            Symbology.EAN8 => BarcodeConstants.EAN8,
+            Symbology.EAN8_2 => BarcodeConstants.EAN8_2,
+            Symbology.EAN8_5 => BarcodeConstants.EAN8_5,
+            Symbology.EAN13 => BarcodeConstants.EAN13,
+            Symbology.EAN13_2 => BarcodeConstants.EAN13_2,
+            Symbology.EAN13_5 => BarcodeConstants.EAN13_5,
+            Symbology.ISBN => BarcodeConstants.ISBN,
+            Symbology.ISBN_2 => BarcodeConstants.ISBN_2,
+            Symbology.ISBN_5 => BarcodeConstants.ISBN_5,
+            Symbology.ISSN => BarcodeConstants.ISSN,
+            Symbology.ISSN_2 => BarcodeConstants.ISSN_2,
+            Symbology.ISSN_5 => BarcodeConstants.ISSN_5,
+            Symbology.ITF14 => BarcodeConstants.ITF14,
+            Symbology.IDENTCODE => BarcodeConstants.IDENTCODE,
+            Symbology.LEITCODE => BarcodeConstants.LEITCODE,
+            Symbology.MSI => BarcodeConstants.MSI,
+            Symbology.MSI10 => BarcodeConstants.MSI10,
+            Symbology.MSI11 => BarcodeConstants.MSI11,
+            Symbology.MSI1010 => BarcodeConstants.MSI1010,
+            Symbology.MSI1110 => BarcodeConstants.MSI1110,
+            Symbology.ONECODE => BarcodeConstants.ONECODE,
+            Symbology.PLANET => BarcodeConstants.PLANET,
+            Symbology.POSTNET => BarcodeConstants.POSTNET,
+            Symbology.RM4SCC => BarcodeConstants.RM4SCC,
+            Symbology.UPCA => BarcodeConstants.UPCA,
+            Symbology.UPCA_2 => BarcodeConstants.UPCA_2,
+            Symbology.UPCA_5 => BarcodeConstants.UPCA_5,
+            Symbology.UPCE => BarcodeConstants.UPCE,
+            Symbology.UPCE_2 => BarcodeConstants.UPCE_2,
+            Symbology.UPCE_5 => BarcodeConstants.UPCE_5,
+            Symbology.DATABAR => BarcodeConstants.RSS14,
+            Symbology.DATABAR_STACKED => BarcodeConstants.RSS14STACKED,
+            Symbology.DATABAR_STACKEDOMNI => BarcodeConstants.RSS14STACKEDOMNI,
+            Symbology.DATABAR_LIMITED => BarcodeConstants.RSSLIMITED,
+            Symbology.DATABAR_EXPANDED => BarcodeConstants.RSSEXPANDED,
+            Symbology.DATABAR_EXPANDEDSTACKED => BarcodeConstants.RSSEXPANDEDSTACKED,
+            _ => BarcodeConstants.CODE128,
         }
             ;
 
@@ -1090,10 +1091,10 @@ namespace ObtaNex.Barcode
         /// </summary>
         private static int getFNC1(FNC1 fnc1) => fnc1 switch
         {
-            FNC1.FNC1_NONE => 0,
-            FNC1.FNC1_1ST_POS => 1,
-            FNC1.FNC1_2ND_POS => 2,
-            _ => 0,
+            FNC1.FNC1_NONE => BarcodeConstants.FNC1_NONE,
+            FNC1.FNC1_1ST_POS => BarcodeConstants.FNC1_1ST_POS,
+            FNC1.FNC1_2ND_POS => BarcodeConstants.FNC1_2ND_POS,
+            _ => BarcodeConstants.FNC1_NONE,
         }
             ;
 
