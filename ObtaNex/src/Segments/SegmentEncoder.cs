@@ -7,9 +7,9 @@ namespace Segments
     class SegmentEncoder
     {
         private const int IFLAG_INIT = 0;
-        private const int IFLAG_NUM = 1;
-        private const int IFLAG_ALPHA = 2;
-        private const int IFLAG_8BITBYTE = 3;
+        private const int MODE_ALPHANUMERIC = 1;
+        private const int MODE_BYTE = 2;
+        private const int MODE_NUMERIC = 3;
 
         private const int MODE_AUTO = 0;
 
@@ -27,7 +27,7 @@ namespace Segments
 
         private BitBuffer msgCWObj;
         private int[] msgValues;
-        private int flag;
+        private int currentMode;
         private Filtering.ControlFunctionManager ctrlFuncMgr;
 
         /// <summary>
@@ -53,14 +53,14 @@ namespace Segments
             // for the whole message.
             switch (sysMode)
             {
-                case IFLAG_NUM:
-                case IFLAG_ALPHA:
-                case IFLAG_8BITBYTE:
+                case MODE_ALPHANUMERIC:
+                case MODE_BYTE:
+                case MODE_NUMERIC:
                 case 4:
-                    this.flag = sysMode;
+                    this.currentMode = sysMode;
                     break;
                 default:
-                    this.flag = IFLAG_NUM;
+                    this.currentMode = MODE_ALPHANUMERIC;
                     break;
             }
         }
@@ -103,13 +103,13 @@ namespace Segments
             int f = sysMode;
             switch (f)
             {
-                case IFLAG_NUM:
+                case MODE_ALPHANUMERIC:
                     this.encodeSegment1(msgValues, start, length, false);
                     break;
-                case IFLAG_ALPHA:
+                case MODE_BYTE:
                     this.encodeSegment2(msgValues, start, length, false);
                     break;
-                case IFLAG_8BITBYTE:
+                case MODE_NUMERIC:
                     this.encodeSegment3(msgValues, start, length);
                     break;
                 case 4:
@@ -127,16 +127,16 @@ namespace Segments
         {
             int remainingBytes = 0;
             // The auto path always starts in mode 1 and switches modes whenever a scan returns.
-            this.flag = IFLAG_NUM;
-            // i advances by the length of each run. A run of 0 only changes the flag, and the next
+            this.currentMode = MODE_ALPHANUMERIC;
+            // i advances by the length of each run. A run of 0 only changes the mode, and the next
             // pass rescans from the same position in the new mode.
             for (int i = 0; i < length; i += remainingBytes)
             {
                 int pos = start + i;
                 remainingBytes = 0;
-                switch (this.flag)
+                switch (this.currentMode)
                 {
-                    case IFLAG_NUM:
+                    case MODE_ALPHANUMERIC:
                         // processMessage1 to 4 compare pos against length and not start+length,
                         // which only agree when start is 0, as it always is in this class.
                         remainingBytes = this.processMessage1(msgValues, pos, length);
@@ -145,14 +145,14 @@ namespace Segments
                             this.encodeSegment1(msgValues, pos, remainingBytes, false);
                         }
                         break;
-                    case IFLAG_ALPHA:
+                    case MODE_BYTE:
                         remainingBytes = this.processMessage2(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
                             this.encodeSegment2(msgValues, pos, remainingBytes, false);
                         }
                         break;
-                    case IFLAG_8BITBYTE:
+                    case MODE_NUMERIC:
                         remainingBytes = this.processMessage3(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
@@ -180,21 +180,21 @@ namespace Segments
             this.msgCWObj.assign(1, calculateTrueLength[this.version]);
             // The count of values goes into a field whose width depends on the version and mode.
             // At version 0 only mode 3 gets a field, 3 bits wide.
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_NUM));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_ALPHANUMERIC));
             AlphanumericSegmentEncoder.convert(msgValues, start, length, this.msgCWObj, false);
         }
 
         private void encodeSegment2(int[] msgValues, int start, int length, bool reserved)
         {
             this.msgCWObj.assign(2, calculateTrueLength[this.version]);
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_ALPHA));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_BYTE));
             ByteSegmentEncoder.appendBytes(msgValues, start, length, this.msgCWObj, this.ctrlFuncMgr, false);
         }
 
         private void encodeSegment3(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(0, calculateTrueLength[this.version]);
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_8BITBYTE));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_NUMERIC));
             NumericSegmentEncoder.encode(msgValues, start, length, this.msgCWObj);
         }
 
@@ -218,10 +218,10 @@ namespace Segments
                 {
                     if (ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_ALPHA;
+                        this.currentMode = MODE_BYTE;
                         break;
                     }
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 // It leaves mode 1 for mode 3 only if more than 13 values in a row fit mode 3,
@@ -231,7 +231,7 @@ namespace Segments
                     int szForExch = this.processMessage3(msgValues, pos, length);
                     if (szForExch > 13)
                     {
-                        this.flag = IFLAG_8BITBYTE;
+                        this.currentMode = MODE_NUMERIC;
                         break;
                     }
                 }
@@ -251,7 +251,7 @@ namespace Segments
             {
                 if (!ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                 {
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
@@ -259,7 +259,7 @@ namespace Segments
                     int szForExch = this.processMessage3(msgValues, pos, length);
                     if (szForExch > 6)
                     {
-                        this.flag = IFLAG_8BITBYTE;
+                        this.currentMode = MODE_NUMERIC;
                         break;
                     }
                 }
@@ -268,7 +268,7 @@ namespace Segments
                     int szForExch = this.processMessage1(msgValues, pos, length);
                     if (szForExch > 6)
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
                 }
@@ -290,15 +290,15 @@ namespace Segments
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
                     if (ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_ALPHA;
+                        this.currentMode = MODE_BYTE;
                         break;
                     }
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 ++pos;
@@ -319,10 +319,10 @@ namespace Segments
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
-                    this.flag = IFLAG_ALPHA;
+                    this.currentMode = MODE_BYTE;
                     break;
                 }
                 ++pos;
@@ -336,7 +336,7 @@ namespace Segments
         {
             if (this.version == 0)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 3;
                 }
@@ -344,11 +344,11 @@ namespace Segments
             }
             if (this.version >= 1 && this.version <= 2)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 4;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 3;
                 }
@@ -356,15 +356,15 @@ namespace Segments
             }
             if (this.version >= 3 && this.version <= 4)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 5;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 4;
                 }
-                if (mode == IFLAG_ALPHA)
+                if (mode == MODE_BYTE)
                 {
                     return 4;
                 }
@@ -376,15 +376,15 @@ namespace Segments
             }
             if (this.version >= 5 && this.version <= 7)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 6;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 5;
                 }
-                if (mode == IFLAG_ALPHA)
+                if (mode == MODE_BYTE)
                 {
                     return 5;
                 }
