@@ -25,7 +25,7 @@ namespace Segments
 		}
 		public static void convert(int[] srcStream, int offset, int dataLen, BitBuffer bufStream, bool gs1Enable)
 		{
-			int num = 0;
+			int extra = 0;
 			// Extra slots are counted so the array fits every item written below.
 			if (gs1Enable)
 			{
@@ -33,7 +33,7 @@ namespace Segments
 				{
 					if (srcStream[offset + i] >= 1704194 && srcStream[offset + i] <= 1704199)
 					{
-						num++;
+						extra++;
 					}
 				}
 			}
@@ -41,42 +41,42 @@ namespace Segments
 			{
 				if (srcStream[offset + n] == '%')
 				{
-					num++;
+					extra++;
 				}
 			}
-			int[] array = new int[dataLen + num];
-			int num2 = 0;
+			int[] indices = new int[dataLen + extra];
+			int count = 0;
 			for (int j = 0; j < dataLen; j++)
 			{
 				// Special codewords in the first range are written as one '%'.
 				if (srcStream[offset + j] >= 1704194 && srcStream[offset + j] <= 1704199)
 				{
-					array[num2++] = AlphanumericSegmentEncoder.indexOfCharacter('%');
+					indices[count++] = AlphanumericSegmentEncoder.indexOfCharacter('%');
 				}
 				else
 				{
 					if (srcStream[offset + j] < 255)
 					{
 						char c = (char)srcStream[offset + j];
-						array[num2++] = AlphanumericSegmentEncoder.indexOfCharacter(c);
+						indices[count++] = AlphanumericSegmentEncoder.indexOfCharacter(c);
 						// With GS1 on a literal '%' is written twice, which keeps it distinct from
 						// the single '%' used for the special codewords.
 						if (gs1Enable && c == '%')
 						{
-							array[num2++] = AlphanumericSegmentEncoder.indexOfCharacter('%');
+							indices[count++] = AlphanumericSegmentEncoder.indexOfCharacter('%');
 						}
 					}
 				}
 			}
 			// Pairs pack into 11 bits as first * 45 + second; "AB" gives 10 * 45 + 11 = 461.
-			for (int k = 0; k < num2 / 2; k++)
+			for (int k = 0; k < count / 2; k++)
 			{
-				bufStream.assign(array[k * 2] * 45 + array[k * 2 + 1], 11);
+				bufStream.assign(indices[k * 2] * 45 + indices[k * 2 + 1], 11);
 			}
 			// An odd final character takes 6 bits.
-			if (num2 % 2 == 1)
+			if (count % 2 == 1)
 			{
-				bufStream.assign(array[num2 - 1], 6);
+				bufStream.assign(indices[count - 1], 6);
 			}
 		}
 		private static int indexOfCharacter(char character)
