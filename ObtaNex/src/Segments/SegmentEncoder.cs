@@ -104,16 +104,16 @@ namespace Segments
             switch (f)
             {
                 case MODE_ALPHANUMERIC:
-                    this.encodeSegment1(msgValues, start, length, false);
+                    this.encodeAlphanumericSegment(msgValues, start, length, false);
                     break;
                 case MODE_BYTE:
-                    this.encodeSegment2(msgValues, start, length, false);
+                    this.encodeByteSegment(msgValues, start, length, false);
                     break;
                 case MODE_NUMERIC:
-                    this.encodeSegment3(msgValues, start, length);
+                    this.encodeNumericSegment(msgValues, start, length);
                     break;
                 case 4:
-                    this.encodeSegment4(msgValues, start, length);
+                    this.encodeKanjiSegment(msgValues, start, length);
                     break;
             }
             // The terminator is written after the single segment; its length comes from the
@@ -137,33 +137,33 @@ namespace Segments
                 switch (this.currentMode)
                 {
                     case MODE_ALPHANUMERIC:
-                        // processMessage1 to 4 compare pos against length and not start+length,
+                        // The four run scans compare pos against length and not start+length,
                         // which only agree when start is 0, as it always is in this class.
-                        remainingBytes = this.processMessage1(msgValues, pos, length);
+                        remainingBytes = this.scanAlphanumericRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment1(msgValues, pos, remainingBytes, false);
+                            this.encodeAlphanumericSegment(msgValues, pos, remainingBytes, false);
                         }
                         break;
                     case MODE_BYTE:
-                        remainingBytes = this.processMessage2(msgValues, pos, length);
+                        remainingBytes = this.scanByteRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment2(msgValues, pos, remainingBytes, false);
+                            this.encodeByteSegment(msgValues, pos, remainingBytes, false);
                         }
                         break;
                     case MODE_NUMERIC:
-                        remainingBytes = this.processMessage3(msgValues, pos, length);
+                        remainingBytes = this.scanNumericRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment3(msgValues, pos, remainingBytes);
+                            this.encodeNumericSegment(msgValues, pos, remainingBytes);
                         }
                         break;
                     case 4:
-                        remainingBytes = this.processMessage4(msgValues, pos, length);
+                        remainingBytes = this.scanKanjiRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment4(msgValues, pos, remainingBytes);
+                            this.encodeKanjiSegment(msgValues, pos, remainingBytes);
                         }
                         break;
                     default:
@@ -173,7 +173,7 @@ namespace Segments
             this.msgCWObj.assign(0x0, calculateVersionLength[this.version]);
         }
 
-        private void encodeSegment1(int[] msgValues, int start, int length, bool reserved)
+        private void encodeAlphanumericSegment(int[] msgValues, int start, int length, bool reserved)
         {
             // The mode indicator has calculateTrueLength[version] bits; at version 0 it has 0
             // bits, so nothing is written for it.
@@ -184,21 +184,21 @@ namespace Segments
             AlphanumericSegmentEncoder.convert(msgValues, start, length, this.msgCWObj, false);
         }
 
-        private void encodeSegment2(int[] msgValues, int start, int length, bool reserved)
+        private void encodeByteSegment(int[] msgValues, int start, int length, bool reserved)
         {
             this.msgCWObj.assign(2, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(MODE_BYTE));
             ByteSegmentEncoder.appendBytes(msgValues, start, length, this.msgCWObj, this.ctrlFuncMgr, false);
         }
 
-        private void encodeSegment3(int[] msgValues, int start, int length)
+        private void encodeNumericSegment(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(0, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(MODE_NUMERIC));
             NumericSegmentEncoder.encode(msgValues, start, length, this.msgCWObj);
         }
 
-        private void encodeSegment4(int[] msgValues, int start, int length)
+        private void encodeKanjiSegment(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(3, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(4));
@@ -209,7 +209,7 @@ namespace Segments
         /// Scans a mode 1 run. It stops at a value mode 1 cannot hold, choosing mode 2 or 4 from
         /// the type of that value.
         /// </summary>
-        private int processMessage1(int[] msgValues, int start, int length)
+        private int scanAlphanumericRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -228,7 +228,7 @@ namespace Segments
                 // because a short run does not pay for the extra header.
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage3(msgValues, pos, length);
+                    int szForExch = this.scanNumericRun(msgValues, pos, length);
                     if (szForExch > 13)
                     {
                         this.currentMode = MODE_NUMERIC;
@@ -244,7 +244,7 @@ namespace Segments
         /// Scans a mode 2 run. It switches to mode 3 or mode 1 when more than 6 values in a row fit
         /// that mode; otherwise it goes to mode 4.
         /// </summary>
-        private int processMessage2(int[] msgValues, int start, int length)
+        private int scanByteRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -256,7 +256,7 @@ namespace Segments
                 }
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage3(msgValues, pos, length);
+                    int szForExch = this.scanNumericRun(msgValues, pos, length);
                     if (szForExch > 6)
                     {
                         this.currentMode = MODE_NUMERIC;
@@ -265,7 +265,7 @@ namespace Segments
                 }
                 else if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage1(msgValues, pos, length);
+                    int szForExch = this.scanAlphanumericRun(msgValues, pos, length);
                     if (szForExch > 6)
                     {
                         this.currentMode = MODE_ALPHANUMERIC;
@@ -281,7 +281,7 @@ namespace Segments
         /// Scans a mode 3 run. At the first value mode 3 cannot hold, the next mode is chosen in
         /// the order 1, then 2, then 4.
         /// </summary>
-        private int processMessage3(int[] msgValues, int start, int length)
+        private int scanNumericRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -310,7 +310,7 @@ namespace Segments
         /// Scans a mode 4 run. It moves to mode 1 for values mode 1 can hold and to mode 2 for
         /// anything else.
         /// </summary>
-        private int processMessage4(int[] msgValues, int start, int length)
+        private int scanKanjiRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
