@@ -100,8 +100,7 @@ namespace Segments
         // 
         private void processMessage(int[] msgValues, int start, int length, int sysMode, Filtering.CodewordFilter userInput)
         {
-            int f = sysMode;
-            switch (f)
+            switch (sysMode)
             {
                 case MODE_ALPHANUMERIC:
                     this.encodeAlphanumericSegment(msgValues, start, length, false);
