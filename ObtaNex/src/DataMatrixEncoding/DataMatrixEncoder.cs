@@ -128,7 +128,7 @@ namespace DataMatrixEncoding
 			// Structured append: symbol index (from 0) in the high four bits, 17 - count in the low
 			// ones, then FileID as two codewords of 1 to 254.
 			if (structuredAppend) head.Append('\u00e9').Append((char)(symbolIndex << 4 | 17 - symbolCount)).Append((char)(fileID / 254 + 1)).Append((char)(fileID % 254 + 1));
-			if (fnc1Mode == 1) head.Append('\u00e8');
+			if (fnc1Mode == BarcodeConstants.FNC1_1ST_POS) head.Append('\u00e8');
 			for (int i = 0; i < codewordSeq.Length; i++)
 			{
 				int v = codewordSeq[i];
@@ -139,7 +139,7 @@ namespace DataMatrixEncoding
 				else if (v == CodewordFilter.FNC1) msg.Append('\u001d');
 				else if (!CodewordFilter.isFunctionCharacter(v)) msg.Append((char)v);
 			}
-			if (fnc1Mode == 2)
+			if (fnc1Mode == BarcodeConstants.FNC1_2ND_POS)
 			{
 				// FNC1 in the second position follows the first letter or pair of digits, in ASCII.
 				int n = msg.Length > 1 && char.IsDigit(msg[0]) && char.IsDigit(msg[1]) ? 2 : msg.Length > 0 && msg[0] < 128 && char.IsLetter(msg[0]) ? 1 : 0;

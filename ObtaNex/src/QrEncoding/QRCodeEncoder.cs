@@ -51,7 +51,7 @@ namespace QrEncoding
 		{
 			int[] v = userInput.getValidMsgValSeq(true);
 			int application = 0;
-			if (fnc1 == 2)
+			if (fnc1 == BarcodeConstants.FNC1_2ND_POS)
 			{
 				// The application indicator leads the data: two digits, or a letter as its code + 100.
 				if (v.Length > 1 && NumericSegmentEncoder.isEncodable(v[0]) && NumericSegmentEncoder.isEncodable(v[1])) application = (v[0] - '0') * 10 + v[1] - '0';
@@ -103,8 +103,8 @@ namespace QrEncoding
 				b.assign(7, 4);
 				EciCodewordWriter.getECICodewordSeq(b, eci);
 			}
-			if (fnc1 == 1) b.assign(5, 4);
-			if (fnc1 == 2)
+			if (fnc1 == BarcodeConstants.FNC1_1ST_POS) b.assign(5, 4);
+			if (fnc1 == BarcodeConstants.FNC1_2ND_POS)
 			{
 				b.assign(9, 4);
 				b.assign(application, 8);
