@@ -1,4 +1,5 @@
 using System;
+using BarcodeDefinitions;
 
 namespace Composite {
 	/// <summary>
@@ -238,37 +239,37 @@ namespace Composite {
             // throwing.
             set {
                 switch (value) {
-                case 40:
+                case BarcodeConstants.UPCA:
                     linearType = TYPE_UPCA;
                     break;
-                case 43:
+                case BarcodeConstants.UPCE:
                     linearType = TYPE_UPCE;
                     break;
-                case 10:
+                case BarcodeConstants.EAN13:
                     linearType = TYPE_EAN13;
                     break;
-                case 7:
+                case BarcodeConstants.EAN8:
                     linearType = TYPE_EAN8;
                     break;
-                case 48:
+                case BarcodeConstants.RSS14:
                     linearType = TYPE_RSS14;
                     break;
-                case 49:
+                case BarcodeConstants.RSS14STACKED:
                     linearType = TYPE_RSS14STACKED;
                     break;
-                case 50:
+                case BarcodeConstants.RSS14STACKEDOMNI:
                     linearType = TYPE_RSS14STACKEDOMNI;
                     break;
-                case 51:
+                case BarcodeConstants.RSSLIMITED:
                     linearType = TYPE_RSSLIMITED;
                     break;
-                case 52:
+                case BarcodeConstants.RSSEXPANDED:
                     linearType = TYPE_RSSEXPANDED;
                     break;
-                case 53:
+                case BarcodeConstants.RSSEXPANDEDSTACKED:
                     linearType = TYPE_RSSEXPANDEDSTACKED;
                     break;
-                case 26:
+                case BarcodeConstants.EAN128:
                     linearType = TYPE_EAN128;
                     break;
                 default:
