@@ -227,8 +227,8 @@ namespace Segments
                 // because a short run does not pay for the extra header.
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.scanNumericRun(msgValues, pos, length);
-                    if (szForExch > 13)
+                    int runLength = this.scanNumericRun(msgValues, pos, length);
+                    if (runLength > 13)
                     {
                         this.currentMode = MODE_NUMERIC;
                         break;
@@ -255,8 +255,8 @@ namespace Segments
                 }
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.scanNumericRun(msgValues, pos, length);
-                    if (szForExch > 6)
+                    int runLength = this.scanNumericRun(msgValues, pos, length);
+                    if (runLength > 6)
                     {
                         this.currentMode = MODE_NUMERIC;
                         break;
@@ -264,8 +264,8 @@ namespace Segments
                 }
                 else if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                 {
-                    int szForExch = this.scanAlphanumericRun(msgValues, pos, length);
-                    if (szForExch > 6)
+                    int runLength = this.scanAlphanumericRun(msgValues, pos, length);
+                    if (runLength > 6)
                     {
                         this.currentMode = MODE_ALPHANUMERIC;
                         break;
