@@ -66,7 +66,7 @@ namespace Composite {
 				Array.Copy(code128Seq, 0, sc128CodewordSeq, 0, code128Seq.Length);
 
                 // Find the character set in use at the end
-                int charSet = DetermineCharSet((int[])code128Seq.Clone());
+                int charSet = DetermineCharSet(code128Seq);
                 
                 // The trailing codeword depends on this encoder's class and the final set. The A
                 // and B encoders append 100, 99 or 101 for sets 0, 1 or 2, and the C encoder

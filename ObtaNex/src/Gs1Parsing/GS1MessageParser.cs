@@ -58,7 +58,7 @@ namespace Gs1Parsing
 			int[] srcValSeq = new int[inputMessage.Length];
 			for (int i = 0; i < srcValSeq.Length; i++)
 			{
-				srcValSeq[i] = (int)inputMessage[i];
+				srcValSeq[i] = inputMessage[i];
 			}
 			return parseStringToGS1Message(srcValSeq);
 		}
