@@ -135,13 +135,13 @@ namespace Segments
 				}
 				// The standard's evaluation: dark modules on the right and bottom edges, the smaller
 				// sum * 16 + the larger, highest wins.
-				int right1 = 0, bottom = 0;
+				int rightEdge = 0, bottom = 0;
 				for (int i = 1; i < size; i++)
 				{
-					if (modules[i, size - 1]) right1++;
+					if (modules[i, size - 1]) rightEdge++;
 					if (modules[size - 1, i]) bottom++;
 				}
-				int score = System.Math.Min(right1, bottom) * 16 + System.Math.Max(right1, bottom);
+				int score = System.Math.Min(rightEdge, bottom) * 16 + System.Math.Max(rightEdge, bottom);
 				if (score > bestScore)
 				{
 					bestScore = score;
