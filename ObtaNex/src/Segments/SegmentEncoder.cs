@@ -7,9 +7,9 @@ namespace Segments
     class SegmentEncoder
     {
         private const int IFLAG_INIT = 0;
-        private const int IFLAG_NUM = 1;
-        private const int IFLAG_ALPHA = 2;
-        private const int IFLAG_8BITBYTE = 3;
+        private const int MODE_ALPHANUMERIC = 1;
+        private const int MODE_BYTE = 2;
+        private const int MODE_NUMERIC = 3;
 
         private const int MODE_AUTO = 0;
 
@@ -27,7 +27,7 @@ namespace Segments
 
         private BitBuffer msgCWObj;
         private int[] msgValues;
-        private int flag;
+        private int currentMode;
         private Filtering.ControlFunctionManager ctrlFuncMgr;
 
         /// <summary>
@@ -53,14 +53,14 @@ namespace Segments
             // for the whole message.
             switch (sysMode)
             {
-                case IFLAG_NUM:
-                case IFLAG_ALPHA:
-                case IFLAG_8BITBYTE:
+                case MODE_ALPHANUMERIC:
+                case MODE_BYTE:
+                case MODE_NUMERIC:
                 case 4:
-                    this.flag = sysMode;
+                    this.currentMode = sysMode;
                     break;
                 default:
-                    this.flag = IFLAG_NUM;
+                    this.currentMode = MODE_ALPHANUMERIC;
                     break;
             }
         }
@@ -100,20 +100,19 @@ namespace Segments
         // 
         private void processMessage(int[] msgValues, int start, int length, int sysMode, Filtering.CodewordFilter userInput)
         {
-            int f = sysMode;
-            switch (f)
+            switch (sysMode)
             {
-                case IFLAG_NUM:
-                    this.encodeSegment1(msgValues, start, length, false);
+                case MODE_ALPHANUMERIC:
+                    this.encodeAlphanumericSegment(msgValues, start, length, false);
                     break;
-                case IFLAG_ALPHA:
-                    this.encodeSegment2(msgValues, start, length, false);
+                case MODE_BYTE:
+                    this.encodeByteSegment(msgValues, start, length, false);
                     break;
-                case IFLAG_8BITBYTE:
-                    this.encodeSegment3(msgValues, start, length);
+                case MODE_NUMERIC:
+                    this.encodeNumericSegment(msgValues, start, length);
                     break;
                 case 4:
-                    this.encodeSegment4(msgValues, start, length);
+                    this.encodeKanjiSegment(msgValues, start, length);
                     break;
             }
             // The terminator is written after the single segment; its length comes from the
@@ -127,43 +126,43 @@ namespace Segments
         {
             int remainingBytes = 0;
             // The auto path always starts in mode 1 and switches modes whenever a scan returns.
-            this.flag = IFLAG_NUM;
-            // i advances by the length of each run. A run of 0 only changes the flag, and the next
+            this.currentMode = MODE_ALPHANUMERIC;
+            // i advances by the length of each run. A run of 0 only changes the mode, and the next
             // pass rescans from the same position in the new mode.
             for (int i = 0; i < length; i += remainingBytes)
             {
                 int pos = start + i;
                 remainingBytes = 0;
-                switch (this.flag)
+                switch (this.currentMode)
                 {
-                    case IFLAG_NUM:
-                        // processMessage1 to 4 compare pos against length and not start+length,
+                    case MODE_ALPHANUMERIC:
+                        // The four run scans compare pos against length and not start+length,
                         // which only agree when start is 0, as it always is in this class.
-                        remainingBytes = this.processMessage1(msgValues, pos, length);
+                        remainingBytes = this.scanAlphanumericRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment1(msgValues, pos, remainingBytes, false);
+                            this.encodeAlphanumericSegment(msgValues, pos, remainingBytes, false);
                         }
                         break;
-                    case IFLAG_ALPHA:
-                        remainingBytes = this.processMessage2(msgValues, pos, length);
+                    case MODE_BYTE:
+                        remainingBytes = this.scanByteRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment2(msgValues, pos, remainingBytes, false);
+                            this.encodeByteSegment(msgValues, pos, remainingBytes, false);
                         }
                         break;
-                    case IFLAG_8BITBYTE:
-                        remainingBytes = this.processMessage3(msgValues, pos, length);
+                    case MODE_NUMERIC:
+                        remainingBytes = this.scanNumericRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment3(msgValues, pos, remainingBytes);
+                            this.encodeNumericSegment(msgValues, pos, remainingBytes);
                         }
                         break;
                     case 4:
-                        remainingBytes = this.processMessage4(msgValues, pos, length);
+                        remainingBytes = this.scanKanjiRun(msgValues, pos, length);
                         if (remainingBytes > 0)
                         {
-                            this.encodeSegment4(msgValues, pos, remainingBytes);
+                            this.encodeKanjiSegment(msgValues, pos, remainingBytes);
                         }
                         break;
                     default:
@@ -173,32 +172,32 @@ namespace Segments
             this.msgCWObj.assign(0x0, calculateVersionLength[this.version]);
         }
 
-        private void encodeSegment1(int[] msgValues, int start, int length, bool reserved)
+        private void encodeAlphanumericSegment(int[] msgValues, int start, int length, bool reserved)
         {
             // The mode indicator has calculateTrueLength[version] bits; at version 0 it has 0
             // bits, so nothing is written for it.
             this.msgCWObj.assign(1, calculateTrueLength[this.version]);
             // The count of values goes into a field whose width depends on the version and mode.
             // At version 0 only mode 3 gets a field, 3 bits wide.
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_NUM));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_ALPHANUMERIC));
             AlphanumericSegmentEncoder.convert(msgValues, start, length, this.msgCWObj, false);
         }
 
-        private void encodeSegment2(int[] msgValues, int start, int length, bool reserved)
+        private void encodeByteSegment(int[] msgValues, int start, int length, bool reserved)
         {
             this.msgCWObj.assign(2, calculateTrueLength[this.version]);
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_ALPHA));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_BYTE));
             ByteSegmentEncoder.appendBytes(msgValues, start, length, this.msgCWObj, this.ctrlFuncMgr, false);
         }
 
-        private void encodeSegment3(int[] msgValues, int start, int length)
+        private void encodeNumericSegment(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(0, calculateTrueLength[this.version]);
-            this.msgCWObj.assign(length, this.determineCWLength(IFLAG_8BITBYTE));
+            this.msgCWObj.assign(length, this.determineCWLength(MODE_NUMERIC));
             NumericSegmentEncoder.encode(msgValues, start, length, this.msgCWObj);
         }
 
-        private void encodeSegment4(int[] msgValues, int start, int length)
+        private void encodeKanjiSegment(int[] msgValues, int start, int length)
         {
             this.msgCWObj.assign(3, calculateTrueLength[this.version]);
             this.msgCWObj.assign(length, this.determineCWLength(4));
@@ -209,7 +208,7 @@ namespace Segments
         /// Scans a mode 1 run. It stops at a value mode 1 cannot hold, choosing mode 2 or 4 from
         /// the type of that value.
         /// </summary>
-        private int processMessage1(int[] msgValues, int start, int length)
+        private int scanAlphanumericRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -218,20 +217,20 @@ namespace Segments
                 {
                     if (ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_ALPHA;
+                        this.currentMode = MODE_BYTE;
                         break;
                     }
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 // It leaves mode 1 for mode 3 only if more than 13 values in a row fit mode 3,
                 // because a short run does not pay for the extra header.
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage3(msgValues, pos, length);
-                    if (szForExch > 13)
+                    int runLength = this.scanNumericRun(msgValues, pos, length);
+                    if (runLength > 13)
                     {
-                        this.flag = IFLAG_8BITBYTE;
+                        this.currentMode = MODE_NUMERIC;
                         break;
                     }
                 }
@@ -244,31 +243,31 @@ namespace Segments
         /// Scans a mode 2 run. It switches to mode 3 or mode 1 when more than 6 values in a row fit
         /// that mode; otherwise it goes to mode 4.
         /// </summary>
-        private int processMessage2(int[] msgValues, int start, int length)
+        private int scanByteRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
             {
                 if (!ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                 {
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 if (NumericSegmentEncoder.isEncodable(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage3(msgValues, pos, length);
-                    if (szForExch > 6)
+                    int runLength = this.scanNumericRun(msgValues, pos, length);
+                    if (runLength > 6)
                     {
-                        this.flag = IFLAG_8BITBYTE;
+                        this.currentMode = MODE_NUMERIC;
                         break;
                     }
                 }
                 else if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                 {
-                    int szForExch = this.processMessage1(msgValues, pos, length);
-                    if (szForExch > 6)
+                    int runLength = this.scanAlphanumericRun(msgValues, pos, length);
+                    if (runLength > 6)
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
                 }
@@ -281,7 +280,7 @@ namespace Segments
         /// Scans a mode 3 run. At the first value mode 3 cannot hold, the next mode is chosen in
         /// the order 1, then 2, then 4.
         /// </summary>
-        private int processMessage3(int[] msgValues, int start, int length)
+        private int scanNumericRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -290,15 +289,15 @@ namespace Segments
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
                     if (ByteSegmentEncoder.isByteCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_ALPHA;
+                        this.currentMode = MODE_BYTE;
                         break;
                     }
-                    this.flag = 4;
+                    this.currentMode = 4;
                     break;
                 }
                 ++pos;
@@ -310,7 +309,7 @@ namespace Segments
         /// Scans a mode 4 run. It moves to mode 1 for values mode 1 can hold and to mode 2 for
         /// anything else.
         /// </summary>
-        private int processMessage4(int[] msgValues, int start, int length)
+        private int scanKanjiRun(int[] msgValues, int start, int length)
         {
             int pos = start;
             while (pos < length)
@@ -319,10 +318,10 @@ namespace Segments
                 {
                     if (AlphanumericSegmentEncoder.isAlphanumericCodeword(msgValues[pos]))
                     {
-                        this.flag = IFLAG_NUM;
+                        this.currentMode = MODE_ALPHANUMERIC;
                         break;
                     }
-                    this.flag = IFLAG_ALPHA;
+                    this.currentMode = MODE_BYTE;
                     break;
                 }
                 ++pos;
@@ -336,7 +335,7 @@ namespace Segments
         {
             if (this.version == 0)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 3;
                 }
@@ -344,11 +343,11 @@ namespace Segments
             }
             if (this.version >= 1 && this.version <= 2)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 4;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 3;
                 }
@@ -356,15 +355,15 @@ namespace Segments
             }
             if (this.version >= 3 && this.version <= 4)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 5;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 4;
                 }
-                if (mode == IFLAG_ALPHA)
+                if (mode == MODE_BYTE)
                 {
                     return 4;
                 }
@@ -376,15 +375,15 @@ namespace Segments
             }
             if (this.version >= 5 && this.version <= 7)
             {
-                if (mode == IFLAG_8BITBYTE)
+                if (mode == MODE_NUMERIC)
                 {
                     return 6;
                 }
-                if (mode == IFLAG_NUM)
+                if (mode == MODE_ALPHANUMERIC)
                 {
                     return 5;
                 }
-                if (mode == IFLAG_ALPHA)
+                if (mode == MODE_BYTE)
                 {
                     return 5;
                 }
