@@ -29,7 +29,7 @@ namespace ObtaNex.Barcode
         /// Replaced on each ApplySettings call; the pixel-size getters read whichever renderer drew
         /// last.
         /// </summary>
-        private Rendering.BarcodeRenderer mqrCode;
+        private Rendering.BarcodeRenderer renderer;
 
         #endregion
 
@@ -58,7 +58,7 @@ namespace ObtaNex.Barcode
 
             // Created here so the pixel-size getters have an object to call before any draw has
             // happened.
-            mqrCode = new Rendering.BarcodeRenderer();
+            renderer = new Rendering.BarcodeRenderer();
         }
 
 
@@ -70,24 +70,24 @@ namespace ObtaNex.Barcode
         /// </summary>
         internal void ApplySettings()
         {
-            mqrCode = new Rendering.BarcodeRenderer();
-            mqrCode.setType(BarcodeConstants.MICROQRCODE);
-            mqrCode.setData(data);
-            mqrCode.setProcessTilde(processTilde);
-            mqrCode.setDataMode((int)dataMode);
-            mqrCode.setVersion((int)version);
-            mqrCode.setUOM(BarcodeUtils.toUom(uom));
+            renderer = new Rendering.BarcodeRenderer();
+            renderer.setType(BarcodeConstants.MICROQRCODE);
+            renderer.setData(data);
+            renderer.setProcessTilde(processTilde);
+            renderer.setDataMode((int)dataMode);
+            renderer.setVersion((int)version);
+            renderer.setUOM(BarcodeUtils.toUom(uom));
             // Modules are square, so the same size goes to both bar width and bar height.
-            mqrCode.setBarWidth(moduleSize);
-            mqrCode.setBarHeight(moduleSize);
-            mqrCode.setLeftMargin(leftMargin);
-            mqrCode.setRightMargin(rightMargin);
-            mqrCode.setTopMargin(topMargin);
-            mqrCode.setBottomMargin(bottomMargin);
-            mqrCode.setResolution(resolution);
-            mqrCode.setRotate(BarcodeUtils.toAngle(rotate));
-            mqrCode.setBarcodeWidth(barcodeWidth);
-            mqrCode.setBarcodeHeight(barcodeHeight);
+            renderer.setBarWidth(moduleSize);
+            renderer.setBarHeight(moduleSize);
+            renderer.setLeftMargin(leftMargin);
+            renderer.setRightMargin(rightMargin);
+            renderer.setTopMargin(topMargin);
+            renderer.setBottomMargin(bottomMargin);
+            renderer.setResolution(resolution);
+            renderer.setRotate(BarcodeUtils.toAngle(rotate));
+            renderer.setBarcodeWidth(barcodeWidth);
+            renderer.setBarcodeHeight(barcodeHeight);
         }
 
         /// <summary>
@@ -116,13 +116,13 @@ namespace ObtaNex.Barcode
         public void drawBarcodeOnGraphics(Graphics graphics)
         {
             ApplySettings();
-            mqrCode.renderBarcode(graphics);
+            renderer.renderBarcode(graphics);
         }
 
         public Bitmap drawBarcodeOnBitmap()
         {
             ApplySettings();
-            return mqrCode.renderBarcode();
+            return renderer.renderBarcode();
         }
 
         /// <summary>
@@ -148,7 +148,7 @@ namespace ObtaNex.Barcode
         public void drawBarcode2Stream(System.IO.Stream fileStream)
         {
             ApplySettings();
-            mqrCode.renderBarcode(fileStream, imageFormat);
+            renderer.renderBarcode(fileStream, imageFormat);
         }
 
         #endregion
@@ -265,12 +265,12 @@ namespace ObtaNex.Barcode
         /// </summary>
         public int getGeneratedImageWidthInPixel()
         {
-            return mqrCode.getGeneratedBarcodeImageWidthInPixel();
+            return renderer.getGeneratedBarcodeImageWidthInPixel();
         }
 
         public int getGeneratedImageHeightInPixel()
         {
-            return mqrCode.getGeneratedBarcodeImageHeightInPixel();
+            return renderer.getGeneratedBarcodeImageHeightInPixel();
         }
 
         #endregion
