@@ -1,6 +1,7 @@
 using System;
 
 using BarcodeDefinitions;
+using Filtering;
 
 namespace Code128Encoding
 {
@@ -186,8 +187,7 @@ namespace Code128Encoding
 
 		private static bool misFNC1(int[] srcVal, int start)
 		{
-			// 1704224 is the in-band value this encoder treats as FNC1.
-			if (start < srcVal.Length && srcVal[start] == 1704224) return true; // FNC1
+			if (start < srcVal.Length && srcVal[start] == CodewordFilter.FNC1) return true; // FNC1
 			return false;
 		}
 
@@ -242,19 +242,18 @@ namespace Code128Encoding
 		{
 			int sc;
 
-			if (c1 == 1704224) return 102; //FNC1
+			if (c1 == CodewordFilter.FNC1) return 102; //FNC1
 
-			int tp = type;
-			switch (tp)
+			switch (type)
 			{
-				case 1:
+				case UPPER:
 					// Control characters below 32 wrap to 64..95: 0 gives 64 and 'A' gives 33.
 					sc = c1 - 32;
 					if (sc < 0) sc += 96;
 					return sc;
-				case 2:
+				case LOWER:
 					return (c1 - 32);
-				case 3:
+				case DIGIT:
 					// Two digits make one value: '4','2' gives 42.
 					return (c1 - '0')*10 + (c2 - '0');
 			}

@@ -19,11 +19,11 @@ namespace EanUpc
 		}
 		public sealed override int[] validate(int[] srcValSeq)
 		{
-			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, 2752514);
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, CodewordFilter.SUPPLEMENT_5);
 			int[] array = null;
 			// The separator value must sit right after the seven main digits, otherwise null is
 			// returned.
-			if (srcValSeq.Length == Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength && srcValSeq[Ean8AddOn5Encoder.mainLength] == 2752514)
+			if (srcValSeq.Length == Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength && srcValSeq[Ean8AddOn5Encoder.mainLength] == CodewordFilter.SUPPLEMENT_5)
 			{
 				array = new int[Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength];
 				Array.Copy(srcValSeq, 0, array, 0, array.Length);

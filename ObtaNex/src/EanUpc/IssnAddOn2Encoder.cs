@@ -12,19 +12,19 @@ namespace EanUpc {
 		}
 
 		/// <summary>
-		/// Accepts a message of leadLength entries, FNC1 and tailLength entries
+		/// Accepts a message of leadLength entries, the add-on separator and tailLength entries
 		/// and prefixes it with '977'. Returns null for any other message.
 		/// </summary>
 		/// <param name="srcValSeq"></param>
 		/// <returns></returns>
 		public sealed override int[] validate(int[] srcValSeq) {
-			srcValSeq = global::Filtering.CodewordFilter.filterFunctionCharacter(srcValSeq, 2752513); // FNC1 = 2752513L.	
+			srcValSeq = global::Filtering.CodewordFilter.filterFunctionCharacter(srcValSeq, global::Filtering.CodewordFilter.SUPPLEMENT_2);
 			
 			int[] resSeq = null;
-			// Only exactly 12 values with FNC1 at index 9 are accepted, nine before it and two
-			// after. Anything else, including an FNC1 elsewhere, yields null. The FNC1 is kept, so
-			// the result holds 15 values, for example 57, 55, 55, nine values, FNC1, two values.
-			if (srcValSeq.Length == (leadLength + 1 + tailLength) && srcValSeq[leadLength] == 2752513) {
+			// Only exactly 12 values with the separator at index 9 are accepted, nine before it and two
+			// after. Anything else, including a separator elsewhere, yields null. The separator is kept, so
+			// the result holds 15 values, for example 57, 55, 55, nine values, separator, two values.
+			if (srcValSeq.Length == (leadLength + 1 + tailLength) && srcValSeq[leadLength] == global::Filtering.CodewordFilter.SUPPLEMENT_2) {
 				resSeq = new int[leadLength + 1 + tailLength];
 				Array.Copy(srcValSeq, 0, resSeq, 0, resSeq.Length);
 			}

@@ -22,12 +22,12 @@ namespace EanUpc
 
 		public sealed override int[] validate(int[] srcValSeq)
 		{
-			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, 2752513);
+			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, CodewordFilter.SUPPLEMENT_2);
 			int[] array = null;
 			// The expected length is dataLength plus one separator plus suffixLength, that is 6 +
 			// 1 + 2 = 9. Any other length, or a different value at index 6, makes this method
 			// return null.
-			if (srcValSeq.Length == dataLength + 1 + suffixLength && srcValSeq[dataLength] == 2752513)
+			if (srcValSeq.Length == dataLength + 1 + suffixLength && srcValSeq[dataLength] == CodewordFilter.SUPPLEMENT_2)
 			{
 				array = new int[dataLength + 1 + suffixLength];
 				System.Array.Copy(srcValSeq, 0, array, 0, array.Length);

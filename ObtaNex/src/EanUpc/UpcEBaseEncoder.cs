@@ -11,7 +11,7 @@ namespace EanUpc
 	internal class UpcEBaseEncoder : EanUpcBaseEncoder
 	{
 		private static int[] endGuard = {0, 1, 0, 1, 0, 1};
-		public UpcEBaseEncoder() : this(43, 0) { }
+		public UpcEBaseEncoder() : this(BarcodeConstants.UPCE, 0) { }
 		protected UpcEBaseEncoder(int type, int sup) : base(type, 6, sup, "") { }
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
