@@ -42,22 +42,22 @@ namespace EanUpc
 		/// </summary>
 		public sealed override int[] appendCheckSum(int[] codewordSeq)
 		{
-			int num = codewordSeq.Length;
-			int num2 = 0;
-			for (int i = 0; i < num; i++)
+			int count = codewordSeq.Length;
+			int sum = 0;
+			for (int i = 0; i < count; i++)
 			{
-				int num3 = codewordSeq[num - 1 - i];
+				int c = codewordSeq[count - 1 - i];
 				// Values other than ASCII digits count as zero in the sum.
-				int num4 = (i % 2 == 0) ? 3 : 1;
-				if (num3 >= 48 && num3 <= 57)
+				int weight = (i % 2 == 0) ? 3 : 1;
+				if (c >= 48 && c <= 57)
 				{
-					num2 += (num3 - 48) * num4;
+					sum += (c - 48) * weight;
 				}
 			}
 			// The outer modulo maps a remainder of 0 to check digit 0 instead of 10.
-			num2 = (10 - num2 % 10) % 10;
+			int check = (10 - sum % 10) % 10;
 			int[] array = new int[codewordSeq.Length + 1];
-			array[codewordSeq.Length] = num2 + 48;
+			array[codewordSeq.Length] = check + 48;
 			Array.Copy(codewordSeq, 0, array, 0, codewordSeq.Length);
 			return array;
 		}
@@ -68,35 +68,35 @@ namespace EanUpc
 			{
 				array[i] = new BarElement();
 			}
-			int num = 0;
-			int num2 = 0;
+			int offset = 0;
+			int start = 0;
 			// Layout is guard, four left digits, centre guard, four right digits, end guard; right
 			// digits use the evenCodes table.
-			num = this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, false, true);
-			num2 = num;
+			offset = this.putPattern(array, offset, EanUpcBaseEncoder.sideGuard, false, true);
+			start = offset;
 			for (int j = 0; j < 4; j++)
 			{
-				int num3 = codewordSeq[j] - 48;
-				if (num3 >= 0 && num3 <= 9)
+				int digit = codewordSeq[j] - 48;
+				if (digit >= 0 && digit <= 9)
 				{
-					num = this.putPattern(array, num, EanUpcBaseEncoder.oddCodes[num3], false, false);
+					offset = this.putPattern(array, offset, EanUpcBaseEncoder.oddCodes[digit], false, false);
 				}
 			}
 			// Applies the height value set in the constructor to the four left digits just
-			// written, with the range starting at num2.
-			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
-			num = this.putPattern(array, num, EanUpcBaseEncoder.centreGuard, false, false);
-			num2 = num;
+			// written, from start to offset.
+			this.setHeightOrTop(array, start, offset, 3, this.dataBarHeight);
+			offset = this.putPattern(array, offset, EanUpcBaseEncoder.centreGuard, false, false);
+			start = offset;
 			for (int k = 4; k < 8; k++)
 			{
-				int num4 = codewordSeq[k] - 48;
-				if (num4 >= 0 && num4 <= 9)
+				int digit = codewordSeq[k] - 48;
+				if (digit >= 0 && digit <= 9)
 				{
-					num = this.putPattern(array, num, EanUpcBaseEncoder.evenCodes[num4], false, true);
+					offset = this.putPattern(array, offset, EanUpcBaseEncoder.evenCodes[digit], false, true);
 				}
 			}
-			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
-			this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, true, true);
+			this.setHeightOrTop(array, start, offset, 3, this.dataBarHeight);
+			this.putPattern(array, offset, EanUpcBaseEncoder.sideGuard, true, true);
 			return array;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
@@ -112,15 +112,15 @@ namespace EanUpc
 		}
 		private int getBarCount(int[] codewords)
 		{
-			int num = EanUpcBaseEncoder.sideGuard.Length + EanUpcBaseEncoder.centreGuard.Length + EanUpcBaseEncoder.sideGuard.Length;
+			int guards = EanUpcBaseEncoder.sideGuard.Length + EanUpcBaseEncoder.centreGuard.Length + EanUpcBaseEncoder.sideGuard.Length;
 			// Guards plus eight digits of digitModules elements each, counting the check digit.
-			return num + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.digitModules;
+			return guards + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.digitModules;
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
 			// The check digit is always added to the text here, whatever hasChecksum says.
-			int[] msgSeqVal2 = this.appendCheckSum(this.mainPart(msgSeqVal));
-			string text = Conversion.CodewordConverter.convertToString(msgSeqVal2);
+			int[] digits = this.appendCheckSum(this.mainPart(msgSeqVal));
+			string text = Conversion.CodewordConverter.convertToString(digits);
 			TextPlacement[] array = new TextPlacement[2];
 			array[0] = new TextPlacement();
 			array[0].textStr = text.Substring(0, 4);
