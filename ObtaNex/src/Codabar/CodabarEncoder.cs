@@ -96,20 +96,20 @@ namespace Codabar
 			{
 				array[i] = new BarElement();
 			}
-			int num = 0;
-			num = this.appendPattern(array, num, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
+			int offset = 0;
+			offset = this.appendPattern(array, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
 			for (int j = 0; j < codewordSeq.Length; j++)
 			{
-				int num2 = this.indexOfCharacter(codewordSeq[j]);
+				int index = this.indexOfCharacter(codewordSeq[j]);
 				// indexOfCharacter returns -1 for characters not in the set, and those are
 				// skipped.
-				if (num2 >= 0)
+				if (index >= 0)
 				{
-					num = this.appendPattern(array, num, CodabarEncoder.patterns[num2], false);
+					offset = this.appendPattern(array, offset, CodabarEncoder.patterns[index], false);
 				}
 			}
 			// Passing true keeps the gap off the last element of the symbol.
-			this.appendPattern(array, num, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
+			this.appendPattern(array, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
 			return array;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
@@ -120,7 +120,7 @@ namespace Codabar
 		{
 			for (int i = 0; i < CodabarEncoder.characterSet.Length; i++)
 			{
-				if (value == (int)CodabarEncoder.characterSet[i])
+				if (value == CodabarEncoder.characterSet[i])
 				{
 					return i;
 				}
@@ -136,23 +136,23 @@ namespace Codabar
 		}
 		private int appendPattern(BarElement[] bars, int offset, int[] pattern, bool isLast)
 		{
-			int num = offset;
+			int position = offset;
 			for (int k = 0; k < pattern.Length; k++)
 			{
 				if (k % 2 == 0)
 				{
-					bars[num].setType(0);
+					bars[position].setType(0);
 				}
 				else
 				{
-					bars[num].setType(1);
+					bars[position].setType(1);
 				}
-				bars[num].setModuleWidth(pattern[k]);
+				bars[position].setModuleWidth(pattern[k]);
 				// Only the final space of each character carries the inter-character gap.
-				bars[num].setInterval(k == pattern.Length - 1 && !isLast);
-				num++;
+				bars[position].setInterval(k == pattern.Length - 1 && !isLast);
+				position++;
 			}
-			return num;
+			return position;
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
@@ -169,21 +169,21 @@ namespace Codabar
 		/// </summary>
 		private int[] filterValidCharacters(int[] values)
 		{
-			int num = 0;
+			int count = 0;
 			for (int i = 0; i < values.Length; i++)
 			{
 				if (this.validate(values[i]))
 				{
-					num++;
+					count++;
 				}
 			}
-			int[] array = new int[num];
-			num = 0;
+			int[] array = new int[count];
+			count = 0;
 			for (int j = 0; j < values.Length; j++)
 			{
 				if (this.validate(values[j]))
 				{
-					array[num++] = values[j];
+					array[count++] = values[j];
 				}
 			}
 			return array;
