@@ -65,13 +65,13 @@ namespace EanUpc
 			{
 				return null;
 			}
-			int[] array = new int[this.prefix.Length + v.Length];
+			int[] result = new int[this.prefix.Length + v.Length];
 			for (int i = 0; i < this.prefix.Length; i++)
 			{
-				array[i] = this.prefix[i];
+				result[i] = this.prefix[i];
 			}
-			v.CopyTo(array, this.prefix.Length);
-			return array;
+			v.CopyTo(result, this.prefix.Length);
+			return result;
 		}
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
@@ -93,9 +93,9 @@ namespace EanUpc
 				return values;
 			}
 			this.supplement = CodewordConverter.convertToString(values).Substring(k);
-			int[] array = new int[k];
-			Array.Copy(values, array, k);
-			return array;
+			int[] main = new int[k];
+			Array.Copy(values, main, k);
+			return main;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
@@ -103,8 +103,8 @@ namespace EanUpc
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
-			BarElement[] array = this.withSupplement(codewordSeq);
-			return array == null ? null : new BarElement[][] { array };
+			BarElement[] bars = this.withSupplement(codewordSeq);
+			return bars == null ? null : new BarElement[][] { bars };
 		}
 		/// <summary>The bars of translate, then the gap and the add-on when there is one.</summary>
 		protected BarElement[] withSupplement(int[] codewordSeq)
@@ -115,13 +115,13 @@ namespace EanUpc
 				return main;
 			}
 			BarElement[] sup = this.supplement.Length == 2 ? this.addOn2(this.supplement) : this.addOn5(this.supplement);
-			BarElement[] array = elements(main.Length + 1 + sup.Length);
-			main.CopyTo(array, 0);
-			array[main.Length].setType(1);
-			array[main.Length].setModuleWidth(this.supSpace);
-			sup.CopyTo(array, main.Length + 1);
+			BarElement[] bars = elements(main.Length + 1 + sup.Length);
+			main.CopyTo(bars, 0);
+			bars[main.Length].setType(1);
+			bars[main.Length].setModuleWidth(this.supSpace);
+			sup.CopyTo(bars, main.Length + 1);
 			this.supStart = main.Length + 1;
-			return array;
+			return bars;
 		}
 		/// <summary>The add-on digits above the add-on bars.</summary>
 		protected TextPlacement[] withSupplementText(TextPlacement[] text)

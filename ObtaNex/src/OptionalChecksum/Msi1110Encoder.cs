@@ -16,8 +16,7 @@ namespace OptionalChecksum
 		}
 		public sealed override int[] appendCheckSum(int[] codewordSeq)
 		{
-			int[] numVal = this.appendMod11(codewordSeq);
-			return this.appendLuhn(numVal);
+			return this.appendLuhn(this.appendMod11(codewordSeq));
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{

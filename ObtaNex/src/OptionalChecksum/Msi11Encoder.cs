@@ -26,11 +26,11 @@ namespace OptionalChecksum
             if (this.showCheckSumChar){
                 msgSeqVal = this.appendCheckSum(msgSeqVal);
             }
-            Elements.TextPlacement[] r1 = new Elements.TextPlacement[1];
-            r1[0] = new Elements.TextPlacement();
-            r1[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
-            r1[0].distanceY = this.textMargin;
-            return r1;
+            Elements.TextPlacement[] text = new Elements.TextPlacement[1];
+            text[0] = new Elements.TextPlacement();
+            text[0].textStr = Conversion.CodewordConverter.convertToString(msgSeqVal);
+            text[0].distanceY = this.textMargin;
+            return text;
         }
     }
 }
