@@ -91,13 +91,13 @@ namespace Codabar
 		{
 			// Sized for the data plus start and stop, seven elements each; a data character
 			// skipped in the loop below leaves its slots as default elements at the end.
-			BarElement[] array = new BarElement[this.getBarCount(codewordSeq)];
-			for (int i = 0; i < array.Length; i++)
+			BarElement[] bars = new BarElement[this.getBarCount(codewordSeq)];
+			for (int i = 0; i < bars.Length; i++)
 			{
-				array[i] = new BarElement();
+				bars[i] = new BarElement();
 			}
 			int offset = 0;
-			offset = this.appendPattern(array, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
+			offset = this.appendPattern(bars, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
 			for (int j = 0; j < codewordSeq.Length; j++)
 			{
 				int index = this.indexOfCharacter(codewordSeq[j]);
@@ -105,12 +105,12 @@ namespace Codabar
 				// skipped.
 				if (index >= 0)
 				{
-					offset = this.appendPattern(array, offset, CodabarEncoder.patterns[index], false);
+					offset = this.appendPattern(bars, offset, CodabarEncoder.patterns[index], false);
 				}
 			}
 			// Passing true keeps the gap off the last element of the symbol.
-			this.appendPattern(array, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
-			return array;
+			this.appendPattern(bars, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
+			return bars;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
@@ -156,13 +156,13 @@ namespace Codabar
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			TextPlacement[] array = new TextPlacement[1];
-			array[0] = new TextPlacement();
+			TextPlacement[] text = new TextPlacement[1];
+			text[0] = new TextPlacement();
 			// The human-readable text leaves out anything validate rejects, including start and
 			// stop letters.
-			array[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
-			array[0].distanceY = this.textMargin;
-			return array;
+			text[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
+			text[0].distanceY = this.textMargin;
+			return text;
 		}
 		/// <summary>
 		/// Counts first, then copies, so the result array is exactly the number of kept values.
@@ -177,16 +177,16 @@ namespace Codabar
 					count++;
 				}
 			}
-			int[] array = new int[count];
+			int[] kept = new int[count];
 			count = 0;
 			for (int j = 0; j < values.Length; j++)
 			{
 				if (this.validate(values[j]))
 				{
-					array[count++] = values[j];
+					kept[count++] = values[j];
 				}
 			}
-			return array;
+			return kept;
 		}
 		public void setStartChar(char startChar)
 		{

@@ -56,59 +56,59 @@ namespace EanUpc
 			}
 			// The outer modulo maps a remainder of 0 to check digit 0 instead of 10.
 			int check = (10 - sum % 10) % 10;
-			int[] array = new int[codewordSeq.Length + 1];
-			array[codewordSeq.Length] = check + 48;
-			Array.Copy(codewordSeq, 0, array, 0, codewordSeq.Length);
-			return array;
+			int[] result = new int[codewordSeq.Length + 1];
+			result[codewordSeq.Length] = check + 48;
+			Array.Copy(codewordSeq, 0, result, 0, codewordSeq.Length);
+			return result;
 		}
 		public sealed override BarElement[] translate(int[] codewordSeq)
 		{
-			BarElement[] array = new BarElement[this.getBarCount(codewordSeq)];
-			for (int i = 0; i < array.Length; i++)
+			BarElement[] bars = new BarElement[this.getBarCount(codewordSeq)];
+			for (int i = 0; i < bars.Length; i++)
 			{
-				array[i] = new BarElement();
+				bars[i] = new BarElement();
 			}
 			int offset = 0;
 			int start = 0;
 			// Layout is guard, four left digits, centre guard, four right digits, end guard; right
 			// digits use the evenCodes table.
-			offset = this.putPattern(array, offset, EanUpcBaseEncoder.sideGuard, false, true);
+			offset = this.putPattern(bars, offset, EanUpcBaseEncoder.sideGuard, false, true);
 			start = offset;
 			for (int j = 0; j < 4; j++)
 			{
 				int digit = codewordSeq[j] - 48;
 				if (digit >= 0 && digit <= 9)
 				{
-					offset = this.putPattern(array, offset, EanUpcBaseEncoder.oddCodes[digit], false, false);
+					offset = this.putPattern(bars, offset, EanUpcBaseEncoder.oddCodes[digit], false, false);
 				}
 			}
 			// Applies the height value set in the constructor to the four left digits just
 			// written, from start to offset.
-			this.setHeightOrTop(array, start, offset, 3, this.dataBarHeight);
-			offset = this.putPattern(array, offset, EanUpcBaseEncoder.centreGuard, false, false);
+			this.setHeightOrTop(bars, start, offset, 3, this.dataBarHeight);
+			offset = this.putPattern(bars, offset, EanUpcBaseEncoder.centreGuard, false, false);
 			start = offset;
 			for (int k = 4; k < 8; k++)
 			{
 				int digit = codewordSeq[k] - 48;
 				if (digit >= 0 && digit <= 9)
 				{
-					offset = this.putPattern(array, offset, EanUpcBaseEncoder.evenCodes[digit], false, true);
+					offset = this.putPattern(bars, offset, EanUpcBaseEncoder.evenCodes[digit], false, true);
 				}
 			}
-			this.setHeightOrTop(array, start, offset, 3, this.dataBarHeight);
-			this.putPattern(array, offset, EanUpcBaseEncoder.sideGuard, true, true);
-			return array;
+			this.setHeightOrTop(bars, start, offset, 3, this.dataBarHeight);
+			this.putPattern(bars, offset, EanUpcBaseEncoder.sideGuard, true, true);
+			return bars;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
-			BarElement[] array = this.withSupplement(codewordSeq);
-			if (array == null)
+			BarElement[] bars = this.withSupplement(codewordSeq);
+			if (bars == null)
 			{
 				return null;
 			}
-			BarElement[][] array2 = new BarElement[1][];
-			array2[0] = array;
-			return array2;
+			BarElement[][] matrix = new BarElement[1][];
+			matrix[0] = bars;
+			return matrix;
 		}
 		private int getBarCount(int[] codewords)
 		{

@@ -26,11 +26,11 @@ namespace OptionalChecksum
 			{
 				msgSeqVal = this.appendCheckSum(msgSeqVal);
 			}
-			TextPlacement[] array = new TextPlacement[1];
-			array[0] = new TextPlacement();
-			array[0].textStr = CodewordConverter.convertToString(msgSeqVal);
-			array[0].distanceY = this.textMargin;
-			return array;
+			TextPlacement[] text = new TextPlacement[1];
+			text[0] = new TextPlacement();
+			text[0].textStr = CodewordConverter.convertToString(msgSeqVal);
+			text[0].distanceY = this.textMargin;
+			return text;
 		}
 	}
 }
