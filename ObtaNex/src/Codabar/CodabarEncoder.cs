@@ -129,10 +129,8 @@ namespace Codabar
 		}
 		private int getBarCount(int[] codewords)
 		{
-			int result = 0;
 			// Example: 5 data characters give (5 + 2) * 7 = 49 elements.
-			result += (codewords.Length + 2) * CodabarEncoder.elementsPerCharacter;
-			return result;
+			return (codewords.Length + 2) * CodabarEncoder.elementsPerCharacter;
 		}
 		private int appendPattern(BarElement[] bars, int offset, int[] pattern, bool isLast)
 		{

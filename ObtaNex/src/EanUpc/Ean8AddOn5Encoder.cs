@@ -20,15 +20,15 @@ namespace EanUpc
 		public sealed override int[] validate(int[] srcValSeq)
 		{
 			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, CodewordFilter.SUPPLEMENT_5);
-			int[] array = null;
+			int[] result = null;
 			// The separator value must sit right after the seven main digits, otherwise null is
 			// returned.
 			if (srcValSeq.Length == Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength && srcValSeq[Ean8AddOn5Encoder.mainLength] == CodewordFilter.SUPPLEMENT_5)
 			{
-				array = new int[Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength];
-				Array.Copy(srcValSeq, 0, array, 0, array.Length);
+				result = new int[Ean8AddOn5Encoder.mainLength + 1 + Ean8AddOn5Encoder.addOnLength];
+				Array.Copy(srcValSeq, 0, result, 0, result.Length);
 			}
-			return array;
+			return result;
 		}
 		/// <summary>
 		/// An overload with an index, not an override; it builds bars from the whole sequence as

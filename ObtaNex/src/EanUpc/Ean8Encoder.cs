@@ -28,13 +28,13 @@ namespace EanUpc
 		public override int[] validate(int[] srcValSeq)
 		{
 			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq);
-			int[] array = null;
+			int[] result = null;
 			if (srcValSeq.Length == Ean8Encoder.dataLength)
 			{
-				array = new int[Ean8Encoder.dataLength];
-				Array.Copy(srcValSeq, 0, array, 0, Ean8Encoder.dataLength);
+				result = new int[Ean8Encoder.dataLength];
+				Array.Copy(srcValSeq, 0, result, 0, Ean8Encoder.dataLength);
 			}
-			return array;
+			return result;
 		}
 		/// <summary>
 		/// Weights alternate 3 and 1 starting from the rightmost digit. Example: 1234567 gives

@@ -23,16 +23,16 @@ namespace EanUpc
 		public sealed override int[] validate(int[] srcValSeq)
 		{
 			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq, CodewordFilter.SUPPLEMENT_2);
-			int[] array = null;
+			int[] result = null;
 			// The expected length is dataLength plus one separator plus suffixLength, that is 6 +
 			// 1 + 2 = 9. Any other length, or a different value at index 6, makes this method
 			// return null.
 			if (srcValSeq.Length == dataLength + 1 + suffixLength && srcValSeq[dataLength] == CodewordFilter.SUPPLEMENT_2)
 			{
-				array = new int[dataLength + 1 + suffixLength];
-				System.Array.Copy(srcValSeq, 0, array, 0, array.Length);
+				result = new int[dataLength + 1 + suffixLength];
+				System.Array.Copy(srcValSeq, 0, result, 0, result.Length);
 			}
-			return array;
+			return result;
 		}
 
 		/// <summary>

@@ -25,10 +25,10 @@ namespace EanUpc
 		}
 		private int[] withNumberSystem(int[] digits)
 		{
-			int[] array = new int[digits.Length + 1];
-			array[0] = 48 + this.numberSystem;
-			digits.CopyTo(array, 1);
-			return array;
+			int[] result = new int[digits.Length + 1];
+			result[0] = 48 + this.numberSystem;
+			digits.CopyTo(result, 1);
+			return result;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
