@@ -121,21 +121,21 @@ namespace EanUpc
 			// The check digit is always added to the text here, whatever hasChecksum says.
 			int[] digits = this.appendCheckSum(this.mainPart(msgSeqVal));
 			string text = Conversion.CodewordConverter.convertToString(digits);
-			TextPlacement[] array = new TextPlacement[2];
-			array[0] = new TextPlacement();
-			array[0].textStr = text.Substring(0, 4);
-			array[0].startBarId = EanUpcBaseEncoder.sideGuard.Length;
+			TextPlacement[] halves = new TextPlacement[2];
+			halves[0] = new TextPlacement();
+			halves[0].textStr = text.Substring(0, 4);
+			halves[0].startBarId = EanUpcBaseEncoder.sideGuard.Length;
 			// Each text half spans the bars of its four digits, with the guards left out.
-			array[0].stopBarId = array[0].startBarId + 4 * EanUpcBaseEncoder.digitModules;
-			array[0].distanceX = 0;
-			array[0].distanceY = this.textMargin;
-			array[1] = new TextPlacement();
-			array[1].textStr = text.Substring(4, 4);
-			array[1].startBarId = EanUpcBaseEncoder.sideGuard.Length + 4 * EanUpcBaseEncoder.digitModules + EanUpcBaseEncoder.centreGuard.Length;
-			array[1].stopBarId = array[1].startBarId + 4 * EanUpcBaseEncoder.digitModules;
-			array[1].distanceX = 0;
-			array[1].distanceY = this.textMargin;
-			return this.withSupplementText(array);
+			halves[0].stopBarId = halves[0].startBarId + 4 * EanUpcBaseEncoder.digitModules;
+			halves[0].distanceX = 0;
+			halves[0].distanceY = this.textMargin;
+			halves[1] = new TextPlacement();
+			halves[1].textStr = text.Substring(4, 4);
+			halves[1].startBarId = EanUpcBaseEncoder.sideGuard.Length + 4 * EanUpcBaseEncoder.digitModules + EanUpcBaseEncoder.centreGuard.Length;
+			halves[1].stopBarId = halves[1].startBarId + 4 * EanUpcBaseEncoder.digitModules;
+			halves[1].distanceX = 0;
+			halves[1].distanceY = this.textMargin;
+			return this.withSupplementText(halves);
 		}
 	}
 }
