@@ -25,12 +25,12 @@ namespace Code128Encoding
 
 			// 105 starts in digit pairs, 103 in the control set and 104 in the lower set; the loop
 			// mode must match the start code.
-			int codec = getStartCode(srcValSeq);
-			if (codec == 103)
+			int startCode = getStartCode(srcValSeq);
+			if (startCode == 103)
 			{ // ESCLUPPER
 				curMode = UPPER;
 			}
-			else if (codec == 104)
+			else if (startCode == 104)
 			{ // ESCLLOWER
 				curMode = LOWER;
 			}
@@ -39,7 +39,7 @@ namespace Code128Encoding
 				curMode = DIGIT;
 			}
 
-			dst[dstIdx++] = codec;
+			dst[dstIdx++] = startCode;
 
 			// 102 right after the start code marks the symbol as GS1.
 			if (gs1Enabled) dst[dstIdx++] = 102; //FNC1
