@@ -91,26 +91,26 @@ namespace Codabar
 		{
 			// Sized for the data plus start and stop, seven elements each; a data character
 			// skipped in the loop below leaves its slots as default elements at the end.
-			BarElement[] array = new BarElement[this.getBarCount(codewordSeq)];
-			for (int i = 0; i < array.Length; i++)
+			BarElement[] bars = new BarElement[this.getBarCount(codewordSeq)];
+			for (int i = 0; i < bars.Length; i++)
 			{
-				array[i] = new BarElement();
+				bars[i] = new BarElement();
 			}
-			int num = 0;
-			num = this.appendPattern(array, num, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
+			int offset = 0;
+			offset = this.appendPattern(bars, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.startCharacter)], false);
 			for (int j = 0; j < codewordSeq.Length; j++)
 			{
-				int num2 = this.indexOfCharacter(codewordSeq[j]);
+				int index = this.indexOfCharacter(codewordSeq[j]);
 				// indexOfCharacter returns -1 for characters not in the set, and those are
 				// skipped.
-				if (num2 >= 0)
+				if (index >= 0)
 				{
-					num = this.appendPattern(array, num, CodabarEncoder.patterns[num2], false);
+					offset = this.appendPattern(bars, offset, CodabarEncoder.patterns[index], false);
 				}
 			}
 			// Passing true keeps the gap off the last element of the symbol.
-			this.appendPattern(array, num, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
-			return array;
+			this.appendPattern(bars, offset, CodabarEncoder.patterns[this.indexOfCharacter(this.stopCharacter)], true);
+			return bars;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
@@ -120,7 +120,7 @@ namespace Codabar
 		{
 			for (int i = 0; i < CodabarEncoder.characterSet.Length; i++)
 			{
-				if (value == (int)CodabarEncoder.characterSet[i])
+				if (value == CodabarEncoder.characterSet[i])
 				{
 					return i;
 				}
@@ -129,64 +129,62 @@ namespace Codabar
 		}
 		private int getBarCount(int[] codewords)
 		{
-			int result = 0;
 			// Example: 5 data characters give (5 + 2) * 7 = 49 elements.
-			result += (codewords.Length + 2) * CodabarEncoder.elementsPerCharacter;
-			return result;
+			return (codewords.Length + 2) * CodabarEncoder.elementsPerCharacter;
 		}
 		private int appendPattern(BarElement[] bars, int offset, int[] pattern, bool isLast)
 		{
-			int num = offset;
+			int position = offset;
 			for (int k = 0; k < pattern.Length; k++)
 			{
 				if (k % 2 == 0)
 				{
-					bars[num].setType(0);
+					bars[position].setType(0);
 				}
 				else
 				{
-					bars[num].setType(1);
+					bars[position].setType(1);
 				}
-				bars[num].setModuleWidth(pattern[k]);
+				bars[position].setModuleWidth(pattern[k]);
 				// Only the final space of each character carries the inter-character gap.
-				bars[num].setInterval(k == pattern.Length - 1 && !isLast);
-				num++;
+				bars[position].setInterval(k == pattern.Length - 1 && !isLast);
+				position++;
 			}
-			return num;
+			return position;
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
-			TextPlacement[] array = new TextPlacement[1];
-			array[0] = new TextPlacement();
+			TextPlacement[] text = new TextPlacement[1];
+			text[0] = new TextPlacement();
 			// The human-readable text leaves out anything validate rejects, including start and
 			// stop letters.
-			array[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
-			array[0].distanceY = this.textMargin;
-			return array;
+			text[0].textStr = Conversion.CodewordConverter.convertToString(this.filterValidCharacters(msgSeqVal));
+			text[0].distanceY = this.textMargin;
+			return text;
 		}
 		/// <summary>
 		/// Counts first, then copies, so the result array is exactly the number of kept values.
 		/// </summary>
 		private int[] filterValidCharacters(int[] values)
 		{
-			int num = 0;
+			int count = 0;
 			for (int i = 0; i < values.Length; i++)
 			{
 				if (this.validate(values[i]))
 				{
-					num++;
+					count++;
 				}
 			}
-			int[] array = new int[num];
-			num = 0;
+			int[] kept = new int[count];
+			count = 0;
 			for (int j = 0; j < values.Length; j++)
 			{
 				if (this.validate(values[j]))
 				{
-					array[num++] = values[j];
+					kept[count++] = values[j];
 				}
 			}
-			return array;
+			return kept;
 		}
 		public void setStartChar(char startChar)
 		{

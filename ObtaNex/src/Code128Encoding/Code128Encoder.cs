@@ -1,6 +1,7 @@
 using System;
 
 using BarcodeDefinitions;
+using Filtering;
 
 namespace Code128Encoding
 {
@@ -24,12 +25,12 @@ namespace Code128Encoding
 
 			// 105 starts in digit pairs, 103 in the control set and 104 in the lower set; the loop
 			// mode must match the start code.
-			int codec = getStartCode(srcValSeq);
-			if (codec == 103)
+			int startCode = getStartCode(srcValSeq);
+			if (startCode == 103)
 			{ // ESCLUPPER
 				curMode = UPPER;
 			}
-			else if (codec == 104)
+			else if (startCode == 104)
 			{ // ESCLLOWER
 				curMode = LOWER;
 			}
@@ -38,7 +39,7 @@ namespace Code128Encoding
 				curMode = DIGIT;
 			}
 
-			dst[dstIdx++] = codec;
+			dst[dstIdx++] = startCode;
 
 			// 102 right after the start code marks the symbol as GS1.
 			if (gs1Enabled) dst[dstIdx++] = 102; //FNC1
@@ -186,8 +187,7 @@ namespace Code128Encoding
 
 		private static bool misFNC1(int[] srcVal, int start)
 		{
-			// 1704224 is the in-band value this encoder treats as FNC1.
-			if (start < srcVal.Length && srcVal[start] == 1704224) return true; // FNC1
+			if (start < srcVal.Length && srcVal[start] == CodewordFilter.FNC1) return true; // FNC1
 			return false;
 		}
 
@@ -242,19 +242,18 @@ namespace Code128Encoding
 		{
 			int sc;
 
-			if (c1 == 1704224) return 102; //FNC1
+			if (c1 == CodewordFilter.FNC1) return 102; //FNC1
 
-			int tp = type;
-			switch (tp)
+			switch (type)
 			{
-				case 1:
+				case UPPER:
 					// Control characters below 32 wrap to 64..95: 0 gives 64 and 'A' gives 33.
 					sc = c1 - 32;
 					if (sc < 0) sc += 96;
 					return sc;
-				case 2:
+				case LOWER:
 					return (c1 - 32);
-				case 3:
+				case DIGIT:
 					// Two digits make one value: '4','2' gives 42.
 					return (c1 - '0')*10 + (c2 - '0');
 			}

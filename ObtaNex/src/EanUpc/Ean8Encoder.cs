@@ -28,13 +28,13 @@ namespace EanUpc
 		public override int[] validate(int[] srcValSeq)
 		{
 			srcValSeq = CodewordFilter.filterFunctionCharacter(srcValSeq);
-			int[] array = null;
+			int[] result = null;
 			if (srcValSeq.Length == Ean8Encoder.dataLength)
 			{
-				array = new int[Ean8Encoder.dataLength];
-				Array.Copy(srcValSeq, 0, array, 0, Ean8Encoder.dataLength);
+				result = new int[Ean8Encoder.dataLength];
+				Array.Copy(srcValSeq, 0, result, 0, Ean8Encoder.dataLength);
 			}
-			return array;
+			return result;
 		}
 		/// <summary>
 		/// Weights alternate 3 and 1 starting from the rightmost digit. Example: 1234567 gives
@@ -42,100 +42,100 @@ namespace EanUpc
 		/// </summary>
 		public sealed override int[] appendCheckSum(int[] codewordSeq)
 		{
-			int num = codewordSeq.Length;
-			int num2 = 0;
-			for (int i = 0; i < num; i++)
+			int count = codewordSeq.Length;
+			int sum = 0;
+			for (int i = 0; i < count; i++)
 			{
-				int num3 = codewordSeq[num - 1 - i];
+				int c = codewordSeq[count - 1 - i];
 				// Values other than ASCII digits count as zero in the sum.
-				int num4 = (i % 2 == 0) ? 3 : 1;
-				if (num3 >= 48 && num3 <= 57)
+				int weight = (i % 2 == 0) ? 3 : 1;
+				if (c >= 48 && c <= 57)
 				{
-					num2 += (num3 - 48) * num4;
+					sum += (c - 48) * weight;
 				}
 			}
 			// The outer modulo maps a remainder of 0 to check digit 0 instead of 10.
-			num2 = (10 - num2 % 10) % 10;
-			int[] array = new int[codewordSeq.Length + 1];
-			array[codewordSeq.Length] = num2 + 48;
-			Array.Copy(codewordSeq, 0, array, 0, codewordSeq.Length);
-			return array;
+			int check = (10 - sum % 10) % 10;
+			int[] result = new int[codewordSeq.Length + 1];
+			result[codewordSeq.Length] = check + 48;
+			Array.Copy(codewordSeq, 0, result, 0, codewordSeq.Length);
+			return result;
 		}
 		public sealed override BarElement[] translate(int[] codewordSeq)
 		{
-			BarElement[] array = new BarElement[this.getBarCount(codewordSeq)];
-			for (int i = 0; i < array.Length; i++)
+			BarElement[] bars = new BarElement[this.getBarCount(codewordSeq)];
+			for (int i = 0; i < bars.Length; i++)
 			{
-				array[i] = new BarElement();
+				bars[i] = new BarElement();
 			}
-			int num = 0;
-			int num2 = 0;
+			int offset = 0;
+			int start = 0;
 			// Layout is guard, four left digits, centre guard, four right digits, end guard; right
 			// digits use the evenCodes table.
-			num = this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, false, true);
-			num2 = num;
+			offset = this.putPattern(bars, offset, EanUpcBaseEncoder.sideGuard, false, true);
+			start = offset;
 			for (int j = 0; j < 4; j++)
 			{
-				int num3 = codewordSeq[j] - 48;
-				if (num3 >= 0 && num3 <= 9)
+				int digit = codewordSeq[j] - 48;
+				if (digit >= 0 && digit <= 9)
 				{
-					num = this.putPattern(array, num, EanUpcBaseEncoder.oddCodes[num3], false, false);
+					offset = this.putPattern(bars, offset, EanUpcBaseEncoder.oddCodes[digit], false, false);
 				}
 			}
 			// Applies the height value set in the constructor to the four left digits just
-			// written, with the range starting at num2.
-			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
-			num = this.putPattern(array, num, EanUpcBaseEncoder.centreGuard, false, false);
-			num2 = num;
+			// written, from start to offset.
+			this.setHeightOrTop(bars, start, offset, 3, this.dataBarHeight);
+			offset = this.putPattern(bars, offset, EanUpcBaseEncoder.centreGuard, false, false);
+			start = offset;
 			for (int k = 4; k < 8; k++)
 			{
-				int num4 = codewordSeq[k] - 48;
-				if (num4 >= 0 && num4 <= 9)
+				int digit = codewordSeq[k] - 48;
+				if (digit >= 0 && digit <= 9)
 				{
-					num = this.putPattern(array, num, EanUpcBaseEncoder.evenCodes[num4], false, true);
+					offset = this.putPattern(bars, offset, EanUpcBaseEncoder.evenCodes[digit], false, true);
 				}
 			}
-			this.setHeightOrTop(array, num2, num, 3, this.dataBarHeight);
-			this.putPattern(array, num, EanUpcBaseEncoder.sideGuard, true, true);
-			return array;
+			this.setHeightOrTop(bars, start, offset, 3, this.dataBarHeight);
+			this.putPattern(bars, offset, EanUpcBaseEncoder.sideGuard, true, true);
+			return bars;
 		}
 		public override BarElement[][] encodeCodewordsToBarMatrix(int[] codewordSeq)
 		{
-			BarElement[] array = this.withSupplement(codewordSeq);
-			if (array == null)
+			BarElement[] bars = this.withSupplement(codewordSeq);
+			if (bars == null)
 			{
 				return null;
 			}
-			BarElement[][] array2 = new BarElement[1][];
-			array2[0] = array;
-			return array2;
+			BarElement[][] matrix = new BarElement[1][];
+			matrix[0] = bars;
+			return matrix;
 		}
 		private int getBarCount(int[] codewords)
 		{
-			int num = EanUpcBaseEncoder.sideGuard.Length + EanUpcBaseEncoder.centreGuard.Length + EanUpcBaseEncoder.sideGuard.Length;
+			int guards = EanUpcBaseEncoder.sideGuard.Length + EanUpcBaseEncoder.centreGuard.Length + EanUpcBaseEncoder.sideGuard.Length;
 			// Guards plus eight digits of digitModules elements each, counting the check digit.
-			return num + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.digitModules;
+			return guards + (Ean8Encoder.dataLength + 1) * EanUpcBaseEncoder.digitModules;
 		}
 		public override TextPlacement[] convertToHRI(int[] msgSeqVal, bool hasChecksum)
 		{
 			// The check digit is always added to the text here, whatever hasChecksum says.
-			int[] msgSeqVal2 = this.appendCheckSum(this.mainPart(msgSeqVal));
-			string text = Conversion.CodewordConverter.convertToString(msgSeqVal2);
-			TextPlacement[] array = new TextPlacement[2];
-			array[0] = new TextPlacement();
-			array[0].textStr = text.Substring(0, 4);
-			array[0].startBarId = EanUpcBaseEncoder.sideGuard.Length;
+			int[] digits = this.appendCheckSum(this.mainPart(msgSeqVal));
+			string text = Conversion.CodewordConverter.convertToString(digits);
+			TextPlacement[] halves = new TextPlacement[2];
+			halves[0] = new TextPlacement();
+			halves[0].textStr = text.Substring(0, 4);
+			halves[0].startBarId = EanUpcBaseEncoder.sideGuard.Length;
 			// Each text half spans the bars of its four digits, with the guards left out.
-			array[0].stopBarId = array[0].startBarId + 4 * EanUpcBaseEncoder.digitModules;
-			array[0].distanceX = 0;
-			array[0].distanceY = this.textMargin;
-			array[1] = new TextPlacement();
-			array[1].textStr = text.Substring(4, 4);
-			array[1].startBarId = EanUpcBaseEncoder.sideGuard.Length + 4 * EanUpcBaseEncoder.digitModules + EanUpcBaseEncoder.centreGuard.Length;
-			array[1].stopBarId = array[1].startBarId + 4 * EanUpcBaseEncoder.digitModules;
-			array[1].distanceX = 0;
-			array[1].distanceY = this.textMargin;
-			return this.withSupplementText(array);
+			halves[0].stopBarId = halves[0].startBarId + 4 * EanUpcBaseEncoder.digitModules;
+			halves[0].distanceX = 0;
+			halves[0].distanceY = this.textMargin;
+			halves[1] = new TextPlacement();
+			halves[1].textStr = text.Substring(4, 4);
+			halves[1].startBarId = EanUpcBaseEncoder.sideGuard.Length + 4 * EanUpcBaseEncoder.digitModules + EanUpcBaseEncoder.centreGuard.Length;
+			halves[1].stopBarId = halves[1].startBarId + 4 * EanUpcBaseEncoder.digitModules;
+			halves[1].distanceX = 0;
+			halves[1].distanceY = this.textMargin;
+			return this.withSupplementText(halves);
 		}
 	}
 }

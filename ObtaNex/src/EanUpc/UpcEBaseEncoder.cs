@@ -11,7 +11,7 @@ namespace EanUpc
 	internal class UpcEBaseEncoder : EanUpcBaseEncoder
 	{
 		private static int[] endGuard = {0, 1, 0, 1, 0, 1};
-		public UpcEBaseEncoder() : this(43, 0) { }
+		public UpcEBaseEncoder() : this(BarcodeConstants.UPCE, 0) { }
 		protected UpcEBaseEncoder(int type, int sup) : base(type, 6, sup, "") { }
 		internal override void configure(Rendering.BarcodeRenderer r)
 		{
@@ -25,10 +25,10 @@ namespace EanUpc
 		}
 		private int[] withNumberSystem(int[] digits)
 		{
-			int[] array = new int[digits.Length + 1];
-			array[0] = 48 + this.numberSystem;
-			digits.CopyTo(array, 1);
-			return array;
+			int[] result = new int[digits.Length + 1];
+			result[0] = 48 + this.numberSystem;
+			digits.CopyTo(result, 1);
+			return result;
 		}
 		public override int[] appendCheckSum(int[] codewordSeq)
 		{
